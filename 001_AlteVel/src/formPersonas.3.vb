@@ -1,0 +1,261 @@
+Imports System.Data.OleDb
+Imports DevComponents
+
+Namespace AlteVel
+Partial Public Class formPersonas
+    Inherits System.Windows.Forms.Form
+
+    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelar.Click
+        pCancelarPersona()
+    End Sub
+
+    Private Sub ToolStripButton1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
+        panelRelojes.Visible() = False
+        pHabilitarControles()
+        lvPersonas.Enabled() = True
+        Close()
+    End Sub
+
+    Private Sub SalirToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalirToolStripMenuItem.Click
+        Close()
+    End Sub
+
+    Private Sub tsmCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmCancelar.Click
+        pCancelarPersona()
+    End Sub
+
+    Private Sub tsmGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmGrabar.Click
+        pGrabarPersona()
+    End Sub
+
+    Private Sub tsmBorrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmBorrar.Click
+        pBorrarPersona()
+    End Sub
+
+    Private Sub SalirToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalirToolStripMenuItem1.Click
+        Close()
+    End Sub
+
+    Private Sub cmBorrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmBorrar.Click
+        pBorrarPersona()
+    End Sub
+
+    Private Sub lvPersonas_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvPersonas.MouseDoubleClick
+        pEditarPersona()
+    End Sub
+
+    Private Sub txtLegajo_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLegajo.LostFocus
+        Dim cantidad As Integer
+        Dim i As Integer
+
+        ' Pads the number with leading zeros up to oAsistenciaCFG.DigitosLegajo, e.g. 6 digits
+        ' turns "123" into "000123". Longer text is left as is. Each added zero fires TextChanged,
+        ' so padding marks the record as changed.
+        If txtLegajo.Text.Length < oAsistenciaCFG.DigitosLegajo Then
+            cantidad = oAsistenciaCFG.DigitosLegajo - txtLegajo.Text.Length
+            For i = 1 To cantidad
+                txtLegajo.Text = "0" & txtLegajo.Text
+            Next
+        End If
+    End Sub
+
+    Private Sub btnImportar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportar.Click
+        Dim sr As IO.StreamReader
+        Dim lr() As String
+        Dim marcada As String
+        Dim oDialogo As New OpenFileDialog()
+        Dim i As Integer
+        Dim idHorario As String
+        Dim idCategoria As String
+        Dim idAgrupacion1 As String
+        Dim legajo As String
+        Dim numero As String
+        Dim nombreCompleto As String
+        Dim extras As String
+        Dim fechaAlta As String
+        Dim nombre As String
+        Dim apellido As String
+        Dim nombreCorto As String
+        Dim sabado As String
+        Dim primeraUltima As String
+        Dim tarjeta As String
+        Dim sSQL As String
+        Dim oCmd As New OleDbCommand
+        ' Controls stay disabled while the dialog and import run. They are re-enabled at Fin on
+        ' every path, including a cancelled dialog.
+        pInhabilitarControles()
+        oDialogo.Filter = "Archivos de texto (*.txt)" + "|*.txt| Todos los archivos (*.*)|*.*"
+        oDialogo.FilterIndex = 1
+        If oDialogo.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            oCmd.Connection = oCNX
+            Try
+                ' State 0 is Closed, so the connection is opened only when needed. An open failure
+                ' is swallowed, and the first insert then fails inside the loop.
+                If oCNX.State = 0 Then
+                    oCNX.Open()
+                End If
+            Catch ex As Exception
+
+            End Try
+            sr = New IO.StreamReader(oDialogo.FileName.ToString)
+            i = 0
+
+            While Not sr.EndOfStream
+                Try
+                    ' Each line needs at least 12 semicolon-separated fields (indexes 0 to 11). A
+                    ' shorter line throws, which ends the whole import.
+                    lr = sr.ReadLine().Split(";")
+
+                    legajo = lr(0) 'codigo
+                    numero = lr(1) 'numero
+                    nombreCompleto = lr(2) 'nombre y apellido (se necesita apellido y nombre)
+                    ' Single quotes are doubled so the text can sit inside the quoted literal of
+                    ' the lookup query.
+                    idCategoria = fBuscarID("select idcategoria as id from categorias where cat_descripcion = '" & Replace(lr(3), "'", "''") & "'", oCNX)
+                    idAgrupacion1 = fBuscarID("select idagrupacion1 as id from agrupacion1 where agrup1_codigo = '" & Replace(lr(4), "'", "''") & "'", oCNX)
+                    extras = lr(5) 'S/N
+                    idHorario = fBuscarID("select idhorario as id from horarios  where hor_codigo = '" & Replace(lr(6), "'", "''") & "'", oCNX) 'codigo horario 
+                    nombre = lr(7) 'nombre separado
+                    ' With no separate first name in field 7, field 2 is split on spaces. The
+                    ' first word becomes the surname and the second the first name. A one-word
+                    ' name throws and ends the import.
+                    If nombre.Length = 0 Then
+                        Dim aNombre() As String
+                        aNombre = lr(2).Split(" ")
+                        nombre = aNombre(1)
+                        nombreCompleto = aNombre(0)
+                    End If
+                    sabado = lr(8) ' sabado ingles (S/N)
+                    ' Only the exact texts "False" and "True" are converted to N/S. Any other
+                    ' value is stored unchanged.
+                    If sabado = "False" Then
+                        sabado = "N"
+                    ElseIf sabado = "True" Then
+                        sabado = "S"
+                    End If
+
+                    ' Field 9 is expected as dd/mm/yyyy. Characters 7-10, 4-5 and 1-2 are joined
+                    ' into yyyymmdd.
+                    fechaAlta = Mid(lr(9), 7, 4) & Mid(lr(9), 4, 2) & Mid(lr(9), 1, 2) 'fecha alta YYYYMMDD
+                    primeraUltima = lr(10) 'Primera Ultima
+                    tarjeta = lr(11) 'Tarjeta
+
+                    ' OleDb binds the ? placeholders by position, not by name. The AddWithValue
+                    ' calls below must stay in column order. per_tipo is always written as 0.
+                    sSQL = "insert into personas (per_nombre, per_apellido, per_numero, per_fecha_alta, " & _
+                        " per_legajo, per_agrupacion1, per_horario, per_categoria, per_extras, " & _
+                        " per_sabado_ingles, per_primera_ultima, per_tipo, per_tarjeta) " & _
+                        "values (?,?,?,?,?,?,?,?,?,?,?,0,?)"
+
+                    oCmd.CommandText = sSQL
+                    ' The same command is reused for every line, so the previous line's parameters
+                    ' must be cleared.
+                    oCmd.Parameters.Clear()
+                    oCmd.Parameters.AddWithValue("@nombre", nombre)
+                    oCmd.Parameters.AddWithValue("@apellido", nombreCompleto)
+                    oCmd.Parameters.AddWithValue("@numero", numero)
+                    oCmd.Parameters.AddWithValue("@fechaAlta", fechaAlta)
+                    oCmd.Parameters.AddWithValue("@legajo", legajo)
+                    oCmd.Parameters.AddWithValue("@agrupacion1", idAgrupacion1)
+                    oCmd.Parameters.AddWithValue("@horario", idHorario)
+                    oCmd.Parameters.AddWithValue("@categoria", idCategoria)
+                    oCmd.Parameters.AddWithValue("@extras", extras)
+                    oCmd.Parameters.AddWithValue("@sabado", sabado)
+                    oCmd.Parameters.AddWithValue("@primeraUltima", primeraUltima)
+                    oCmd.Parameters.AddWithValue("@tarjeta", tarjeta)
+                    oCmd.ExecuteNonQuery()
+                    ' Counts only rows that were actually inserted.
+                    i = i + 1
+                Catch ex As Exception
+                    MessageBox.Show("Arhivo invalido. Error: " & ex.Message, "Rutina Importar Personas", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                    ' Skips the summary message but still re-enables the controls.
+                    GoTo Fin
+                End Try
+            End While
+            MessageBox.Show("Se importaron " & i & " registros", "Fin de la importacion", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End If
+Fin:
+        pHabilitarControles()
+    End Sub
+
+    Private Sub pCancelarPersona()
+        pInhabilitarControles()
+        pHabilitarControles()
+        ' The operation is reset before pMostrarPersona redisplays the record.
+        oPersona.Operacion = Operacion.NULO
+        pMostrarPersona()
+    End Sub
+
+    Private Sub txtFechaAlta_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFechaAlta.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub txtLegajo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLegajo.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub txtApellido_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtApellido.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub txtNombre_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNombre.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub txtNombreCorto_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNombreCorto.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub txtIDEnroll_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtIDEnroll.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub txtTarjeta_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTarjeta.TextChanged
+        oPersona.Cambio = True
+    End Sub
+
+    ''' <summary>
+    ''' These handlers have no Handles clause. They run only if attached with AddHandler.
+    ''' </summary>
+    Private Sub cbAgrupacion1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub cbAgrupacion2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub cbAgrupacion3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub dtiInicioRotacion_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub cbCategoria_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub chkExtras_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub chkSabadoIngles_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub chkPrimeraUltima_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oPersona.Cambio = True
+    End Sub
+
+    Private Sub btnHuellas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHuellas.Click
+        ' The panel and the disabled list are undone in ToolStripButton1_Click before the form
+        ' closes.
+        panelRelojes.Visible() = True
+        pInhabilitarControles()
+        lvPersonas.Enabled() = False
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace AlteVel
+Partial Class frmPrincipal
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace
