@@ -2,14 +2,6 @@ Imports System.Data.OleDb
 
 Namespace AlteVel
 Partial Module General
-    ''' <summary>
-    ''' Returned by fModificarPersona when the legajo is already used by another person.
-    ''' </summary>
-    Public Const eLEGAJO As Integer = -10
-    ''' <summary>
-    ''' Returned by the save routines when an OleDbException is caught.
-    ''' </summary>
-    Public Const eDESCONOCIDO As Integer = -11
     'Modalidades de operación
 
     ''' <summary>

@@ -7,12 +7,6 @@ Imports System.Drawing.Color
 Namespace AlteVel
 Partial Module General
 
-    ''' <summary>
-    ''' The add and edit functions return this when no row is affected or an exception is caught. It
-    ''' is distinct from the duplicate codes -9 and -6.
-    ''' </summary>
-    Public Const eDESCONOCIDO As Integer = -11
-
 
     ''' <summary>
     ''' OleDb binds "?" placeholders by position, not by name, so values must be passed in the order

@@ -4,11 +4,6 @@ Imports System.Data.OleDb
 Namespace AlteVel
 Partial Module General
 
-    ''' <summary>
-    ''' Result code from the add and edit functions when the write changed no row or threw. 0 means
-    ''' success and -6 means the description is already in use.
-    ''' </summary>
-    Public Const eDESCONOCIDO As Integer = -11
 
     ''' <summary>
     ''' Runs sSeleccion as given and fills oLista with one row per category. The query must return

@@ -257,31 +257,7 @@ Namespace AlteVel
                             ' The database connection string is rebuilt for every terminal. For
                             ' SQL Server the port is appended only when it is set and differs from
                             ' the default 1433. "Firebird" leaves the connection string unchanged.
-                            Select Case oSistemaCFG.motorCC
-                                Case "SQL-Server"
-                                    saux = ""
-                                    If oSistemaCFG.puertoCC.Length > 0 And oSistemaCFG.puertoCC <> "1433" Then
-                                        saux = "," & oSistemaCFG.puertoCC
-                                    End If
-                                    cnxCCL.ConnectionString = "Provider=SQLOLEDB;" &
-                                            "Server=" & oSistemaCFG.serverCC &
-                                            saux & ";" &
-                                            "Database=" & oSistemaCFG.bdCC & ";" &
-                                            "Uid=" & oSistemaCFG.userCC & ";" &
-                                            "Pwd=" & oSistemaCFG.passCC & ";"
-                                Case "PostgreSQL"
-                                    cnxCCL.ConnectionString = "Provider=PostgreSQL OLE DB Provider;" &
-                                            "Data Source=" & oSistemaCFG.serverCC & ";" &
-                                            "location=" & oSistemaCFG.bdCC & ";" &
-                                            "User ID=" & oSistemaCFG.userCC & ";" &
-                                            "password=" & oSistemaCFG.passCC & ";"
-                                Case "Oracle"
-                                    cnxCCL.ConnectionString = "Provider=msdaora;" &
-                                               "Data Source=" & oSistemaCFG.bdCC & ";" &
-                                               "User Id=" & oSistemaCFG.userCC & ";" &
-                                               "Password=" & oSistemaCFG.passCC & ";"
-                                Case "Firebird"
-                            End Select
+                            cnxCCL.ConnectionString = fCadenaConexion()
                             cnxCCL.Open()
 
                             ' Model 8 reads numeric enroll numbers through the B/W calls. Model 7

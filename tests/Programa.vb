@@ -1,0 +1,111 @@
+Imports System.IO
+Imports System.Reflection
+Imports Npgsql
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helpers: the program started as its own start does it (info.cfg beside App.exe, the
+''' database at 127.0.0.1), the default instance of the main form, SQL on the test database and
+''' the answer to the message boxes the program shows.
+''' </summary>
+Module Programa
+    Public Const CadenaBD As String = "Host=127.0.0.1;Username=postgres;Password=postgres;Database=altevel"
+
+    Public ReadOnly Property Carpeta As String
+        Get
+            Return Path.GetDirectoryName(GetType(General).Assembly.Location)
+        End Get
+    End Property
+
+    Public Sub EscribirInfoCfg(Optional estacion As String = "PC1", Optional bd As String = "altevel")
+        File.WriteAllLines(Path.Combine(Carpeta, "info.cfg"), {"Estacion=" & estacion, "serverCC=127.0.0.1", "motorCC=PostgreSQL",
+            "passCC=postgres", "userCC=postgres", "bdCC=" & bd, "Cerrar=N", "LogTimerComunicacion=S", "FormatoSalida=C",
+            "SoloHuellas=N", "SoloAsistencia=N", "SoloAccesos=N", "PuertoCC=5432"})
+    End Sub
+
+    ''' <summary>Empties the tables the tests write and inserts the company, agent and user.</summary>
+    Public Sub BaseLimpia()
+        Ejecutar("TRUNCATE empresa, agente, usuario, persona, huella_persona, reloj, lote_agente, log_agente, fichadas, " &
+                 "rel_grupo_persona, rel_grupo_usuario, rel_reloj_usuario, grupo")
+        Ejecutar("ALTER SEQUENCE seq_persona RESTART")
+        Ejecutar("INSERT INTO empresa (id_empresa, razon_social, cuit) VALUES (1, 'Empresa de prueba', '30-00000000-0')")
+        Ejecutar("INSERT INTO agente (id_agente, id_empresa, estacion, id_tipo_agente, directorio_log, max_comandos_reloj, frecuencia_prog, " &
+                 "tipo_frecuencia_prog, hora_inicio, hora_fin, mail_remitente) VALUES (1, 1, 'PC1', 1, 'DIRLOGS', 100, 10, 'M', '00:00:00', '23:59:59', '')")
+        Ejecutar("INSERT INTO usuario (id_usuario, id_empresa, nombre, apellido, login, clave) VALUES (1, 1, 'Admin', 'Admin', 'admin', 'clave1')")
+    End Sub
+
+    ''' <summary>The program's own start, in this process; returns the main form.</summary>
+    Public Function Iniciar() As frmPrincipal
+        BaseLimpia()
+        EscribirInfoCfg()
+        General.pInicializarAplicacion()
+        Assert.True(General.fConectarBaseDatos())
+        Return Principal()
+    End Function
+
+    ''' <summary>The main form's default instance, the one the modules reach as frmPrincipal.</summary>
+    Public Function Principal() As frmPrincipal
+        Dim proyecto = GetType(General).Assembly.GetType("My.MyProject")
+        Dim formularios = proyecto.GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Return formularios.GetType().GetProperty("frmPrincipal").GetValue(formularios)
+    End Function
+
+    Public Sub Ejecutar(sql As String, ParamArray valores() As Object)
+        Using cnx As New NpgsqlConnection(CadenaBD)
+            cnx.Open()
+            Using cmd As New NpgsqlCommand(sql, cnx)
+                For i = 0 To valores.Length - 1
+                    cmd.Parameters.AddWithValue("p" & (i + 1), valores(i))
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Function Valor(sql As String, ParamArray valores() As Object) As Object
+        Using cnx As New NpgsqlConnection(CadenaBD)
+            cnx.Open()
+            Using cmd As New NpgsqlCommand(sql, cnx)
+                For i = 0 To valores.Length - 1
+                    cmd.Parameters.AddWithValue("p" & (i + 1), valores(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Runs accion while every message box or dialog that it opens is answered with OK (or the
+    ''' given button); returns the texts the boxes showed.
+    ''' </summary>
+    Public Function ConDialogos(accion As Action, Optional respuesta As DialogResult = DialogResult.OK) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim abiertas As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim reloj As New Timer With {.Interval = 200}
+        AddHandler reloj.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If Not abiertas.Contains(f) AndAlso f.Modal Then
+                                           textos.Add(f.Text & ": " & String.Join(" ", TextosDe(f)))
+                                           f.DialogResult = respuesta
+                                       End If
+                                   Next
+                               End Sub
+        reloj.Start()
+        Try
+            accion()
+        Finally
+            reloj.Stop()
+        End Try
+        Return textos
+    End Function
+
+    Private Function TextosDe(c As Control) As IEnumerable(Of String)
+        Dim l As New List(Of String)
+        For Each h As Control In c.Controls
+            If h.Text <> "" Then l.Add(h.Text)
+            l.AddRange(TextosDe(h))
+        Next
+        Return l
+    End Function
+End Module
