@@ -10,7 +10,9 @@ Imports Npgsql
 ''' the answer to the message boxes the program shows.
 ''' </summary>
 Module Programa
-    Public Const CadenaBD As String = "Host=127.0.0.1;Username=postgres;Password=postgres;Database=altevel"
+    ''' <summary>The test database: ALTEVEL_BD, or altevel.</summary>
+    Public ReadOnly BaseDatos As String = If(Environment.GetEnvironmentVariable("ALTEVEL_BD"), "altevel")
+    Public ReadOnly CadenaBD As String = "Host=127.0.0.1;Username=postgres;Password=postgres;Database=" & BaseDatos
 
     Public ReadOnly Property Carpeta As String
         Get
@@ -18,9 +20,9 @@ Module Programa
         End Get
     End Property
 
-    Public Sub EscribirInfoCfg(Optional estacion As String = "PC1", Optional bd As String = "altevel")
+    Public Sub EscribirInfoCfg(Optional estacion As String = "PC1")
         File.WriteAllLines(Path.Combine(Carpeta, "info.cfg"), {"Estacion=" & estacion, "serverCC=127.0.0.1", "motorCC=PostgreSQL",
-            "passCC=postgres", "userCC=postgres", "bdCC=" & bd, "Cerrar=N", "LogTimerComunicacion=S", "FormatoSalida=C",
+            "passCC=postgres", "userCC=postgres", "bdCC=" & BaseDatos, "Cerrar=N", "LogTimerComunicacion=S", "FormatoSalida=C",
             "SoloHuellas=N", "SoloAsistencia=N", "SoloAccesos=N", "PuertoCC=5432"})
     End Sub
 
