@@ -29,7 +29,7 @@ Module Programa
     ''' <summary>Empties the tables the tests write and inserts the company, agent and user.</summary>
     Public Sub BaseLimpia()
         Ejecutar("TRUNCATE empresa, agente, usuario, persona, huella_persona, reloj, lote_agente, log_agente, fichadas, " &
-                 "rel_grupo_persona, rel_grupo_usuario, rel_reloj_usuario, grupo")
+                 "rel_grupo_persona, rel_grupo_usuario, rel_reloj_usuario, grupo, parametro_general")
         Ejecutar("ALTER SEQUENCE seq_persona RESTART")
         Ejecutar("INSERT INTO empresa (id_empresa, razon_social, cuit) VALUES (1, 'Empresa de prueba', '30-00000000-0')")
         Ejecutar("INSERT INTO agente (id_agente, id_empresa, estacion, id_tipo_agente, directorio_log, max_comandos_reloj, frecuencia_prog, " &
@@ -37,20 +37,51 @@ Module Programa
         Ejecutar("INSERT INTO usuario (id_usuario, id_empresa, nombre, apellido, login, clave) VALUES (1, 1, 'Admin', 'Admin', 'admin', 'clave1')")
     End Sub
 
-    ''' <summary>The program's own start, in this process; returns the main form.</summary>
+    ''' <summary>The program's own start, in this process, with a new main form; returns it.</summary>
     Public Function Iniciar() As frmPrincipal
+        Principal().Dispose()
         BaseLimpia()
         EscribirInfoCfg()
         General.pInicializarAplicacion()
-        Assert.True(General.fConectarBaseDatos())
-        Return Principal()
+        Assert.True(General.fConectarBaseDatos(True))
+        Dim f = Principal()
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>Logs in as the test user through the login panel.</summary>
+    Public Sub Ingresar(f As frmPrincipal)
+        f.txtUsuario.Text = "admin"
+        f.txtClave.Text = "clave1"
+        f.btnLogin.PerformClick()
+    End Sub
+
+    ''' <summary>Clicks the main menu entry with that text, as the user does.</summary>
+    Public Sub Menu(f As frmPrincipal, texto As String)
+        f.explorerBar1.Controls.OfType(Of Button).Single(Function(b) b.Text = texto).PerformClick()
+    End Sub
+
+    ''' <summary>Lets the form's timers and events run until condicion holds or segundos pass.</summary>
+    Public Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 10) As Boolean
+        Dim limite = Now.AddSeconds(segundos)
+        Do Until condicion() OrElse Now > limite
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return condicion()
     End Function
 
     ''' <summary>The main form's default instance, the one the modules reach as frmPrincipal.</summary>
     Public Function Principal() As frmPrincipal
+        Return Instancia("frmPrincipal")
+    End Function
+
+    ''' <summary>The default instance of a form, as the program's own code reaches it.</summary>
+    Public Function Instancia(nombre As String) As Object
         Dim proyecto = GetType(General).Assembly.GetType("My.MyProject")
         Dim formularios = proyecto.GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Return formularios.GetType().GetProperty("frmPrincipal").GetValue(formularios)
+        Return formularios.GetType().GetProperty(nombre).GetValue(formularios)
     End Function
 
     Public Sub Ejecutar(sql As String, ParamArray valores() As Object)

@@ -131,35 +131,35 @@ Public Class FormURU
                 cbDedosDisponibles.Text = ""
                 pDedosNoEnrolados(oPersona.Huellas, cbDedosDisponibles)
 
-                ' Summary rebuilt from scratch. For example, 2 ZK and 1 FC templates with a ZK
-                ' face give "Huellas  ZK: 2 FC: 1. Rostro  ZK".
-                lblHuellas.Text = "Sin huellas. "
+                ' The person's summary on formPersonas, rebuilt from scratch. For example, 2 ZK and 1 FC
+                ' templates with a ZK face give "Huellas  ZK: 2 FC: 1. Rostro  ZK".
+                formPersonas.lblHuellas.Text = "Sin huellas. "
                 If oPersona.Huellas.Count > 0 Or oPersona.HuellasFC.Count > 0 Or oPersona.HuellasFPVL.Count > 0 Then
-                    lblHuellas.Text = "Huellas "
+                    formPersonas.lblHuellas.Text = "Huellas "
                 End If
                 If oPersona.Huellas.Count > 0 Then
-                    lblHuellas.Text &= " ZK: " & oPersona.Huellas.Count
+                    formPersonas.lblHuellas.Text &= " ZK: " & oPersona.Huellas.Count
                 End If
                 If oPersona.HuellasFPVL.Count > 0 Then
-                    lblHuellas.Text &= " FPVL: " & oPersona.HuellasFPVL.Count
+                    formPersonas.lblHuellas.Text &= " FPVL: " & oPersona.HuellasFPVL.Count
                 End If
                 If oPersona.HuellasFC.Count > 0 Then
-                    lblHuellas.Text &= " FC: " & oPersona.HuellasFC.Count
+                    formPersonas.lblHuellas.Text &= " FC: " & oPersona.HuellasFC.Count
                 End If
 
                 If oPersona.iFacelen > 0 Or oPersona.iFacelenFC > 0 Or oPersona.iFacelenVL > 0 Then
-                    lblHuellas.Text &= ". Rostro "
+                    formPersonas.lblHuellas.Text &= ". Rostro "
                     If oPersona.iFacelen > 0 Then
-                        lblHuellas.Text &= " ZK"
+                        formPersonas.lblHuellas.Text &= " ZK"
                     End If
                     If oPersona.iFacelenFC > 0 Then
-                        lblHuellas.Text &= " FC"
+                        formPersonas.lblHuellas.Text &= " FC"
                     End If
                     If oPersona.iFacelenVL > 0 Then
-                        lblHuellas.Text &= " VL"
+                        formPersonas.lblHuellas.Text &= " VL"
                     End If
                 Else
-                    lblHuellas.Text &= ". Sin rostros"
+                    formPersonas.lblHuellas.Text &= ". Sin rostros"
                 End If
 
                 formPersonas.lblHuellas.Refresh()

@@ -61,7 +61,7 @@ Partial Module General
             ' A blank short name skips this check, so many people may have none. VB compares
             ' Nothing as equal to "", so Nothing skips it too.
             If opersona.NombreCorto <> "" Then
-                cmd.CommandText = "select * from personas where per_nombre_corto = ? and not idpersona = ?"
+                cmd.CommandText = "select * from persona where nombre_corto = ? and not id_persona = ?"
                 cmd.Parameters.Clear()
                 pAgregarParametro(cmd, opersona.NombreCorto)
                 pAgregarValor(cmd, opersona.IDPersona)
@@ -76,7 +76,7 @@ Partial Module General
 
             ' A card of 0 means no card, so any number of people can share 0 without a duplicate
             ' being reported.
-            cmd.CommandText = "select * from personas where per_tarjeta = ? and not per_tarjeta = 0 and not idpersona = ?"
+            cmd.CommandText = "select * from persona where tarjeta_zk = ? and not tarjeta_zk = '0' and not id_persona = ?"
             cmd.Parameters.Clear()
             pAgregarValor(cmd, opersona.Tarjeta)
             pAgregarValor(cmd, opersona.IDPersona)
@@ -90,7 +90,7 @@ Partial Module General
             ' An IDEnroll of zero or less means no clock number and is not checked. There is no
             ' jump after this check, so if the legajo is also duplicated, -10 replaces -4.
             If opersona.IDEnroll > 0 Then
-                cmd.CommandText = "select * from personas where per_numero = ? and not idpersona = ?"
+                cmd.CommandText = "select * from persona where tarjeta = ? and not id_persona = ?"
                 cmd.Parameters.Clear()
                 pAgregarValor(cmd, opersona.IDEnroll)
                 pAgregarValor(cmd, opersona.IDPersona)
@@ -104,7 +104,7 @@ Partial Module General
             'oPersona.legajo = -10 - error en constraint legajo (está duplicado)
 
             If Not (Not bControl And opersona.Legajo = "") Then
-                cmd.CommandText = "select * from personas where per_legajo = ? " & " and not idpersona = ?"
+                cmd.CommandText = "select * from persona where legajo = ? " & " and not id_persona = ?"
                 cmd.Parameters.Clear()
                 pAgregarParametro(cmd, opersona.Legajo)
                 pAgregarValor(cmd, opersona.IDPersona)
@@ -128,34 +128,23 @@ Partial Module General
                 oIDE = opersona.IDEnroll
             End If
 
-            ' There are 25 placeholders: 24 columns in SET order, then IDPersona for the WHERE
-            ' clause.
-            cmd.CommandText = "update personas set per_apellido = ?, per_nombre = ?, per_nombre_corto = ?, per_numero = ?, per_tarjeta = ?, per_agrupacion1 = ?, per_agrupacion2 = ?, per_agrupacion3 = ?, per_horario = ?, per_legajo = ?, per_categoria = ?, per_inicio_rotacion = ?, per_extras = ?, per_sabado_ingles = ?, per_primera_ultima = ?, per_fecha_alta = ?, per_fecha_baja = ?, per_idperfil = ?, per_tipo_persona = ?, per_privilegio_reloj = ?, per_destino = ?, per_empresa_visita = ?, per_vencimiento1 = ?, per_vencimiento2 = ? where idpersona = ?"
+            ' There are 13 placeholders: 12 columns of persona in SET order, then IDPersona for the
+            ' WHERE clause. The enroll id goes to tarjeta and the card to tarjeta_zk, as
+            ' fAltaPersona stores them.
+            cmd.CommandText = "update persona set apellido = ?, nombre = ?, nombre_corto = ?, tarjeta = ?, tarjeta_zk = ?, legajo = ?, fecha_alta = ?, fecha_baja = ?, id_perfil_acceso = ?, id_tipo_persona = ?, tipo_privilegio_reloj = ?, empresa_visita = ? where id_persona = ?"
             cmd.Parameters.Clear()
             pAgregarParametro(cmd, opersona.Apellido)
             pAgregarParametro(cmd, opersona.Nombre)
             pAgregarParametro(cmd, opersona.NombreCorto)
             pAgregarValor(cmd, oIDE)
             pAgregarValor(cmd, opersona.Tarjeta)
-            pAgregarValor(cmd, opersona.Agrupacion1)
-            pAgregarValor(cmd, opersona.Agrupacion2)
-            pAgregarValor(cmd, opersona.Agrupacion3)
-            pAgregarValor(cmd, opersona.Horario)
             pAgregarParametro(cmd, opersona.Legajo)
-            pAgregarValor(cmd, opersona.Categoria)
-            pAgregarParametro(cmd, opersona.InicioRotacion)
-            pAgregarParametro(cmd, opersona.Extras)
-            pAgregarParametro(cmd, opersona.SabadoIngles)
-            pAgregarParametro(cmd, opersona.PrimeraUltima)
             pAgregarParametro(cmd, opersona.FechaAlta)
-            pAgregarParametro(cmd, opersona.FechaBaja)
+            pAgregarValor(cmd, If(opersona.FechaBaja = "", Nothing, opersona.FechaBaja))
             pAgregarValor(cmd, opersona.idPerfil)
             pAgregarValor(cmd, opersona.TipoPersona)
             pAgregarValor(cmd, opersona.PrivilegioReloj)
-            pAgregarValor(cmd, opersona.Destino)
             pAgregarParametro(cmd, opersona.EmpresaVisita)
-            pAgregarParametro(cmd, opersona.VencimientoTarjeta)
-            pAgregarParametro(cmd, opersona.VencimientoVarios)
             pAgregarValor(cmd, opersona.IDPersona)
 
             ' iRet is already 0 here, so an update that touches no row also returns 0.
@@ -488,7 +477,7 @@ Salida:
                 oCNX.Open()
             End If
 
-            cmd.CommandText = "select * from registradores where rel_descripcion = ?"
+            cmd.CommandText = "select * from reloj where descripcion = ?"
             cmd.Parameters.Clear()
             pAgregarParametro(cmd, Registrador.Descripcion)
             dr = cmd.ExecuteReader
@@ -501,14 +490,14 @@ Salida:
                 Return iRet
             End If
 
-            cmd.CommandText = "select * from registradores where rel_ip = ?"
+            cmd.CommandText = "select * from reloj where ip_tcp = ?"
             cmd.Parameters.Clear()
             pAgregarParametro(cmd, Registrador.IP)
             dr = cmd.ExecuteReader
             While dr.Read
-                ' An existing IP counts as a duplicate only when that row's rel_tipo_comunicacion
+                ' An existing IP counts as a duplicate only when that row's id_tipo_comunicacion
                 ' is 2; other rows with the same IP are allowed.
-                If dr("rel_tipo_comunicacion") = 2 Then
+                If dr("id_tipo_comunicacion") = 2 Then
                     'Valor existente: IP
                     iRet = -7
                 End If
@@ -518,8 +507,10 @@ Salida:
                 Return iRet
             End If
 
-            cmd.CommandText = "insert into registradores (rel_descripcion, rel_numero,rel_modelo, rel_tipo_comunicacion, rel_ip, rel_tcp, rel_serie, rel_velocidad, rel_archivo, rel_clave, rel_activo, rel_estacion, rel_estado) values (?,?,?,?,?,?,?,?,?,?,?,?, ?)"
+            ' id_reloj is the next after the highest, as reloj has no sequence of its own.
+            cmd.CommandText = "insert into reloj (id_reloj, id_empresa, descripcion, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, ip_tcp, puerto_tcp, puerto_serie, velocidad, archivo_reg, clave_comunicacion, activo, id_agente, estado_default, actualizar_hora, es_lector) values ((select coalesce(max(id_reloj), 0) + 1 from reloj), ?,?,?,?,?,?,?,?,?,?,?,?,?, ?,?,?)"
             cmd.Parameters.Clear()
+            pAgregarValor(cmd, oSistemaCFG.EmpresaID)
             pAgregarParametro(cmd, Registrador.Descripcion)
             pAgregarParametro(cmd, Registrador.Numero)
             pAgregarParametro(cmd, Registrador.Modelo)
@@ -530,20 +521,22 @@ Salida:
             pAgregarParametro(cmd, Registrador.Velocidad)
             pAgregarParametro(cmd, Registrador.Archivo)
             pAgregarParametro(cmd, Registrador.Clave)
-            pAgregarValor(cmd, Registrador.Activo)
+            pAgregarParametro(cmd, If(Registrador.Activo, "S", "N"))
             pAgregarValor(cmd, oRegistrador.Estacion)
             pAgregarParametro(cmd, oRegistrador.Estado)
+            pAgregarParametro(cmd, If(Registrador.ActualizarFechaHora, "S", "N"))
+            pAgregarParametro(cmd, Registrador.EsLector)
             Dim iCant As Integer
             iCant = cmd.ExecuteNonQuery
             ' The new id is found by reading the row back by description. This works because the
             ' -6 check above keeps descriptions unique.
             If iCant > 0 Then
-                cmd.CommandText = "select * from registradores where rel_descripcion =  ?"
+                cmd.CommandText = "select * from reloj where descripcion =  ?"
                 cmd.Parameters.Clear()
                 pAgregarParametro(cmd, oRegistrador.Descripcion)
                 dr = cmd.ExecuteReader
                 While dr.Read
-                    iRet = dr("idreloj")
+                    iRet = dr("id_reloj")
                 End While
             End If
             dr.Close()

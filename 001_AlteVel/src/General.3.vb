@@ -68,13 +68,13 @@ Partial Module General
                 oCliente.id = dr("id_usuario")
                 oCliente.Login = dr("login")
                 oCliente.Nombre = dr("nombre")
-                ' Every permission flag is set to 1 for any user found; none is read from the row.
-                oCliente.PermisoRegistros = 1
-                oCliente.PermisoComunicacionCfg = 1
-                oCliente.PermisoRegistradores = 1
-                oCliente.PermisoPersonas = 1
-                oCliente.PermisoDownload = 1
-                oCliente.PermisoUpload = 1
+                ' Every user found gets full control in each permission; none is read from the row.
+                oCliente.PermisoRegistros = gePermiso.FullControl
+                oCliente.PermisoComunicacionCfg = gePermiso.FullControl
+                oCliente.PermisoRegistradores = gePermiso.FullControl
+                oCliente.PermisoPersonas = gePermiso.FullControl
+                oCliente.PermisoDownload = gePermiso.FullControl
+                oCliente.PermisoUpload = gePermiso.FullControl
 
             Loop
             dr.Close()

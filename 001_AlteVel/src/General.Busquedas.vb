@@ -17,11 +17,11 @@ Partial Module General
     End Enum
 
     ''' <summary>
-    ''' Permission level of a user. 0 is full control (pABM), as frmRegistradores and
-    ''' formRegistraciones read it; 1 (pVIEW) is read only.
+    ''' Permission level of a user: 0 is full control, as frmRegistradores and formRegistraciones
+    ''' test it; 1 only lets the user see (frmPrincipal's communication panel).
     ''' </summary>
     Public Enum gePermiso As Integer
-        FullControl = 0
+        FullControl = pABM
     End Enum
 
     ''' <summary>

@@ -1,4 +1,5 @@
 Imports System.Data.OleDb
+Imports System.IO
 
 Namespace AlteVel
 Partial Module General
@@ -37,22 +38,44 @@ Partial Module General
     End Function
 
     ''' <summary>
-    ''' Opens the global oCNX with the settings read from info.cfg and loads the agent's
-    ''' configuration. A database that can't be reached is told to the user, and the program stays
-    ''' open so that it can be set up on the system panel.
+    ''' Opens the global oCNX with the settings read from info.cfg and, when LeerCFG is True,
+    ''' loads the agent's configuration onto the screen. A database that can't be reached is told
+    ''' to the user, and the program stays open so that it can be set up on the system panel.
     ''' </summary>
-    Public Function fConectarBaseDatos() As Boolean
+    Public Function fConectarBaseDatos(ByVal LeerCFG As Boolean) As Boolean
+        If oCNX IsNot Nothing Then oCNX.Close()
         oCNX = New OleDbConnection
         Try
             oCNX.ConnectionString = fCadenaConexion()
             oCNX.Open()
-            frmPrincipal.pLeerCFG(oCNX, True)
+            If LeerCFG Then frmPrincipal.pLeerCFG(oCNX, True)
             Return True
         Catch ex As Exception
             MessageBox.Show("No se pudo conectar con la base de datos: " & ex.Message, "Base de datos", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Writes info.cfg beside the exe from the settings, in the 13-line order that
+    ''' pLeerInfoBasicaAplicacion reads.
+    ''' </summary>
+    Public Sub pGrabarInfoBasicaAplicacion()
+        File.WriteAllLines(My.Application.Info.DirectoryPath & "\info.cfg", {
+            "Estacion=" & oSistemaCFG.Estacion,
+            "serverCC=" & oSistemaCFG.serverCC,
+            "motorCC=" & oSistemaCFG.motorCC,
+            "passCC=" & oSistemaCFG.passCC,
+            "userCC=" & oSistemaCFG.userCC,
+            "bdCC=" & oSistemaCFG.bdCC,
+            "Cerrar=" & If(oSistemaCFG.CerrarAlterminar, "S", "N"),
+            "LogTimerComunicacion=" & If(oSistemaCFG.LogTimerComunicacion, "S", "N"),
+            "FormatoSalida=" & oComunicacionCFG.FormatoSalida,
+            "SoloHuellas=" & oComunicacionCFG.SoloHuellas,
+            "SoloAsistencia=" & oComunicacionCFG.SoloAsistencia,
+            "SoloAccesos=" & oComunicacionCFG.SoloAccesos,
+            "PuertoCC=" & oSistemaCFG.puertoCC})
+    End Sub
 
 End Module
 End Namespace

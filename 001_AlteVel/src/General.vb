@@ -679,12 +679,12 @@ Partial Module General
             oPersona.TipoPersona = tPERMANENTE
             'aca  el IDEnroll esta en Fingerprint
             Dim sTarjeta As String
-            If oPersona.IDEnroll <= 0 Then sTarjeta = "null" Else sTarjeta = oPersona.IDEnroll
+            If oPersona.IDEnroll <= 0 Then sTarjeta = "null" Else sTarjeta = "'" & oPersona.IDEnroll & "'"
             ' NEXTVAL is PostgreSQL sequence syntax, so this insert depends on that engine and on
             ' seq_persona existing. IDEnroll goes to tarjeta and the card number goes to
             ' tarjeta_zk.
             cmd.CommandText = "insert into persona (id_persona, apellido, nombre, nombre_corto, tarjeta, tarjeta_zk, fecha_alta, legajo, id_tipo_persona, tipo_privilegio_reloj, id_empresa) values " & _
-            "(NEXTVAL('seq_persona'),'" & Replace(oPersona.Apellido, "'", "''") & "','" & Replace(oPersona.Nombre, "'", "''") & "','" & Replace(oPersona.NombreCorto, "'", "''") & "','" & sTarjeta & "','" & Replace(oPersona.Tarjeta, "'", "''") & "','" & Replace(oPersona.FechaAlta, "'", "''") & "','" & Replace(oPersona.Legajo, "'", "''") & "'," & oPersona.TipoPersona & ", " & oPersona.PrivilegioReloj & ", " & oSistemaCFG.EmpresaID & ")"
+            "(NEXTVAL('seq_persona'),'" & Replace(oPersona.Apellido, "'", "''") & "','" & Replace(oPersona.Nombre, "'", "''") & "','" & Replace(oPersona.NombreCorto, "'", "''") & "'," & sTarjeta & ",'" & Replace(oPersona.Tarjeta, "'", "''") & "','" & Replace(oPersona.FechaAlta, "'", "''") & "','" & Replace(oPersona.Legajo, "'", "''") & "'," & oPersona.TipoPersona & ", " & oPersona.PrivilegioReloj & ", " & oSistemaCFG.EmpresaID & ")"
             If cmd.ExecuteNonQuery > 0 Then
                 ok = eOK
             End If

@@ -203,7 +203,7 @@ Partial Public Class formPersonas
         pHabilitarControles()
     End Sub
 
-    Private Sub MarcarTodasToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MarcarTodasToolStripMenuItem.Click
+    Private Sub MarcarTodasToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MarcarTodasToolStripMenuItem.Click, lblTodas.Click
         Dim n As Integer
 
         For n = 0 To Me.lvPersonas.Items.Count - 1
@@ -212,7 +212,7 @@ Partial Public Class formPersonas
 
     End Sub
 
-    Private Sub MarcarNingunaToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MarcarNingunaToolStripMenuItem.Click
+    Private Sub MarcarNingunaToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MarcarNingunaToolStripMenuItem.Click, lblNinguna.Click
         Dim n As Integer
 
         For n = 0 To Me.lvPersonas.Items.Count - 1
@@ -301,11 +301,11 @@ Partial Public Class formPersonas
 
             Me.cbTipoEnroll.Text = fTipoMsgEnroll(General.oPersona.PrivilegioReloj)     'Muestra el texto de tipo de acceso del usuario
             'Carga la foto:
-            If (System.IO.File.Exists(My.Application.Info.DirectoryPath & "\FOTOS\" & CStr(General.oPersona.IDPersona) & ".jpg")) Then
-                Me.pbCamara.ImageLocation = My.Application.Info.DirectoryPath & "\FOTOS\" & CStr(General.oPersona.IDPersona) & ".jpg"
-            Else
-                Me.pbCamara.ImageLocation = My.Application.Info.DirectoryPath & "\FOTOS\silueta.gif"
-            End If
+            Dim sFoto As String = My.Application.Info.DirectoryPath & "\FOTOS\" & CStr(General.oPersona.IDPersona) & ".jpg"
+            If Not System.IO.File.Exists(sFoto) Then sFoto = My.Application.Info.DirectoryPath & "\FOTOS\silueta.gif"
+            ' Set only when it changes: under Mono a second load that starts before the first ends
+            ' throws, and a selection change shows the same person twice.
+            If Me.pbCamara.ImageLocation <> sFoto Then Me.pbCamara.ImageLocation = sFoto
 
             ' The label is built in pieces. With 2 ZK prints, 1 FC print and a ZK face it reads
             ' "Huellas  ZK: 2 FC: 1. Rostro ZK". With nothing it reads "Sin huellas. . Sin
@@ -345,7 +345,47 @@ Partial Public Class formPersonas
         pNuevaPersona()
     End Sub
 
+    ''' <summary>
+    ''' Stores the person on screen in persona: fAltaPersona for a new one (who joins the groups of
+    ''' the logged user, the groups the list shows) and fModificarPersona for an edit. A duplicate
+    ''' keeps the edit open; otherwise the list is reloaded as Load reads it, on the saved person.
+    ''' </summary>
     Private Sub pGrabarPersona()
+        Dim iRet As Integer
+        Dim ocmd As New OleDbCommand
+        General.oPersona.Legajo = txtLegajo.Text
+        General.oPersona.Apellido = txtApellido.Text
+        General.oPersona.Nombre = txtNombre.Text
+        General.oPersona.NombreCorto = txtNombreCorto.Text
+        General.oPersona.IDEnroll = Val(txtIDEnroll.Text)
+        General.oPersona.Tarjeta = Val(txtTarjeta.Text)
+        General.oPersona.FechaAlta = dtiFechaAlta.Text
+        General.oPersona.PrivilegioReloj = cbTipoEnroll.Items.IndexOf(cbTipoEnroll.Text)
+        If General.oPersona.Operacion = gEstado.eAgregar Then
+            iRet = General.fAltaPersona(General.oCNX, General.oPersona, True)
+            If iRet > 0 Then
+                General.oPersona.IDPersona = iRet
+                ocmd.Connection = General.oCNX
+                ocmd.CommandText = "insert into rel_grupo_persona (id_grupo, id_persona) select id_grupo, ? from rel_grupo_usuario where id_usuario = ?"
+                ocmd.Parameters.AddWithValue("@id_persona", iRet)
+                ocmd.Parameters.AddWithValue("@id_usuario", General.oUsuarioLogueado.id)
+                ocmd.ExecuteNonQuery()
+            End If
+        Else
+            iRet = General.fModificarPersona(General.oCNX, General.oPersona, True)
+        End If
+        Select Case iRet
+            Case eApynom : MessageBox.Show("Ya existe una persona con ese apellido y nombre.", "Apellido y nombre duplicados", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Case eNombreCorto : MessageBox.Show("Ya existe una persona con ese nombre corto.", "Nombre corto duplicado", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Case eTarjeta : MessageBox.Show("Ya existe una persona con esa tarjeta.", "Tarjeta duplicada", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Case eIDEnroll : MessageBox.Show("Ya existe una persona con ese ID enroll.", "ID enroll duplicado", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Case eLEGAJO : MessageBox.Show("Ya existe una persona con ese legajo.", "Legajo duplicado", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Select
+        If iRet < eOK Then Exit Sub
+        iRet = General.oPersona.IDPersona
+        formPersonas_Load(Me, EventArgs.Empty)
+        General.oPersona.IDPersona = iRet
+        pSeleccionarPersona(False)
         pInhabilitarControles()
         pHabilitarControles()
         General.oPersona.Operacion = gEstado.eNavegacion
@@ -487,7 +527,7 @@ Partial Public Class formPersonas
                 MessageBox.Show("Se ha borrado correctamente a la persona", "Baja exitosa", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
-            General.CargarListaPersona("select * from personas order by per_apellido,per_nombre,per_nombre_corto", Me.lvPersonas, General.oCNX)
+            formPersonas_Load(Me, EventArgs.Empty)
             ' After a delete the focused row is reloaded. The fields are cleared when no rows
             ' remain.
             pSeleccionarPersona(True)

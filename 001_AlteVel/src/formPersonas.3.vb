@@ -20,11 +20,11 @@ Partial Public Class formPersonas
         Close()
     End Sub
 
-    Private Sub tsmCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmCancelar.Click
+    Private Sub tsmCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmCancelar.Click, cmCancelar.Click
         pCancelarPersona()
     End Sub
 
-    Private Sub tsmGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmGrabar.Click
+    Private Sub tsmGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmGrabar.Click, cmGrabar.Click
         pGrabarPersona()
     End Sub
 
@@ -38,10 +38,6 @@ Partial Public Class formPersonas
 
     Private Sub cmBorrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmBorrar.Click
         pBorrarPersona()
-    End Sub
-
-    Private Sub lvPersonas_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvPersonas.MouseDoubleClick
-        pEditarPersona()
     End Sub
 
     Private Sub txtLegajo_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLegajo.LostFocus
@@ -255,6 +251,64 @@ Fin:
         panelRelojes.Visible() = True
         pInhabilitarControles()
         lvPersonas.Enabled() = False
+    End Sub
+
+    ''' <summary>Searches with the group and surname filters of the column-click query, by surname.</summary>
+    Private Sub btnBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuscar.Click
+        lvPersonas_ColumnClick(sender, New ColumnClickEventArgs(2))
+    End Sub
+
+    ''' <summary>Checks every clock (lblTodos) or none (lblNinguno).</summary>
+    Private Sub lblTodos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblTodos.Click, lblNinguno.Click
+        For Each oItem As ListViewItem In lvRegistradores.Items
+            oItem.Checked = (sender Is lblTodos)
+        Next
+    End Sub
+
+    ''' <summary>Closes the clocks panel that btnHuellas opened, and the form stays open.</summary>
+    Private Sub ToolStripButton2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
+        panelRelojes.Visible() = False
+        pHabilitarControles()
+        lvPersonas.Enabled() = True
+    End Sub
+
+    ''' <summary>Shows upload.log, the log the last upload wrote.</summary>
+    Private Sub lblLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblLog.Click
+        MessageBox.Show(IO.File.ReadAllText(My.Application.Info.DirectoryPath & "\" & oSistemaCFG.dirLog & "\upload.log"), "upload.log", MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    ''' <summary>Enrols fingerprints of the selected person (oPersona) on the desktop reader.</summary>
+    Private Sub lblEnrolar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblEnrolar.Click
+        FormURU.ShowDialog(Me)
+    End Sub
+
+    Private Sub lblLimpiarHuellas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblLimpiarHuellas.Click
+        Dim oCmd As New OleDbCommand
+        If MessageBox.Show("Realmente desea borrar las huellas de " & oPersona.Apellido & ", " & oPersona.Nombre & "?", "Limpiar huellas", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+        oCmd.Connection = oCNX
+        For Each sTabla As String In {"huella_persona", "huella_persona_fc", "huella_persona_fpvl"}
+            oCmd.CommandText = "delete from " & sTabla & " where id_persona = ?"
+            oCmd.Parameters.Clear()
+            oCmd.Parameters.AddWithValue("@id_persona", oPersona.IDPersona)
+            oCmd.ExecuteNonQuery()
+        Next
+        oPersona.Huellas.Clear()
+        oPersona.HuellasFC.Clear()
+        oPersona.HuellasFPVL.Clear()
+        pMostrarPersona()
+    End Sub
+
+    ''' <summary>Stores the photo picked as FOTOS\&lt;id&gt;.jpg, the file pMostrarPersona shows.</summary>
+    Private Sub pbCamara_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbCamara.Click
+        Dim oDialogo As New OpenFileDialog()
+        Dim sFoto As String = My.Application.Info.DirectoryPath & "\FOTOS\" & CStr(oPersona.IDPersona) & ".jpg"
+        oDialogo.Filter = "Imagenes (*.jpg;*.jpeg;*.png;*.bmp;*.gif)|*.jpg;*.jpeg;*.png;*.bmp;*.gif"
+        If oDialogo.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\FOTOS")
+        Using oFoto As Image = Image.FromFile(oDialogo.FileName), oArchivo As IO.Stream = IO.File.Create(sFoto)
+            oFoto.Save(oArchivo, Imaging.ImageFormat.Jpeg)
+        End Using
+        pbCamara.ImageLocation = sFoto
     End Sub
 
 End Class

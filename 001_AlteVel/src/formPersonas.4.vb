@@ -689,5 +689,72 @@ salto_logout:
 
   End Sub
 
+  ''' <summary>
+  ''' Deletes fingers 0 to 9 of every checked person from every checked clock, connecting to each
+  ''' clock as the upload does. lblInfo shows, clock by clock, how many were deleted.
+  ''' </summary>
+  Private Sub btnBorrarHuellas_Click(sender As System.Object, e As System.EventArgs) Handles btnBorrarHuellas.Click
+    Dim oZK As New zkemkeeper.CZKEM
+    Dim oPersonaBorrar As persona
+    Dim bConecto, bBorro As Boolean
+    Dim iNumero, iDedo, iBorradas As Integer
+
+    For Each oItemReloj As ListViewItem In lvRegistradores.CheckedItems
+      oRegistrador = fBuscarRegistrador(oItemReloj.Text, oCNX)
+      iNumero = oRegistrador.Numero
+      iBorradas = 0
+      bConecto = False
+      If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+        oZK.SetCommPassword(oRegistrador.Clave)
+        If oRegistrador.TipoComunicacion = 1 Then
+          bConecto = oZK.Connect_Com(fNumeroPuerto(oRegistrador.serie), iNumero, oRegistrador.Velocidad)
+        ElseIf oRegistrador.TipoComunicacion = 3 Then
+          bConecto = oZK.Connect_USB(iNumero)
+        Else
+          bConecto = oZK.Connect_Net(oRegistrador.IP, oRegistrador.TCP)
+        End If
+      ElseIf oRegistrador.Modelo = 11 Then
+        upSBXPC.DotNET()
+        If oRegistrador.TipoComunicacion = 1 Then
+          bConecto = upSBXPC.ConnectSerial(iNumero, fNumeroPuerto(oRegistrador.serie), oRegistrador.Velocidad)
+        ElseIf oRegistrador.TipoComunicacion = 2 Then
+          bConecto = upSBXPC.ConnectTcpip(iNumero, Trim(oRegistrador.IP), oRegistrador.TCP, oRegistrador.Clave)
+        End If
+      ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+        If upFPClock.SetIPAddress(oRegistrador.IP, oRegistrador.TCP, oRegistrador.Clave) Then bConecto = upFPClock.OpenCommPort(iNumero)
+      End If
+
+      If bConecto Then
+        For Each oItemPersona As ListViewItem In lvPersonas.CheckedItems
+          oPersonaBorrar = fBuscarPersona(oItemPersona.Text, oCNX, oSistemaCFG)
+          For iDedo = 0 To 9
+            If oRegistrador.Modelo = 7 Then
+              bBorro = oZK.SSR_DeleteEnrollData(iNumero, CStr(oPersonaBorrar.IDEnroll), iDedo)
+            ElseIf oRegistrador.Modelo = 8 Then
+              bBorro = oZK.DeleteEnrollData(iNumero, oPersonaBorrar.IDEnroll, iNumero, iDedo)
+            ElseIf oRegistrador.Modelo = 11 Then
+              bBorro = upSBXPC.DeleteEnrollData(iNumero, oPersonaBorrar.IDEnroll, iNumero, iDedo)
+            Else
+              bBorro = upFPClock.DeleteEnrollData(iNumero, oPersonaBorrar.IDEnroll, iNumero, iDedo)
+            End If
+            If bBorro Then iBorradas += 1
+          Next
+        Next
+        If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+          oZK.RefreshData(iNumero)
+          oZK.Disconnect()
+        ElseIf oRegistrador.Modelo = 11 Then
+          upSBXPC.Disconnect()
+        Else
+          upFPClock.CloseCommPort()
+        End If
+        lblInfo.Text = oRegistrador.Descripcion & ": huellas borradas: " & iBorradas
+      Else
+        lblInfo.Text = oRegistrador.Descripcion & ": no se pudo establecer la comunicacion con el registrador."
+      End If
+      lblInfo.Refresh()
+    Next
+  End Sub
+
 End Class
 End Namespace

@@ -1441,6 +1441,7 @@ Partial Class frmPrincipal
         'EventLog1
         Me.EventLog1.SynchronizingObject = Me
         'timerProteccion
+        Me.timerProteccion.Enabled = True
         Me.timerProteccion.Interval = 2000
         'Panel1
         Me.Panel1.BackgroundImage = Global.My.Resources.Resources.j0426626_6

@@ -508,9 +508,9 @@ reintentar:
             End Try
         End If
         ' The timer is re-enabled even when TimerComandos is off, so ticks keep polling until
-        ' commands are enabled.
+        ' commands are enabled. The menu comes back only for a logged-in user.
         TimerComunicacion.Enabled = True
-        pHabilitarMenuPrincipal()
+        If oUsuarioLogueado.id > 0 Then pHabilitarMenuPrincipal()
 
     End Sub
 
@@ -555,8 +555,9 @@ reintentar:
             End If
             panelMonitoreo.Visible = True
 
-            ' Only one of start and stop is left enabled, matching the current Automatico state.
-            If oComunicacionCFG.Automatico Then
+            ' Only one of start and stop is left enabled, matching whether the agent runs:
+            ' TimerComandos is what btnIniciar turns on and the tick checks.
+            If TimerComandos.Enabled Then
                 btnIniciar.Enabled = False
             Else
                 btnDetener.Enabled = False

@@ -154,6 +154,6 @@ Partial Class frmPrincipal
     Friend WithEvents txtPuertoCC As DevComponents.DotNetBar.Controls.TextBoxX
     Friend WithEvents regSBXPC As AxSBXPCLib.AxSBXPC
     Friend WithEvents TimerComandos As System.Windows.Forms.Timer
-    Public regFPClock As FP_CLOCKLib.FP_CLOCK
+    Public regFPClock As New FP_CLOCKLib.FP_CLOCK
 End Class
 End Namespace

@@ -329,7 +329,7 @@ Partial Public Class frmPrincipal
     End Sub
 #End Region
 
-    Private Sub ButtonX1_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonX1_Click(sender As Object, e As EventArgs) Handles btnSalir.Click, lblSalir.Click
         Me.Close()
     End Sub
 
@@ -338,6 +338,7 @@ Partial Public Class frmPrincipal
     ''' other three.
     ''' </summary>
     Private Sub ButtonItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSistemaCfg.Click
+        pMostrarSistemaCFG()
         panelSistemaCFG.Visible = True
         panelComunicacionCFG.Visible = False
         panelLogin.Visible = False

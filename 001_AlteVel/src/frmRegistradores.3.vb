@@ -151,7 +151,7 @@ Partial Public Class frmRegistradores
                          archivo_mascara, actualizar_hora, envia_reg_mail, envia_reg_ftp, 
                          mail_destino, ftp_login, ftp_clave, domingo_uno, controla_permanencia, 
                          estado_default, clave_comunicacion, id_tipo_acceso_reloj, 
-                         tiempo_acceso, es_lector, id_reloj_asoc, reloj_asistencia
+                         tiempo_acceso, es_lector, id_reloj_asoc, reloj_asistencia, es_enrolador
                      FROM reloj 
                      WHERE fecha_baja is null AND id_agente = " & oComunicacionCFG.Estacion & " AND id_reloj > 0 AND id_empresa = " & oSistemaCFG.EmpresaID
             If oComunicacionCFG.SoloAsistencia = "S" And oComunicacionCFG.SoloAccesos = "N" Then
@@ -323,7 +323,7 @@ Partial Public Class frmRegistradores
                          archivo_mascara, actualizar_hora, envia_reg_mail, envia_reg_ftp, 
                          mail_destino, ftp_login, ftp_clave, domingo_uno, controla_permanencia, 
                          estado_default, clave_comunicacion, id_tipo_acceso_reloj, 
-                         tiempo_acceso, es_lector, id_reloj_asoc, reloj_asistencia
+                         tiempo_acceso, es_lector, id_reloj_asoc, reloj_asistencia, es_enrolador
                    FROM reloj
                    WHERE fecha_baja is null AND id_agente = " & oComunicacionCFG.Estacion & " AND id_reloj > 0 AND id_empresa = " & oSistemaCFG.EmpresaID
         If oComunicacionCFG.SoloAsistencia = "S" And oComunicacionCFG.SoloAccesos = "N" Then

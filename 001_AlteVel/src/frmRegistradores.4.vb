@@ -404,7 +404,7 @@ Partial Public Class frmRegistradores
                         Try
 
                             cmd.Parameters.Clear()
-                            cmd.CommandText = "delete from registradores where idReloj = " & oRegistrador.IDRegistrador
+                            cmd.CommandText = "delete from reloj where id_reloj = " & oRegistrador.IDRegistrador
                             If cmd.ExecuteNonQuery > 0 Then
                                 j = j + 1
                                 lvRegistradores.Items(i).Remove()
@@ -445,7 +445,7 @@ Partial Public Class frmRegistradores
         Else
             If MessageBox.Show("Realmente desea borrar al registrador" & oRegistrador.Descripcion & ".", "Baja de registrador", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.OK Then
                 Try
-                    cmd.CommandText = "delete from registradores where idreloj = " & oRegistrador.IDRegistrador
+                    cmd.CommandText = "delete from reloj where id_reloj = " & oRegistrador.IDRegistrador
                     If cmd.ExecuteNonQuery > 0 Then
                         j = j + 1
 

@@ -232,7 +232,7 @@ Partial Module modProsesamiento
                 iNumeroMaquina = CInt(oRegistrador.Numero)
                 iVelocidad = CInt(oRegistrador.Velocidad)
                 iPuertoTCP = oRegistrador.TCP
-                iClave = CInt(oRegistrador.Clave)
+                iClave = Val(oRegistrador.Clave)
                 sProceso = "Conexion con registrador"
                 ' Only type 2 opens a connection, through SetIPAddress plus OpenCommPort. Other
                 ' types do not assign regFPClock here.

@@ -207,7 +207,7 @@ Namespace AlteVel
                     rMachine = oRelog.Numero
                     rBaudRate = oRelog.Velocidad
                     rIP = oRelog.TCP
-                    rClave = oRelog.Clave
+                    rClave = Val(oRelog.Clave)
 
                     paso = "Clave comunicacion"
                     ' The communication password must be set before connecting. If it is rejected,
@@ -677,7 +677,7 @@ Namespace AlteVel
                                                     If (axCZKEM1.GetUserFaceStr(rMachine, oPersona.IDEnroll, 50, xxx, rRostroLen)) Then
                                                         oPersona.sFaceTmp = xxx
                                                         oPersona.iFacelen = rRostroLen
-                                                        cmdCNX.CommandText = "UPDATE persona SET rostro_template = ?, rostro_longitud = " & oPersona.iFacelen & "WHERE id_persona = " & oPersona.IDPersona
+                                                        cmdCNX.CommandText = "UPDATE persona SET rostro_template = ?, rostro_longitud = " & oPersona.iFacelen & " WHERE id_persona = " & oPersona.IDPersona
                                                         cmdCNX.Parameters.AddWithValue("@rostro_template", If(oPersona.sFaceTmp, ""))
                                                         cmdCNX.ExecuteNonQuery()
                                                         cmdCNX.Parameters.Clear()

@@ -285,7 +285,7 @@ Partial Module modProsesamiento
                 iNumero = oRegistrador.Numero
                 iBaud = oRegistrador.Velocidad
                 iTCP = oRegistrador.TCP
-                iPassword = oRegistrador.Clave
+                iPassword = Val(oRegistrador.Clave)
 
                 sEvento = "Conexion con registrador"
                 frmPrincipal.regSBXPC.DotNET()
@@ -294,7 +294,7 @@ Partial Module modProsesamiento
                 If oRegistrador.TipoComunicacion = 1 Then
                     bRet = frmPrincipal.regSBXPC.ConnectSerial(iNumero, iPuerto, iBaud)
                 ElseIf oRegistrador.TipoComunicacion = 2 Then
-                    bRet = frmPrincipal.regSBXPC.ConnectTcpip(iNumero, Trim(oRegistrador.IP), oRegistrador.TCP, oRegistrador.Clave)
+                    bRet = frmPrincipal.regSBXPC.ConnectTcpip(iNumero, Trim(oRegistrador.IP), oRegistrador.TCP, iPassword)
                 End If
 
                 If bRet Then

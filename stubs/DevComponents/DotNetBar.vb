@@ -328,8 +328,10 @@ Namespace DevComponents.DotNetBar
                     boton.Text = item.Text
                     boton.Enabled = item.Enabled
                     If item.Cursor IsNot Nothing Then boton.Cursor = item.Cursor
-                    boton.Visible = abierto AndAlso item.Visible
-                    If boton.Visible Then
+                    ' Se decide con el item: boton.Visible se lee False mientras el form no se ve.
+                    Dim visible As Boolean = abierto AndAlso item.Visible
+                    boton.Visible = visible
+                    If visible Then
                         Dim alto As Integer = TextRenderer.MeasureText(item.Text, boton.Font, New Size(ancho - 24, 0), TextFormatFlags.WordBreak).Height + 10
                         boton.SetBounds(16, y, ancho - 12, Math.Max(alto, 24))
                         y += boton.Height + 2
@@ -338,6 +340,15 @@ Namespace DevComponents.DotNetBar
                 y += 8
             Next
         End Sub
+
+        ' Los titulos y botones los ubica pUbicar segun el tamano de la barra; el autoescalado del
+        ' form no los escala despues (los botones quedarian mas bajos de lo que Mono necesita para
+        ' dibujar el texto).
+        Protected Overrides ReadOnly Property ScaleChildren As Boolean
+            Get
+                Return False
+            End Get
+        End Property
 
         Protected Overrides Sub OnResize(ByVal e As EventArgs)
             MyBase.OnResize(e)

@@ -14,7 +14,7 @@ Namespace My
 
         Protected Overrides Sub OnCreateMainForm()
             Global.AlteVel.General.pInicializarAplicacion()
-            Global.AlteVel.General.fConectarBaseDatos()
+            Global.AlteVel.General.fConectarBaseDatos(True)
             Me.MainForm = Global.AlteVel.frmPrincipal
         End Sub
     End Class

@@ -1,0 +1,159 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' formPersonas (people, upload to clocks) and FormURU (enrolment), opened as the program opens
+''' them: the default instances, after the login, on people of the logged user's group.
+''' </summary>
+Public Class PersonasTests
+
+    Private Function Abrir() As formPersonas
+        ' A form left open by a failed test is closed, so that each test loads its own.
+        For Each abierta In Application.OpenForms.OfType(Of formPersonas).ToList()
+            abierta.Close()
+        Next
+        Dim f = Iniciar()
+        Ejecutar("INSERT INTO grupo (id_grupo, descripcion) VALUES (1, 'G1')")
+        Ejecutar("INSERT INTO rel_grupo_usuario VALUES (1, 1)")
+        Ingresar(f)
+        Return Instancia("formPersonas")
+    End Function
+
+
+    Private Sub Persona(id As Integer, apellido As String, nombre As String, idEnroll As String)
+        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre, nombre_corto, legajo, tarjeta, tarjeta_zk) VALUES (@p1, 1, @p2, @p3, @p3, @p4, @p4, '0')", id, apellido, nombre, idEnroll)
+        Ejecutar("INSERT INTO rel_grupo_persona VALUES (1, @p1)", id)
+    End Sub
+
+    Private Function Apellidos(p As formPersonas) As List(Of String)
+        Return p.lvPersonas.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text & " " & i.SubItems(3).Text).ToList()
+    End Function
+
+    Private Sub Elegir(p As formPersonas, fila As Integer)
+        p.lvPersonas.Items(fila).Focused = True
+        p.lvPersonas.Items(fila).Selected = True
+    End Sub
+
+    Private Sub Cargar(p As formPersonas, apellido As String, nombre As String, legajo As String)
+        p.txtApellido.Text = apellido
+        p.txtNombre.Text = nombre
+        p.txtLegajo.Text = legajo
+    End Sub
+
+    <Fact>
+    Public Sub AltaEdicionYBajaDeUnaPersonaSeVenEnLaLista()
+        Dim p = Abrir()
+        p.Show()
+        p.btnNuevo.PerformClick()
+        Cargar(p, "Gomez", "Ana", "010")
+        p.btnGrabar.PerformClick()
+        Assert.Equal({"Gomez Ana"}, Apellidos(p))
+        Assert.Equal("Gomez", p.txtApellido.Text)
+
+        Elegir(p, 0)
+        p.cmEditar.PerformClick()
+        p.txtNombre.Text = "Ana Maria"
+        p.cmGrabar.PerformClick()
+        Assert.Equal({"Gomez Ana Maria"}, Apellidos(p))
+        Assert.Equal("010", Valor("SELECT legajo FROM persona WHERE nombre = 'Ana Maria' AND fecha_baja IS NULL"))
+
+        Elegir(p, 0)
+        Dim avisos = ConDialogos(Sub() p.btnBorrar.PerformClick())
+        Assert.Equal(2, avisos.Count)
+        Assert.Empty(Apellidos(p))
+        Assert.Equal(0L, Valor("SELECT count(*) FROM persona"))
+        p.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OtraPersonaConElMismoApellidoYNombreNoSeGraba()
+        Dim p = Abrir()
+        Persona(1, "Perez", "Juan", "5")
+        p.Show()
+        p.btnNuevo.PerformClick()
+        Cargar(p, "Perez", "Juan", "020")
+        Dim avisos = ConDialogos(Sub() p.btnGrabar.PerformClick())
+        Assert.Equal("Apellido y nombre duplicados: OK", Assert.Single(avisos))
+        Assert.Equal(1L, Valor("SELECT count(*) FROM persona"))
+        Assert.True(p.panelEdicion.Enabled)
+        p.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SubirDosPersonasConSusHuellasAUnReloj()
+        Dim relojes = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "relojes-personas-" & Guid.NewGuid().ToString("N"))).FullName
+        Environment.SetEnvironmentVariable("ALTEVEL_RELOJES", relojes)
+        File.WriteAllText(Path.Combine(relojes, "127.0.0.1_4370.txt"), "")
+        Dim p = Abrir()
+        Persona(1, "Perez", "Juan", "5")
+        Persona(2, "Lopez", "Eva", "6")
+        Ejecutar("INSERT INTO huella_persona VALUES (1, 3, 'HUELLA-JUAN'), (2, 6, 'HUELLA-EVA')")
+        Ejecutar("INSERT INTO reloj (id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, descripcion, ip_tcp, puerto_tcp, velocidad, clave_comunicacion, es_lector) " &
+                 "VALUES (1, 1, 1, '1', 8, '2', 'Entrada', '127.0.0.1', 4370, '115200', '0', 'N')")
+        Ejecutar("INSERT INTO rel_reloj_usuario VALUES (1, 1)")
+        p.Show()
+        p.btnHuellas.PerformClick()
+        p.lblTodas.PerformClick()
+        Clic(p.lblTodos)
+        p.btnSubirHuellas.PerformClick()
+
+        Dim reloj = File.ReadAllLines(Path.Combine(relojes, "127.0.0.1_4370.txt"))
+        Assert.Contains("FP|5|3|1|HUELLA-JUAN", reloj)
+        Assert.Contains("FP|6|6|1|HUELLA-EVA", reloj)
+        Assert.Equal(2, reloj.Count(Function(l) l.StartsWith("USER|")))
+        Assert.True(p.lblLog.Visible)
+        Assert.Contains("Lopez Eva", File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log")))
+        Assert.Equal("upload.log: OK", Assert.Single(ConDialogos(Sub() Clic(p.lblLog))))
+
+        p.ToolStripButton2.PerformClick()
+        Assert.False(p.panelRelojes.Visible)
+        Assert.True(p.lvPersonas.Enabled)
+        p.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ElEnrolamientoSeGuardaEnHuellaPersona()
+        Dim relojes = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "relojes-personas-" & Guid.NewGuid().ToString("N"))).FullName
+        Environment.SetEnvironmentVariable("ALTEVEL_RELOJES", relojes)
+        File.WriteAllText(Path.Combine(relojes, "lector.txt"), "PLANTILLA-URU")
+        Dim p = Abrir()
+        Persona(1, "Perez", "Juan", "5")
+        p.Show()
+        Elegir(p, 0)
+        p.tsmEditar.PerformClick()
+
+        ' The reader's form is modal: pick a finger and enrol once it shows, answer the boxes and
+        ' close it once the template is stored.
+        Dim intentos = 0
+        Dim reloj As New Timer With {.Interval = 200}
+        AddHandler reloj.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       Dim uru = TryCast(f, FormURU)
+                                       If uru IsNot Nothing AndAlso Not uru.bEnrolando AndAlso uru.cbDedosDisponibles.Text = "" Then
+                                           If CLng(Valor("SELECT count(*) FROM huella_persona")) > 0 OrElse intentos = 3 Then
+                                               uru.btnSalir.PerformClick()
+                                           Else
+                                               intentos += 1
+                                               uru.cbDedosDisponibles.Text = "Indice derecho"
+                                               uru.btnEnrolar.PerformClick()
+                                           End If
+                                       ElseIf uru Is Nothing AndAlso f.Modal Then
+                                           f.DialogResult = DialogResult.OK
+                                       End If
+                                   Next
+                               End Sub
+        reloj.Start()
+        Clic(p.lblEnrolar)
+        reloj.Stop()
+
+        Assert.Equal("PLANTILLA-URU", Valor("SELECT huella FROM huella_persona WHERE id_persona = 1 AND dedo = 6"))
+        Assert.Contains("ZK: 1", p.lblHuellas.Text)
+        p.Close()
+    End Sub
+
+    ''' <summary>A click on a label, as the user gives it.</summary>
+    Private Sub Clic(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+End Class

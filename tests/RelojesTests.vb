@@ -1,0 +1,169 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' The clock administration screen (frmRegistradores) on the clock stand-ins: each clock is a
+''' file in a temporary ALTEVEL_RELOJES folder.
+''' </summary>
+Public Class RelojesTests
+
+    Private ReadOnly sCarpeta As String = Path.Combine(Path.GetTempPath(), "relojes_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(sCarpeta)
+        Environment.SetEnvironmentVariable("ALTEVEL_RELOJES", sCarpeta)
+    End Sub
+
+    ''' <summary>A ZK TFT clock on the network, of agent 1, seen by user 1.</summary>
+    Private Sub InsertarReloj(id As Integer, descripcion As String, ip As String)
+        Ejecutar("INSERT INTO reloj (id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, descripcion, velocidad, " &
+                 "activo, ip_tcp, puerto_tcp, puerto_serie, clave_comunicacion, es_lector, es_enrolador) " &
+                 "VALUES (@p1, 1, 1, '1', 7, '2', @p2, '115200', 'S', @p3, 4370, 'COM1', '0', 'N', 'N')", id, descripcion, ip)
+        Ejecutar("INSERT INTO rel_reloj_usuario (id_reloj, id_usuario) VALUES (@p1, 1)", id)
+    End Sub
+
+    ''' <summary>
+    ''' Logs the test user in and opens the screen as the main menu does, but modeless, on the
+    ''' default instance the modules reach.
+    ''' </summary>
+    Private Function Abrir() As frmRegistradores
+        Ingresar(Principal())
+        Dim f As frmRegistradores = Instancia("frmRegistradores")
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+
+    Private Function Lista(f As frmRegistradores) As List(Of String)
+        Return f.lvRegistradores.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList()
+    End Function
+
+    Private Sub Marcar(f As frmRegistradores, descripcion As String)
+        Dim item = f.lvRegistradores.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = descripcion)
+        item.Checked = True
+        item.Selected = False
+        item.Focused = True
+        item.Selected = True
+        Application.DoEvents()
+    End Sub
+
+    Private Function Archivo(ip As String) As String
+        Return Path.Combine(sCarpeta, ip & "_4370.txt")
+    End Function
+
+    <Fact>
+    Public Sub AltaEdicionYBajaDeUnRelojSeVenEnLaLista()
+        Iniciar()
+        Dim f = Abrir()
+        Try
+            f.cmNuevo.PerformClick()
+            f.txtDescripcion.Text = "Entrada"
+            f.txtNumero.Text = "1"
+            f.cbModelo.Text = "ZK - TFT"
+            f.txtIP.Text = "127.0.0.5"
+            f.cbEstacion.Text = "PC1"
+            f.chkActivo.Checked = True
+            Assert.Single(ConDialogos(Sub() f.cmGrabar.PerformClick()))
+            Assert.Equal({"Entrada"}, Lista(f))
+            Assert.Equal("S", Valor("SELECT activo FROM reloj WHERE descripcion = 'Entrada' AND id_empresa = 1 AND id_agente = 1 AND id_tipo_reloj = 7"))
+
+            Marcar(f, "Entrada")
+            f.cmEditar.PerformClick()
+            f.txtDescripcion.Text = "Entrada norte"
+            Assert.Single(ConDialogos(Sub() f.cmGrabar.PerformClick()))
+            Assert.Equal({"Entrada norte"}, Lista(f))
+
+            ' A second clock with the same description is refused, as the validation says.
+            f.cmNuevo.PerformClick()
+            f.txtDescripcion.Text = "Entrada norte"
+            f.txtNumero.Text = "2"
+            f.cbModelo.Text = "ZK - BW"
+            Assert.Contains(ConDialogos(Sub() f.cmGrabar.PerformClick()), Function(t) t.Contains("Descripcion duplicada"))
+            Assert.Equal(1L, Valor("SELECT count(*) FROM reloj"))
+            f.cmCancelar.PerformClick()
+
+            Marcar(f, "Entrada norte")
+            ConDialogos(Sub() f.cmBorrar.PerformClick())
+            Assert.Empty(Lista(f))
+            Assert.Equal(0L, Valor("SELECT count(*) FROM reloj"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BuscarYOrdenarListanLosRelojes()
+        Iniciar()
+        InsertarReloj(1, "Porton", "127.0.0.1")
+        InsertarReloj(2, "Acceso", "127.0.0.2")
+        Dim f = Abrir()
+        Try
+            Assert.Equal({"Acceso", "Porton"}, Lista(f))
+            f.cbBuscarPor.Text = "Descripcion"
+            f.txtDato.Text = "Port"
+            Assert.Empty(ConDialogos(Sub() f.btnBuscar.PerformClick()))
+            Assert.Equal({"Porton"}, Lista(f))
+            f.txtDato.Text = ""
+            Dim columna = f.lvRegistradores.GetType().GetMethod("OnColumnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Assert.Empty(ConDialogos(Sub() columna.Invoke(f.lvRegistradores, {New ColumnClickEventArgs(0)})))
+            Assert.Equal({"Porton", "Acceso"}, Lista(f))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProbarConexionMuestraElRelojPresenteYAvisaDelAusente()
+        Iniciar()
+        InsertarReloj(1, "Presente", "127.0.0.1")
+        InsertarReloj(2, "Ausente", "127.0.0.2")
+        File.WriteAllLines(Archivo("127.0.0.1"), {"DATO|SerialNumber|SN-77", "USER|1|Ana||14||1", "USER|2|Luis||0||1"})
+        Dim f = Abrir()
+        Try
+            Marcar(f, "Presente")
+            ConDialogos(Sub() f.btnConexion.PerformClick())
+            Dim filas = CType(Instancia("formResultado"), formResultado).lvResultado.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList()
+            Assert.Equal("CONEXION EXITOSA", filas(0))
+            Assert.Contains(" > Cant.Administradores: 1", filas)
+            Assert.Contains(" > Cantidad de Personas: 2", filas)
+            Assert.Contains(" > Numero de serie: SN-77", filas)
+
+            Marcar(f, "Ausente")
+            Assert.Equal({"Verfique los datos y vuelva a intentar.: OK"}, ConDialogos(Sub() f.cmProbarConexion.PerformClick()))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FechaHoraAdministradoresYBorradoDeDatosQuedanEnElReloj()
+        Iniciar()
+        InsertarReloj(1, "Planta", "127.0.0.1")
+        File.WriteAllLines(Archivo("127.0.0.1"), {"USER|1|Ana||14||1", "FP|1|0|1|ABC", "LOG|1|1|0|2024-03-01 08:00:00|0"})
+        Dim f = Abrir()
+        Try
+            Marcar(f, "Planta")
+            ConDialogos(Sub() f.btnFechaHora.PerformClick())
+            Assert.Contains("TIME|" & Now.ToString("yyyy-MM-dd"), File.ReadAllText(Archivo("127.0.0.1")))
+
+            ConDialogos(Sub() f.tsmAdministradores.PerformClick())
+            Assert.Contains("USER|1|Ana||0||1", File.ReadAllLines(Archivo("127.0.0.1")))
+
+            Assert.Contains(ConDialogos(Sub() f.btnReiniciar.PerformClick()), Function(t) t.Contains("Operacion exitosa"))
+
+            f.btnBorrar.PerformClick()
+            Assert.True(f.panelLimpiarDatos.Visible)
+            f.chkFichadas.Checked = True
+            f.chkHuellas.Checked = True
+            ConDialogos(Sub() f.btnAceptar.PerformClick())
+            Dim lineas = File.ReadAllLines(Archivo("127.0.0.1"))
+            Assert.DoesNotContain(lineas, Function(l) l.StartsWith("LOG|") Or l.StartsWith("FP|"))
+            Assert.Contains("USER|1|Ana||0||1", lineas)
+            Assert.False(f.panelLimpiarDatos.Visible)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+End Class
