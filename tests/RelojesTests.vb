@@ -67,6 +67,7 @@ Public Class RelojesTests
             Assert.Single(ConDialogos(Sub() f.cmGrabar.PerformClick()))
             Assert.Equal({"Entrada"}, Lista(f))
             Assert.Equal("S", Valor("SELECT activo FROM reloj WHERE descripcion = 'Entrada' AND id_empresa = 1 AND id_agente = 1 AND id_tipo_reloj = 7"))
+            Assert.Equal(1L, Valor("SELECT count(*) FROM rel_reloj_usuario r JOIN reloj USING (id_reloj) WHERE descripcion = 'Entrada' AND id_usuario = 1"))
 
             Marcar(f, "Entrada")
             f.cmEditar.PerformClick()

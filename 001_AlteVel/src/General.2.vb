@@ -540,6 +540,14 @@ Salida:
                 End While
             End If
             dr.Close()
+            ' The new clock is linked to the logged user: the list shows only the user's clocks.
+            If iRet > 0 Then
+                cmd.CommandText = "insert into rel_reloj_usuario (id_reloj, id_usuario) values (?, ?)"
+                cmd.Parameters.Clear()
+                pAgregarValor(cmd, iRet)
+                pAgregarValor(cmd, oUsuarioLogueado.id)
+                cmd.ExecuteNonQuery()
+            End If
             Return iRet
         Catch ex As OleDbException
             iRet = eDESCONOCIDO
