@@ -57,13 +57,7 @@ Partial Module General
     ''' keep the values of Inicializar. The three template lists start empty.
     ''' </summary>
     Private Function fLeerPersona(ByVal dr As OleDbDataReader) As persona
-        Dim p As New persona
-        p.Inicializar()
-        p.ClaveReloj = ""
-        p.Huellas = New List(Of cHuella)
-        p.HuellasFC = New List(Of cHuella)
-        p.HuellasFPVL = New List(Of cHuella)
-
+        Dim p As persona = fNuevaPersona()
         p.IDPersona = dr("id_persona")
         If Not IsDBNull(dr("legajo")) Then p.Legajo = CStr(dr("legajo"))
         If Not IsDBNull(dr("apellido")) Then p.Apellido = CStr(dr("apellido"))
@@ -96,29 +90,7 @@ Partial Module General
     ''' IDPersona -1. The templates are not loaded here: the callers load them with fBuscarHuellas*.
     ''' </summary>
     Public Function fBuscarPersona(ByVal idPersona As Long, ByVal oCNX As OleDbConnection, ByVal oSistema As sistemaCFG) As persona
-        Dim cmd As New OleDbCommand
-        Dim dr As OleDbDataReader
-        Dim oRet As New persona
-        oRet.Inicializar()
-        oRet.ClaveReloj = ""
-        oRet.Huellas = New List(Of cHuella)
-        oRet.HuellasFC = New List(Of cHuella)
-        oRet.HuellasFPVL = New List(Of cHuella)
-
-        Try
-            If oCNX.State = ConnectionState.Closed Then oCNX.Open()
-            cmd.Connection = oCNX
-            cmd.CommandText = selPersona & "where id_persona = ?"
-            cmd.Parameters.AddWithValue("?", idPersona)
-            dr = cmd.ExecuteReader
-            While dr.Read
-                oRet = fLeerPersona(dr)
-            End While
-            dr.Close()
-        Catch ex As Exception
-            fEscribirExcepcion(ex.Message, "fBuscarPersona", cmd.CommandText)
-        End Try
-        Return oRet
+        Return fBuscarFila("fBuscarPersona", oCNX, fNuevaPersona(), AddressOf fLeerPersona, selPersona & "where id_persona = ?", idPersona)
     End Function
 
     ''' <summary>
@@ -127,29 +99,48 @@ Partial Module General
     ''' five digits, so both forms match. Not found gives IDPersona -1.
     ''' </summary>
     Public Function fBuscarPersonaIdEnroll(ByVal idEnroll As Integer, ByVal oCNX As OleDbConnection, ByVal oSistema As sistemaCFG) As persona
+        Return fBuscarFila("fBuscarPersonaIdEnroll", oCNX, fNuevaPersona(), AddressOf fLeerPersona,
+                           selPersona & "where fecha_baja is null and id_empresa = ? and (tarjeta = ? or tarjeta = ?)",
+                           oSistema.EmpresaID, CStr(idEnroll), Format(idEnroll, "00000"))
+    End Function
+
+    ''' <summary>
+    ''' A person with the values of Inicializar, no clock password and the three template lists empty.
+    ''' </summary>
+    Private Function fNuevaPersona() As persona
+        Dim p As New persona
+        p.Inicializar()
+        p.ClaveReloj = ""
+        p.Huellas = New List(Of cHuella)
+        p.HuellasFC = New List(Of cHuella)
+        p.HuellasFPVL = New List(Of cHuella)
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' Runs sComando with its ? values in order and gives the last row it returns, read by fLeer,
+    ''' or oRet when no row matches. An error is written to the log under sRutina and gives what
+    ''' was read before it.
+    ''' </summary>
+    Private Function fBuscarFila(Of T)(ByVal sRutina As String, ByVal oCNX As OleDbConnection, ByVal oRet As T, ByVal fLeer As Func(Of OleDbDataReader, T),
+                                       ByVal sComando As String, ByVal ParamArray aValores() As Object) As T
         Dim cmd As New OleDbCommand
         Dim dr As OleDbDataReader
-        Dim oRet As New persona
-        oRet.Inicializar()
-        oRet.ClaveReloj = ""
-        oRet.Huellas = New List(Of cHuella)
-        oRet.HuellasFC = New List(Of cHuella)
-        oRet.HuellasFPVL = New List(Of cHuella)
 
         Try
             If oCNX.State = ConnectionState.Closed Then oCNX.Open()
             cmd.Connection = oCNX
-            cmd.CommandText = selPersona & "where fecha_baja is null and id_empresa = ? and (tarjeta = ? or tarjeta = ?)"
-            cmd.Parameters.AddWithValue("?", oSistema.EmpresaID)
-            cmd.Parameters.AddWithValue("?", CStr(idEnroll))
-            cmd.Parameters.AddWithValue("?", Format(idEnroll, "00000"))
+            cmd.CommandText = sComando
+            For Each o As Object In aValores
+                cmd.Parameters.AddWithValue("?", o)
+            Next
             dr = cmd.ExecuteReader
             While dr.Read
-                oRet = fLeerPersona(dr)
+                oRet = fLeer(dr)
             End While
             dr.Close()
         Catch ex As Exception
-            fEscribirExcepcion(ex.Message, "fBuscarPersonaIdEnroll", cmd.CommandText)
+            fEscribirExcepcion(ex.Message, sRutina, cmd.CommandText)
         End Try
         Return oRet
     End Function
@@ -255,25 +246,7 @@ Partial Module General
     ''' Clock by id_reloj. Not found gives IDRegistrador -1.
     ''' </summary>
     Public Function fBuscarRegistrador(ByVal idRegistrador As Long, ByVal oCNX As OleDbConnection) As cRegistrador
-        Dim cmd As New OleDbCommand
-        Dim dr As OleDbDataReader
-        Dim oRet As New cRegistrador
-        oRet.IDRegistrador = -1
-
-        Try
-            If oCNX.State = ConnectionState.Closed Then oCNX.Open()
-            cmd.Connection = oCNX
-            cmd.CommandText = selRegistrador & "where id_reloj = ?"
-            cmd.Parameters.AddWithValue("?", idRegistrador)
-            dr = cmd.ExecuteReader
-            While dr.Read
-                oRet = fLeerRegistrador(dr)
-            End While
-            dr.Close()
-        Catch ex As Exception
-            fEscribirExcepcion(ex.Message, "fBuscarRegistrador", cmd.CommandText)
-        End Try
-        Return oRet
+        Return fBuscarFila("fBuscarRegistrador", oCNX, fRegistradorNoEncontrado(), AddressOf fLeerRegistrador, selRegistrador & "where id_reloj = ?", idRegistrador)
     End Function
 
     ''' <summary>
@@ -281,26 +254,14 @@ Partial Module General
     ''' IDRegistrador -1.
     ''' </summary>
     Public Function fBuscarRegistradorPorDES(ByVal sDescripcion As String, ByVal oCNX As OleDbConnection) As cRegistrador
-        Dim cmd As New OleDbCommand
-        Dim dr As OleDbDataReader
-        Dim oRet As New cRegistrador
-        oRet.IDRegistrador = -1
+        Return fBuscarFila("fBuscarRegistradorPorDES", oCNX, fRegistradorNoEncontrado(), AddressOf fLeerRegistrador,
+                           selRegistrador & "where fecha_baja is null and id_empresa = ? and descripcion = ?", oSistemaCFG.EmpresaID, If(sDescripcion, ""))
+    End Function
 
-        Try
-            If oCNX.State = ConnectionState.Closed Then oCNX.Open()
-            cmd.Connection = oCNX
-            cmd.CommandText = selRegistrador & "where fecha_baja is null and id_empresa = ? and descripcion = ?"
-            cmd.Parameters.AddWithValue("?", oSistemaCFG.EmpresaID)
-            cmd.Parameters.AddWithValue("?", If(sDescripcion, ""))
-            dr = cmd.ExecuteReader
-            While dr.Read
-                oRet = fLeerRegistrador(dr)
-            End While
-            dr.Close()
-        Catch ex As Exception
-            fEscribirExcepcion(ex.Message, "fBuscarRegistradorPorDES", cmd.CommandText)
-        End Try
-        Return oRet
+    Private Function fRegistradorNoEncontrado() As cRegistrador
+        Dim r As New cRegistrador
+        r.IDRegistrador = -1
+        Return r
     End Function
 
     ''' <summary>

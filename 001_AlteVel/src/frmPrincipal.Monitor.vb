@@ -31,24 +31,23 @@ Partial Public Class frmPrincipal
     ''' callers, and they stay available without a login.
     ''' </summary>
     Public Sub pHabilitarMenuPrincipal()
-        btnComunicacionCfg.Enabled = True
-        btnComunicacionRelojes.Enabled = True
-        btnDownload.Enabled = True
-        btnUpload.Enabled = True
-        btnMonitor.Enabled = True
-        btnLogout.Enabled = True
+        pMenuPrincipal(True)
     End Sub
 
     ''' <summary>
     ''' Disables the items pHabilitarMenuPrincipal enables.
     ''' </summary>
     Public Sub pInHabilitarMenuPrincipal()
-        btnComunicacionCfg.Enabled = False
-        btnComunicacionRelojes.Enabled = False
-        btnDownload.Enabled = False
-        btnUpload.Enabled = False
-        btnMonitor.Enabled = False
-        btnLogout.Enabled = False
+        pMenuPrincipal(False)
+    End Sub
+
+    Private Sub pMenuPrincipal(ByVal bHabilitado As Boolean)
+        btnComunicacionCfg.Enabled = bHabilitado
+        btnComunicacionRelojes.Enabled = bHabilitado
+        btnDownload.Enabled = bHabilitado
+        btnUpload.Enabled = bHabilitado
+        btnMonitor.Enabled = bHabilitado
+        btnLogout.Enabled = bHabilitado
     End Sub
 
 End Class

@@ -95,12 +95,7 @@ Namespace AxSBXPCLib
             dwEnrollNumber = CInt(f.Id)
             dwEMachineNumber = dwMachineNumber
             dwVerifyMode = f.Verificacion
-            dwYear = f.Fecha.Year
-            dwMonth = f.Fecha.Month
-            dwDay = f.Fecha.Day
-            dwHour = f.Fecha.Hour
-            dwMinute = f.Fecha.Minute
-            dwSecond = f.Fecha.Second
+            MemoriaReloj.PartirFecha(f.Fecha, dwYear, dwMonth, dwDay, dwHour, dwMinute, dwSecond)
             Return True
         End Function
 

@@ -154,18 +154,12 @@ Namespace zkemkeeper
                                           ByRef dwEMachineNumber As Integer, ByRef dwVerifyMode As Integer, ByRef dwInOutMode As Integer,
                                           ByRef dwYear As Integer, ByRef dwMonth As Integer, ByRef dwDay As Integer,
                                           ByRef dwHour As Integer, ByRef dwMinute As Integer) As Boolean
-            Dim f As MemoriaReloj.Fichada = oReloj.SiguienteFichada()
-            If f Is Nothing Then Return False
+            Dim sId As String = ""
+            Dim iSegundo, iCodigo As Integer
+            If Not SSR_GetGeneralLogData(dwMachineNumber, sId, dwVerifyMode, dwInOutMode, dwYear, dwMonth, dwDay, dwHour, dwMinute, iSegundo, iCodigo) Then Return False
             dwTMachineNumber = dwMachineNumber
-            dwEnrollNumber = CInt(f.Id)
+            dwEnrollNumber = CInt(sId)
             dwEMachineNumber = dwMachineNumber
-            dwVerifyMode = f.Verificacion
-            dwInOutMode = f.Modo
-            dwYear = f.Fecha.Year
-            dwMonth = f.Fecha.Month
-            dwDay = f.Fecha.Day
-            dwHour = f.Fecha.Hour
-            dwMinute = f.Fecha.Minute
             Return True
         End Function
 
@@ -178,12 +172,7 @@ Namespace zkemkeeper
             dwEnrollNumber = f.Id
             dwVerifyMode = f.Verificacion
             dwInOutMode = f.Modo
-            dwYear = f.Fecha.Year
-            dwMonth = f.Fecha.Month
-            dwDay = f.Fecha.Day
-            dwHour = f.Fecha.Hour
-            dwMinute = f.Fecha.Minute
-            dwSecond = f.Fecha.Second
+            MemoriaReloj.PartirFecha(f.Fecha, dwYear, dwMonth, dwDay, dwHour, dwMinute, dwSecond)
             dwWorkCode = f.CodigoTrabajo
             Return True
         End Function
@@ -269,12 +258,8 @@ Namespace zkemkeeper
 
         Public Function GetUserTmpExStr(ByVal dwMachineNumber As Integer, ByVal dwEnrollNumber As String, ByVal dwFingerIndex As Integer,
                                         ByRef Flag As Integer, ByRef TmpData As String, ByRef TmpLength As Integer) As Boolean
-            If Not oReloj.Conectado() Then Return False
-            Dim p As MemoriaReloj.Plantilla = MemoriaReloj.BuscarPlantilla(oReloj.Huellas, dwEnrollNumber, dwFingerIndex)
-            If p Is Nothing Then
-                oReloj.UltimoError = MemoriaReloj.cERROR_SIN_DATO
-                Return False
-            End If
+            Dim p As MemoriaReloj.Plantilla = oReloj.LeerPlantilla(oReloj.Huellas, dwEnrollNumber, dwFingerIndex)
+            If p Is Nothing Then Return False
             Flag = p.Valor
             TmpData = p.Datos
             TmpLength = p.Datos.Length
@@ -283,9 +268,7 @@ Namespace zkemkeeper
 
         Public Function SetUserTmpExStr(ByVal dwMachineNumber As Integer, ByVal dwEnrollNumber As String, ByVal dwFingerIndex As Integer,
                                         ByVal Flag As Integer, ByVal TmpData As String) As Boolean
-            If Not oReloj.Conectado() Then Return False
-            oReloj.GrabarPlantilla(oReloj.Huellas, dwEnrollNumber, dwFingerIndex, Flag, TmpData)
-            Return True
+            Return oReloj.GrabarPlantilla(oReloj.Huellas, dwEnrollNumber, dwFingerIndex, Flag, TmpData)
         End Function
 
         ''' <summary>The older call, without a flag: the template is stored as a valid one (flag 1).</summary>
@@ -295,12 +278,8 @@ Namespace zkemkeeper
 
         Public Function GetUserFaceStr(ByVal dwMachineNumber As Integer, ByVal dwEnrollNumber As String, ByVal dwFaceIndex As Integer,
                                        ByRef TmpData As String, ByRef TmpLength As Integer) As Boolean
-            If Not oReloj.Conectado() Then Return False
-            Dim p As MemoriaReloj.Plantilla = MemoriaReloj.BuscarPlantilla(oReloj.Rostros, dwEnrollNumber, dwFaceIndex)
-            If p Is Nothing Then
-                oReloj.UltimoError = MemoriaReloj.cERROR_SIN_DATO
-                Return False
-            End If
+            Dim p As MemoriaReloj.Plantilla = oReloj.LeerPlantilla(oReloj.Rostros, dwEnrollNumber, dwFaceIndex)
+            If p Is Nothing Then Return False
             TmpData = p.Datos
             TmpLength = p.Valor
             Return True
@@ -308,9 +287,7 @@ Namespace zkemkeeper
 
         Public Function SetUserFaceStr(ByVal dwMachineNumber As Integer, ByVal dwEnrollNumber As String, ByVal dwFaceIndex As Integer,
                                        ByVal TmpData As String, ByVal TmpLength As Integer) As Boolean
-            If Not oReloj.Conectado() Then Return False
-            oReloj.GrabarPlantilla(oReloj.Rostros, dwEnrollNumber, dwFaceIndex, TmpLength, TmpData)
-            Return True
+            Return oReloj.GrabarPlantilla(oReloj.Rostros, dwEnrollNumber, dwFaceIndex, TmpLength, TmpData)
         End Function
 
     End Class

@@ -23,7 +23,7 @@ Namespace FP_CLOCKLib
         Private sIP As String
         Private iPuerto As Integer
         ' What ReadAllUserID found, one row for each user and backup number, and the next row.
-        Private lRegistros As New List(Of KeyValuePair(Of MemoriaReloj.Usuario, Integer))
+        Private lRegistros As New List(Of Tuple(Of MemoriaReloj.Usuario, Integer))
         Private iRegistro As Integer
 
         '---------------- connection and device control
@@ -92,12 +92,7 @@ Namespace FP_CLOCKLib
             dwVerifyMode = f.Verificacion
             dwInout = f.Modo
             dwEvent = f.CodigoTrabajo
-            dwYear = f.Fecha.Year
-            dwMonth = f.Fecha.Month
-            dwDay = f.Fecha.Day
-            dwHour = f.Fecha.Hour
-            dwMinute = f.Fecha.Minute
-            dwSecond = f.Fecha.Second
+            MemoriaReloj.PartirFecha(f.Fecha, dwYear, dwMonth, dwDay, dwHour, dwMinute, dwSecond)
             Return True
         End Function
 
@@ -114,29 +109,23 @@ Namespace FP_CLOCKLib
             iRegistro = 0
             For Each u As MemoriaReloj.Usuario In oReloj.Usuarios
                 For Each p As MemoriaReloj.Plantilla In oReloj.Huellas
-                    If p.Id = u.Id Then lRegistros.Add(New KeyValuePair(Of MemoriaReloj.Usuario, Integer)(u, p.Indice))
+                    If p.Id = u.Id Then lRegistros.Add(Tuple.Create(u, p.Indice))
                 Next
-                If u.Clave <> "" Then lRegistros.Add(New KeyValuePair(Of MemoriaReloj.Usuario, Integer)(u, 10))
-                If MemoriaReloj.TieneTarjeta(u) Then lRegistros.Add(New KeyValuePair(Of MemoriaReloj.Usuario, Integer)(u, 11))
+                If u.Clave <> "" Then lRegistros.Add(Tuple.Create(u, 10))
+                If MemoriaReloj.TieneTarjeta(u) Then lRegistros.Add(Tuple.Create(u, 11))
             Next
             Return True
         End Function
 
         Public Function GetAllUserID(ByVal dwMachineNumber As Integer, ByRef dwEnrollNumber As Integer, ByRef dwEMachineNumber As Integer,
                                      ByRef dwBackupNumber As Integer, ByRef dwMachinePrivilege As Integer, ByRef dwEnable As Integer) As Boolean
-            If Not oReloj.Conectado() Then Return False
-            If iRegistro >= lRegistros.Count Then
-                iRegistro = 0
-                oReloj.UltimoError = MemoriaReloj.cERROR_SIN_DATO
-                Return False
-            End If
-            Dim r As KeyValuePair(Of MemoriaReloj.Usuario, Integer) = lRegistros(iRegistro)
-            iRegistro += 1
-            dwEnrollNumber = CInt(r.Key.Id)
+            Dim r As Tuple(Of MemoriaReloj.Usuario, Integer) = oReloj.Siguiente(lRegistros, iRegistro)
+            If r Is Nothing Then Return False
+            dwEnrollNumber = CInt(r.Item1.Id)
             dwEMachineNumber = dwMachineNumber
-            dwBackupNumber = r.Value
-            dwMachinePrivilege = r.Key.Privilegio
-            dwEnable = If(r.Key.Habilitado, 1, 0)
+            dwBackupNumber = r.Item2
+            dwMachinePrivilege = r.Item1.Privilegio
+            dwEnable = If(r.Item1.Habilitado, 1, 0)
             Return True
         End Function
 
@@ -185,11 +174,8 @@ Namespace FP_CLOCKLib
         ''' <summary>Copies the photo's bytes to the program's buffer and gives their number.</summary>
         Public Function GetEnrollPhotoCS(ByVal dwMachineNumber As Integer, ByVal dwEnrollNumber As Integer, ByRef dwPhotoSize As Integer, ByVal dwEnrollPhoto As IntPtr) As Boolean
             If oReloj.BuscarUsuario(CStr(dwEnrollNumber)) Is Nothing Then Return False
-            Dim p As MemoriaReloj.Plantilla = MemoriaReloj.BuscarPlantilla(oReloj.Rostros, CStr(dwEnrollNumber), cINDICE_FOTO)
-            If p Is Nothing Then
-                oReloj.UltimoError = MemoriaReloj.cERROR_SIN_DATO
-                Return False
-            End If
+            Dim p As MemoriaReloj.Plantilla = oReloj.LeerPlantilla(oReloj.Rostros, CStr(dwEnrollNumber), cINDICE_FOTO)
+            If p Is Nothing Then Return False
             Dim b() As Byte = Array.ConvertAll(MemoriaReloj.TextoANumeros(p.Datos), Function(i) CByte(i))
             Marshal.Copy(b, 0, dwEnrollPhoto, b.Length)
             dwPhotoSize = b.Length
@@ -200,8 +186,7 @@ Namespace FP_CLOCKLib
             If Not oReloj.Conectado() Then Return False
             Dim b(dwPhotoSize - 1) As Byte
             Marshal.Copy(dwEnrollPhoto, b, 0, dwPhotoSize)
-            oReloj.GrabarPlantilla(oReloj.Rostros, CStr(dwEnrollNumber), cINDICE_FOTO, dwPhotoSize, MemoriaReloj.NumerosATexto(Array.ConvertAll(b, Function(x) CInt(x))))
-            Return True
+            Return oReloj.GrabarPlantilla(oReloj.Rostros, CStr(dwEnrollNumber), cINDICE_FOTO, dwPhotoSize, MemoriaReloj.NumerosATexto(Array.ConvertAll(b, Function(x) CInt(x))))
         End Function
 
     End Class

@@ -173,32 +173,36 @@ Namespace Dispositivos
         ''' <summary>The user with that enroll number, or Nothing (error 0).</summary>
         Public Function BuscarUsuario(ByVal id As String) As Usuario
             If Not Conectado() Then Return Nothing
-            For Each u As Usuario In Usuarios
-                If u.Id = CStr(id) Then Return u
-            Next
-            UltimoError = cERROR_SIN_DATO
-            Return Nothing
+            Dim u As Usuario = Usuarios.Find(Function(x) x.Id = CStr(id))
+            If u Is Nothing Then UltimoError = cERROR_SIN_DATO
+            Return u
         End Function
 
         ''' <summary>The user to write to: the one with that enroll number, or a new one.</summary>
         Public Function UsuarioParaGrabar(ByVal id As String) As Usuario
-            For Each u As Usuario In Usuarios
-                If u.Id = CStr(id) Then Return u
-            Next
-            Dim n As New Usuario With {.Id = CStr(id)}
-            Usuarios.Add(n)
-            Return n
+            Dim u As Usuario = Usuarios.Find(Function(x) x.Id = CStr(id))
+            If u Is Nothing Then
+                u = New Usuario With {.Id = CStr(id)}
+                Usuarios.Add(u)
+            End If
+            Return u
         End Function
 
         Public Shared Function BuscarPlantilla(ByVal lista As List(Of Plantilla), ByVal id As String, ByVal indice As Integer) As Plantilla
-            For Each p As Plantilla In lista
-                If p.Id = CStr(id) And p.Indice = indice Then Return p
-            Next
-            Return Nothing
+            Return lista.Find(Function(p) p.Id = CStr(id) And p.Indice = indice)
+        End Function
+
+        ''' <summary>The template at that index of a user, or Nothing (error 0).</summary>
+        Public Function LeerPlantilla(ByVal lista As List(Of Plantilla), ByVal id As String, ByVal indice As Integer) As Plantilla
+            If Not Conectado() Then Return Nothing
+            Dim p As Plantilla = BuscarPlantilla(lista, id, indice)
+            If p Is Nothing Then UltimoError = cERROR_SIN_DATO
+            Return p
         End Function
 
         ''' <summary>Stores a fingerprint or face template of a user (created when absent), replacing the one at that index.</summary>
-        Public Sub GrabarPlantilla(ByVal lista As List(Of Plantilla), ByVal id As String, ByVal indice As Integer, ByVal valor As Integer, ByVal datos As String)
+        Public Function GrabarPlantilla(ByVal lista As List(Of Plantilla), ByVal id As String, ByVal indice As Integer, ByVal valor As Integer, ByVal datos As String) As Boolean
+            If Not Conectado() Then Return False
             UsuarioParaGrabar(id)
             Dim p As Plantilla = BuscarPlantilla(lista, id, indice)
             If p Is Nothing Then
@@ -208,7 +212,8 @@ Namespace Dispositivos
             p.Valor = valor
             p.Datos = If(datos, "")
             Guardar()
-        End Sub
+            Return True
+        End Function
 
         ''' <summary>Backup number 12 removes the user with all its templates; 0 to 9 removes that finger.</summary>
         Public Function Borrar(ByVal id As String, ByVal respaldo As Integer) As Boolean
@@ -229,46 +234,43 @@ Namespace Dispositivos
 
         ''' <summary>Starts reading the records from the first; False (error 0) when there are none.</summary>
         Public Function LeerFichadas() As Boolean
-            If Not Conectado() Then Return False
-            iProximaFichada = 0
-            If Fichadas.Count = 0 Then
-                UltimoError = cERROR_SIN_DATO
-                Return False
-            End If
-            Return True
+            Return Empezar(Fichadas, iProximaFichada)
         End Function
 
         ''' <summary>The next record, or Nothing at the end (and the next read starts again).</summary>
         Public Function SiguienteFichada() As Fichada
-            If Not Conectado() Then Return Nothing
-            If iProximaFichada >= Fichadas.Count Then
-                iProximaFichada = 0
-                UltimoError = cERROR_SIN_DATO
-                Return Nothing
-            End If
-            iProximaFichada += 1
-            Return Fichadas(iProximaFichada - 1)
+            Return Siguiente(Fichadas, iProximaFichada)
         End Function
 
         Public Function LeerUsuarios() As Boolean
+            Return Empezar(Usuarios, iProximoUsuario)
+        End Function
+
+        Public Function SiguienteUsuario() As Usuario
+            Return Siguiente(Usuarios, iProximoUsuario)
+        End Function
+
+        ''' <summary>Starts a walk of lista from the first; False (error 0) when it is empty.</summary>
+        Private Function Empezar(Of T)(ByVal lista As List(Of T), ByRef proximo As Integer) As Boolean
             If Not Conectado() Then Return False
-            iProximoUsuario = 0
-            If Usuarios.Count = 0 Then
+            proximo = 0
+            If lista.Count = 0 Then
                 UltimoError = cERROR_SIN_DATO
                 Return False
             End If
             Return True
         End Function
 
-        Public Function SiguienteUsuario() As Usuario
+        ''' <summary>The next item of a walk of lista, or Nothing (error 0) at the end, where the walk starts over.</summary>
+        Public Function Siguiente(Of T As Class)(ByVal lista As List(Of T), ByRef proximo As Integer) As T
             If Not Conectado() Then Return Nothing
-            If iProximoUsuario >= Usuarios.Count Then
-                iProximoUsuario = 0
+            If proximo >= lista.Count Then
+                proximo = 0
                 UltimoError = cERROR_SIN_DATO
                 Return Nothing
             End If
-            iProximoUsuario += 1
-            Return Usuarios(iProximoUsuario - 1)
+            proximo += 1
+            Return lista(proximo - 1)
         End Function
 
         Public Function VaciarFichadas() As Boolean
@@ -311,6 +313,17 @@ Namespace Dispositivos
             Guardar()
             Return True
         End Function
+
+        ''' <summary>Splits a record's time into the parts the SDK calls give.</summary>
+        Public Shared Sub PartirFecha(ByVal d As Date, ByRef anio As Integer, ByRef mes As Integer, ByRef dia As Integer,
+                                      ByRef hora As Integer, ByRef minuto As Integer, ByRef segundo As Integer)
+            anio = d.Year
+            mes = d.Month
+            dia = d.Day
+            hora = d.Hour
+            minuto = d.Minute
+            segundo = d.Second
+        End Sub
 
         ''' <summary>A value the clock reports about itself (DATO line), "" when absent.</summary>
         Public Function Dato(ByVal clave As String) As String
