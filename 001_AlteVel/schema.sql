@@ -203,12 +203,12 @@ CREATE TABLE reloj (
     estado_default          varchar,
     clave_comunicacion      varchar,
     id_tipo_acceso_reloj    integer,
-    borrar_al_descargar     varchar,
+    borrar_al_descargar     varchar DEFAULT 'N',   -- read as text by the reading passes; the clock screen doesn't set it
     tiempo_acceso           integer,
     es_lector               varchar,
     id_reloj_asoc           integer,
     reloj_asistencia        varchar,
-    es_enrolador            varchar,
+    es_enrolador            varchar DEFAULT 'N',   -- likewise
     fecha_baja              varchar
 );
 

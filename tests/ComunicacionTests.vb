@@ -35,8 +35,8 @@ Public Class ComunicacionTests
         Ejecutar("INSERT INTO reloj (id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, descripcion, velocidad, activo, " &
                  "ip_tcp, puerto_tcp, archivo_reg, actualizar_hora, clave_comunicacion, borrar_al_descargar, es_lector, es_enrolador) " &
                  "VALUES (@p1, 1, 1, '1', @p2, '2', @p3, '115200', 'S', @p4, @p5, @p6, 'S', '', 'S', 'N', 'N')",
-                 id, modelo, descripcion, "10.0.0." & id, puerto, descripcion & ".txt")
-        If lineas.Length > 0 Then File.WriteAllLines(Path.Combine(sRelojes, "10.0.0." & id & "_" & puerto & ".txt"), lineas)
+                 id, modelo, descripcion, "127.0.0." & id, puerto, descripcion & ".txt")
+        If lineas.Length > 0 Then File.WriteAllLines(Path.Combine(sRelojes, "127.0.0." & id & "_" & puerto & ".txt"), lineas)
     End Sub
 
     ''' <summary>Starts the agent from the monitor, lets one reading pass run and stops it.</summary>
@@ -108,13 +108,28 @@ Public Class ComunicacionTests
         For Each sReloj In {"zk", "sbxpc", "fpclock"}
             Assert.True(File.Exists(Path.Combine(sFTP, sReloj & ".txt")), sReloj & " por FTP")
         Next
-        For Each sArchivo In Directory.GetFiles(sRelojes, "10.0.0.*")
+        For Each sArchivo In Directory.GetFiles(sRelojes, "127.0.0.*")
             Dim sMemoria = File.ReadAllText(sArchivo)
             Assert.DoesNotContain("LOG|", sMemoria)
             Assert.Contains("TIME|", sMemoria)
         Next
-        Assert.DoesNotContain("USER|7|", File.ReadAllText(Path.Combine(sRelojes, "10.0.0.1_4370.txt")))
+        Assert.DoesNotContain("USER|7|", File.ReadAllText(Path.Combine(sRelojes, "127.0.0.1_4370.txt")))
         Assert.Equal(0, CInt(Valor("SELECT count(*) FROM lote_agente")))
+    End Sub
+
+    ''' <summary>Descargar on FormDownload hands the chosen enrolling clock's fingerprints to huella_persona.</summary>
+    <Fact>
+    Public Sub DescargarLasHuellasDeUnRelojEnrolador()
+        Preparar()
+        Reloj(5, 7, "enrolador", 4370, "DATO|TFT|1", "USER|200|Gomez Ana||0||1", "FP|200|3|1|PLANTILLA_ANA")
+        Ejecutar("UPDATE reloj SET es_enrolador = 'S' WHERE id_reloj = 5")
+        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre, tarjeta) VALUES (2, 1, 'Gomez', 'Ana', '200')")
+        Dim d As FormDownload = Instancia("FormDownload")
+        d.Show()
+        d.lvRegistradores.Items.Cast(Of ListViewItem).Single().Checked = True
+        d.btnDescargar.PerformClick()
+        d.Close()
+        Assert.Equal("PLANTILLA_ANA", Valor("SELECT huella FROM huella_persona WHERE id_persona = 2 AND dedo = 3"))
     End Sub
 
     ''' <summary>A clock with no file writes the technical alert log and mails the alert to the agent's SMTP server.</summary>
@@ -127,7 +142,7 @@ Public Class ComunicacionTests
 
         LeerUnaVez(f)
 
-        Assert.Contains("Reg: apagado, IP: 10.0.0.4, puerto: 4370", File.ReadAllText(Directory.GetFiles(sLogs, "AlertaTecnico-*.log").Single()))
+        Assert.Contains("Reg: apagado, IP: 127.0.0.4, puerto: 4370", File.ReadAllText(Directory.GetFiles(sLogs, "AlertaTecnico-*.log").Single()))
         Assert.True(Esperar(Function() sCorreo.ToString.Contains("Registrador = apagado")), sCorreo.ToString)
         Assert.Contains("jefe@prueba.com", sCorreo.ToString)
     End Sub
