@@ -43,7 +43,7 @@ Public Class SistemaTests
         Dim lineas = File.ReadAllLines(Path.Combine(Carpeta, "info.cfg"))
         Assert.Equal(13, lineas.Length)
         Assert.Equal("LogTimerComunicacion=N", lineas(7))
-        Assert.Equal("Ag. PC1", "Ag. " & oSistemaCFG.Estacion)
+        Assert.Equal("PC1", oSistemaCFG.Estacion)
 
         General.pInicializarAplicacion()
         Assert.False(oSistemaCFG.LogTimerComunicacion)
