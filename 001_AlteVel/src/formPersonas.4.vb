@@ -691,7 +691,8 @@ salto_logout:
 
   ''' <summary>
   ''' Deletes fingers 0 to 9 of every checked person from every checked clock, connecting to each
-  ''' clock as the upload does. lblInfo shows, clock by clock, how many were deleted.
+  ''' clock as the upload does (an empty password or speed reads as 0). lblInfo shows, clock by
+  ''' clock, how many were deleted.
   ''' </summary>
   Private Sub btnBorrarHuellas_Click(sender As System.Object, e As System.EventArgs) Handles btnBorrarHuellas.Click
     Dim oZK As New zkemkeeper.CZKEM
@@ -705,9 +706,9 @@ salto_logout:
       iBorradas = 0
       bConecto = False
       If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
-        oZK.SetCommPassword(oRegistrador.Clave)
+        oZK.SetCommPassword(Val(oRegistrador.Clave))
         If oRegistrador.TipoComunicacion = 1 Then
-          bConecto = oZK.Connect_Com(fNumeroPuerto(oRegistrador.serie), iNumero, oRegistrador.Velocidad)
+          bConecto = oZK.Connect_Com(fNumeroPuerto(oRegistrador.serie), iNumero, Val(oRegistrador.Velocidad))
         ElseIf oRegistrador.TipoComunicacion = 3 Then
           bConecto = oZK.Connect_USB(iNumero)
         Else
@@ -716,12 +717,12 @@ salto_logout:
       ElseIf oRegistrador.Modelo = 11 Then
         upSBXPC.DotNET()
         If oRegistrador.TipoComunicacion = 1 Then
-          bConecto = upSBXPC.ConnectSerial(iNumero, fNumeroPuerto(oRegistrador.serie), oRegistrador.Velocidad)
+          bConecto = upSBXPC.ConnectSerial(iNumero, fNumeroPuerto(oRegistrador.serie), Val(oRegistrador.Velocidad))
         ElseIf oRegistrador.TipoComunicacion = 2 Then
-          bConecto = upSBXPC.ConnectTcpip(iNumero, Trim(oRegistrador.IP), oRegistrador.TCP, oRegistrador.Clave)
+          bConecto = upSBXPC.ConnectTcpip(iNumero, Trim(oRegistrador.IP), oRegistrador.TCP, Val(oRegistrador.Clave))
         End If
       ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
-        If upFPClock.SetIPAddress(oRegistrador.IP, oRegistrador.TCP, oRegistrador.Clave) Then bConecto = upFPClock.OpenCommPort(iNumero)
+        If upFPClock.SetIPAddress(oRegistrador.IP, oRegistrador.TCP, Val(oRegistrador.Clave)) Then bConecto = upFPClock.OpenCommPort(iNumero)
       End If
 
       If bConecto Then
