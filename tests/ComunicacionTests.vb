@@ -86,7 +86,8 @@ Public Class ComunicacionTests
     ''' <summary>
     ''' One pass reads a ZK B/W, an SBXPC and an FP_CLOCK clock: every punch reaches fichadas and
     ''' the clock's export file, the file reaches the FTP server, each clock is cleared and its
-    ''' time set, and the ZK's queued bajaTarjeta removes the user from it and leaves the queue.
+    ''' time set, and the queued bajaTarjeta of the ZK and of the SBXPC (for a person with no clock
+    ''' password) remove the user from the clock and leave the queue.
     ''' </summary>
     <Fact>
     Public Sub UnaLecturaGrabaLasFichadasDeLosTresModelosYCorreLosComandos()
@@ -95,9 +96,9 @@ Public Class ComunicacionTests
         Dim f = Preparar()
         Servidor("-m pyftpdlib -i 127.0.0.1 -p 2121 -w -u ftp -P clave -d " & sFTP, 2121)
         Reloj(1, 8, "zk", 4370, "USER|7|Baja||0||1", "LOG|5|1|0|2024-03-01 08:05:00|0", "LOG|6|1|1|2024-03-01 17:30:00|0")
-        Reloj(2, 11, "sbxpc", 5005, "LOG|8|1|0|2024-03-01 08:10:00|0")
+        Reloj(2, 11, "sbxpc", 5005, "USER|4|Baja||0|123|1", "LOG|8|1|0|2024-03-01 08:10:00|0")
         Reloj(3, 12, "fpclock", 5005, "LOG|9|1|0|2024-03-01 08:15:00|3")
-        Ejecutar("INSERT INTO lote_agente (id_lote, id_reloj, orden, cmd, params) VALUES (1, 1, 1, 'bajaTarjeta', '7;')")
+        Ejecutar("INSERT INTO lote_agente (id_lote, id_reloj, orden, cmd, params) VALUES (1, 1, 1, 'bajaTarjeta', '7;'), (2, 2, 1, 'bajaTarjeta', '4;')")
 
         LeerUnaVez(f)
 
@@ -114,22 +115,30 @@ Public Class ComunicacionTests
             Assert.Contains("TIME|", sMemoria)
         Next
         Assert.DoesNotContain("USER|7|", File.ReadAllText(Path.Combine(sRelojes, "127.0.0.1_4370.txt")))
+        Assert.DoesNotContain("USER|4|", File.ReadAllText(Path.Combine(sRelojes, "127.0.0.2_5005.txt")))
         Assert.Equal(0, CInt(Valor("SELECT count(*) FROM lote_agente")))
     End Sub
 
-    ''' <summary>Descargar on FormDownload hands the chosen enrolling clock's fingerprints to huella_persona.</summary>
+    ''' <summary>
+    ''' Descargar on FormDownload hands the chosen enrolling clocks' fingerprints to huella_persona
+    ''' (ZK) and their users' cards to persona (FP_CLOCK): a user with no card or password gets none.
+    ''' </summary>
     <Fact>
     Public Sub DescargarLasHuellasDeUnRelojEnrolador()
         Preparar()
         Reloj(5, 7, "enrolador", 4370, "DATO|TFT|1", "USER|200|Gomez Ana||0||1", "FP|200|3|1|PLANTILLA_ANA")
-        Ejecutar("UPDATE reloj SET es_enrolador = 'S' WHERE id_reloj = 5")
-        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre, tarjeta) VALUES (2, 1, 'Gomez', 'Ana', '200')")
+        Reloj(6, 12, "enrolador fp", 5005, "USER|300|Ruiz|12|0|555|1", "USER|301|Sosa||0||1", "FP|301|1|1|7+8+9")
+        Ejecutar("UPDATE reloj SET es_enrolador = 'S'")
+        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre, tarjeta) VALUES (2, 1, 'Gomez', 'Ana', '200'), (3, 1, 'Ruiz', 'Ana', '300'), (4, 1, 'Sosa', 'Eva', '301')")
         Dim d As FormDownload = Instancia("FormDownload")
         d.Show()
-        d.lvRegistradores.Items.Cast(Of ListViewItem).Single().Checked = True
+        For Each item As ListViewItem In d.lvRegistradores.Items
+            item.Checked = True
+        Next
         d.btnDescargar.PerformClick()
         d.Close()
         Assert.Equal("PLANTILLA_ANA", Valor("SELECT huella FROM huella_persona WHERE id_persona = 2 AND dedo = 3"))
+        Assert.Equal("555:12 0:0", Valor("SELECT string_agg(tarjeta_zk || ':' || clave_reloj, ' ' ORDER BY id_persona) FROM persona WHERE id_persona > 2"))
     End Sub
 
     ''' <summary>A clock with no file writes the technical alert log and mails the alert to the agent's SMTP server.</summary>
@@ -178,6 +187,7 @@ Public Class ComunicacionTests
     Public Sub GrabarLosParametrosLosDejaDondeLosLeeElPrograma()
         Dim f = Preparar()
         Menu(f, "Parametros")
+        Assert.True(f.grpCfgComunicacion.Enabled And f.GroupBox1.Enabled)
         f.txtInicio.Text = "06:00:00"
         f.txtFin.Text = "25:61"
         Dim avisos = ConDialogos(Sub() Dejar(f.txtFin))
@@ -185,10 +195,10 @@ Public Class ComunicacionTests
         f.txtFin.Text = "20:30:00"
         Dejar(f.txtFin)
         f.txtFrecuenciaCantidad.Text = "2"
-        f.cbFrecuenciaTipo.Text = "Horas"
+        f.cbFrecuenciaTipo.SelectedItem = "Horas"
         f.chkFTP.Checked = False
         f.txtServerFTP.Text = "ftp.prueba.com"
-        f.cbFormatoSalida.Text = "PEN-ZK"
+        f.cbFormatoSalida.SelectedItem = "PEN-ZK"
         ConDialogos(Sub() f.bntComunicacionGrabar.PerformClick())
 
         Assert.Single(avisos)

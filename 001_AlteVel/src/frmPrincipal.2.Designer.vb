@@ -245,6 +245,7 @@ Partial Class frmPrincipal
         Me.cbFormatoSalida.DisplayMember = "Text"
         Me.cbFormatoSalida.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
         Me.cbFormatoSalida.FormattingEnabled = True
+        Me.cbFormatoSalida.Items.AddRange(New Object() {"CRONOS", "PEN-ZK", "CRONOS 8", "CRONOS 10", "SAP Dalsalor", "SAP JalviRo", "SAP JalviRo 2", "REIWIN", "SOFTLAND", "WELROVO"})
         Me.cbFormatoSalida.ItemHeight = 14
         Me.cbFormatoSalida.Location = New System.Drawing.Point(183, 23)
         Me.cbFormatoSalida.Margin = New System.Windows.Forms.Padding(4)
@@ -269,7 +270,6 @@ Partial Class frmPrincipal
         Me.GroupBox1.Controls.Add(Me.lblPuertoFTP)
         Me.GroupBox1.Controls.Add(Me.txtPuertoFTP)
         Me.GroupBox1.Controls.Add(Me.chkFTP)
-        Me.GroupBox1.Enabled = False
         Me.GroupBox1.Location = New System.Drawing.Point(619, 74)
         Me.GroupBox1.Margin = New System.Windows.Forms.Padding(4)
         Me.GroupBox1.Name = "GroupBox1"
@@ -450,7 +450,6 @@ Partial Class frmPrincipal
         Me.grpCfgComunicacion.Controls.Add(Me.LabelX1)
         Me.grpCfgComunicacion.Controls.Add(Me.txtFin)
         Me.grpCfgComunicacion.Controls.Add(Me.optIniciarAutomatico)
-        Me.grpCfgComunicacion.Enabled = False
         Me.grpCfgComunicacion.Location = New System.Drawing.Point(204, 74)
         Me.grpCfgComunicacion.Margin = New System.Windows.Forms.Padding(4)
         Me.grpCfgComunicacion.Name = "grpCfgComunicacion"
@@ -511,6 +510,7 @@ Partial Class frmPrincipal
         Me.cbFrecuenciaTipo.DisplayMember = "Text"
         Me.cbFrecuenciaTipo.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
         Me.cbFrecuenciaTipo.FormattingEnabled = True
+        Me.cbFrecuenciaTipo.Items.AddRange(New Object() {"Minutos", "Horas", "Segundos"})
         Me.cbFrecuenciaTipo.ItemHeight = 14
         Me.cbFrecuenciaTipo.Location = New System.Drawing.Point(176, 102)
         Me.cbFrecuenciaTipo.Margin = New System.Windows.Forms.Padding(4)

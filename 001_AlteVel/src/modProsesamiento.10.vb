@@ -482,7 +482,7 @@ Partial Module modProsesamiento
                                         ' overwritten.
                                         If (oPersona.HuellasFPVL.Count <= 0 And oPersona.iFacelenVL <= 1) Then
                                             swLog.WriteLine(" >>> id persona: " & oPersona.IDPersona & " Nombre: " & oPersona.Nombre & oPersona.Apellido)
-                                            frmPrincipal.regFPClock.GetEnrollData(iNumeroMaquina, iIDEnroll, iNumeroMaquina, 11, iPrivilegio, vDedo, iTarjetaReloj)
+                                            If Not frmPrincipal.regFPClock.GetEnrollData(iNumeroMaquina, iIDEnroll, iNumeroMaquina, 11, iPrivilegio, vDedo, iTarjetaReloj) Then iTarjetaReloj = 0
                                             ' The card number comes back as a signed 32-bit value
                                             ' and is widened to its unsigned form. For example, -1
                                             ' becomes 4294967295.
@@ -494,7 +494,7 @@ Partial Module modProsesamiento
                                             ' In this routine, index 10 of the enroll data carries
                                             ' the password and index 11 the card, for both reads
                                             ' and writes.
-                                            frmPrincipal.regFPClock.GetEnrollData(iNumeroMaquina, iIDEnroll, iNumeroMaquina, 10, iPrivilegio, vDedo, iClave)
+                                            If Not frmPrincipal.regFPClock.GetEnrollData(iNumeroMaquina, iIDEnroll, iNumeroMaquina, 10, iPrivilegio, vDedo, iClave) Then iClave = 0
                                             sNombre = ""
                                             ' VariantWrapper makes the COM call get the string by
                                             ' reference, so GetUserName can write the display name

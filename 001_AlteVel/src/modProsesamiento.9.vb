@@ -626,7 +626,7 @@ Partial Module modProsesamiento
 
 
                         iprivReloj = oPersona.PrivilegioReloj ' 0 ges.comun; > 0 gestor 
-                        sClaveReloj = oPersona.ClaveReloj
+                        sClaveReloj = Val(oPersona.ClaveReloj)
 
                         If driCmd("cmd") = "bajaTarjeta" Then
                             sEvento = "baja tarjeta SBXPC"
@@ -690,7 +690,7 @@ Partial Module modProsesamiento
                             End If
 
 
-                            MachinePassword = oPersona.ClaveReloj
+                            MachinePassword = Val(oPersona.ClaveReloj)
 
                             'una alta con upload de info de usuario (privilegio y clave)
                             If (frmPrincipal.regSBXPC.SetEnrollData1(iNumero, oPersona.IDEnroll, 10, MachinePrivilege, pVar, MachinePassword)) Then
