@@ -65,8 +65,23 @@ Public Class PersonasTests
         p.Close()
     End Sub
 
+    ''' <summary>Importar TXT makes each line of the file a person of the user's groups, seen in the list.</summary>
     <Fact>
-    Public Sub OtraPersonaConElMismoApellidoYNombreNoSeGraba()
+    Public Sub ImportarUnArchivoDeTextoAgregaLasPersonasALaLista()
+        Dim archivo = Path.Combine(Path.GetTempPath(), "importar-" & Guid.NewGuid().ToString("N") & ".txt")
+        File.WriteAllLines(archivo, {"030;30;Diaz;CAT;A1;N;H1;Rosa;False;01/03/2024;N;123", "031;31;Vega Luis;CAT;A1;N;H1;;True;02/03/2024;N;0"})
+        Dim p = Abrir()
+        p.Show()
+        Dim avisos = ConDialogos(Sub() p.btnImportar.PerformClick(), archivo:=archivo)
+        Assert.Equal("Fin de la importacion: OK", Assert.Single(avisos))
+        Assert.Equal({"Diaz Rosa", "Vega Luis"}, Apellidos(p))
+        Assert.Equal("30:123 31:0", Valor("SELECT string_agg(tarjeta || ':' || tarjeta_zk, ' ' ORDER BY legajo) FROM persona"))
+        p.Close()
+    End Sub
+
+    ''' <summary>A new person with the name or the enroll id of another is refused.</summary>
+    <Fact>
+    Public Sub OtraPersonaConElMismoApellidoYNombreOIdEnrollNoSeGraba()
         Dim p = Abrir()
         Persona(1, "Perez", "Juan", "5")
         p.Show()
@@ -74,36 +89,69 @@ Public Class PersonasTests
         Cargar(p, "Perez", "Juan", "020")
         Dim avisos = ConDialogos(Sub() p.btnGrabar.PerformClick())
         Assert.Equal("Apellido y nombre duplicados: OK", Assert.Single(avisos))
+        p.txtNombre.Text = "Jose"
+        p.txtIDEnroll.Text = "5"
+        Assert.Equal("ID enroll duplicado: OK", Assert.Single(ConDialogos(Sub() p.btnGrabar.PerformClick())))
         Assert.Equal(1L, Valor("SELECT count(*) FROM persona"))
         Assert.True(p.panelEdicion.Enabled)
         p.Close()
     End Sub
 
+    ''' <summary>
+    ''' Two people made on the screen (no clock password) go to a ZK, an SBXPC and an FP_CLOCK
+    ''' clock with blank password and speed, each with the fingerprints of its model; with Huellas
+    ''' unticked, only the users go.
+    ''' </summary>
     <Fact>
-    Public Sub SubirDosPersonasConSusHuellasAUnReloj()
+    Public Sub SubirDosPersonasConSusHuellasATresModelosDeReloj()
         Dim relojes = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "relojes-personas-" & Guid.NewGuid().ToString("N"))).FullName
         Environment.SetEnvironmentVariable("ALTEVEL_RELOJES", relojes)
-        File.WriteAllText(Path.Combine(relojes, "127.0.0.1_4370.txt"), "")
+        Dim archivos = {"127.0.0.1_4370.txt", "127.0.0.2_5005.txt", "127.0.0.3_5005.txt"}.Select(Function(a) Path.Combine(relojes, a)).ToArray()
         Dim p = Abrir()
-        Persona(1, "Perez", "Juan", "5")
-        Persona(2, "Lopez", "Eva", "6")
-        Ejecutar("INSERT INTO huella_persona VALUES (1, 3, 'HUELLA-JUAN'), (2, 6, 'HUELLA-EVA')")
         Ejecutar("INSERT INTO reloj (id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, descripcion, ip_tcp, puerto_tcp, velocidad, clave_comunicacion, es_lector) " &
-                 "VALUES (1, 1, 1, '1', 8, '2', 'Entrada', '127.0.0.1', 4370, '115200', '0', 'N')")
-        Ejecutar("INSERT INTO rel_reloj_usuario VALUES (1, 1)")
+                 "VALUES (1, 1, 1, '1', 8, '2', 'Entrada', '127.0.0.1', 4370, '', '', 'N'), (2, 1, 1, '1', 11, '2', 'Fc', '127.0.0.2', 5005, '', '', 'N'), " &
+                 "(3, 1, 1, '1', 12, '2', 'Fp', '127.0.0.3', 5005, '', '', 'N')")
+        Ejecutar("INSERT INTO rel_reloj_usuario VALUES (1, 1), (2, 1), (3, 1)")
         p.Show()
+        For Each dato In {New String() {"Perez", "Juan", "001", "5"}, New String() {"Lopez", "Eva", "002", "6"}}
+            p.btnNuevo.PerformClick()
+            Cargar(p, dato(0), dato(1), dato(2))
+            p.txtIDEnroll.Text = dato(3)
+            p.btnGrabar.PerformClick()
+        Next
+        Ejecutar("INSERT INTO huella_persona VALUES (1, 3, 'HUELLA-JUAN'), (2, 6, 'HUELLA-EVA')")
+        Ejecutar("INSERT INTO huella_persona_fc VALUES (1, 3, @p1)", String.Join("+", Enumerable.Repeat("7", 354)))
+        Ejecutar("INSERT INTO huella_persona_fpvl VALUES (2, 6, @p1)", String.Join("+", Enumerable.Repeat("9", 355)))
+        For Each archivo In archivos
+            File.WriteAllText(archivo, "")
+        Next
         p.btnHuellas.PerformClick()
         p.lblTodas.PerformClick()
         Clic(p.lblTodos)
         p.btnSubirHuellas.PerformClick()
 
-        Dim reloj = File.ReadAllLines(Path.Combine(relojes, "127.0.0.1_4370.txt"))
+        Dim reloj = File.ReadAllLines(archivos(0))
         Assert.Contains("FP|5|3|1|HUELLA-JUAN", reloj)
         Assert.Contains("FP|6|6|1|HUELLA-EVA", reloj)
-        Assert.Equal(2, reloj.Count(Function(l) l.StartsWith("USER|")))
+        Assert.Contains(File.ReadAllLines(archivos(1)), Function(l) l.StartsWith("FP|5|3|") And l.Contains("7+7+7"))
+        Assert.Contains(File.ReadAllLines(archivos(2)), Function(l) l.StartsWith("FP|6|6|") And l.Contains("9+9+9"))
+        For Each archivo In archivos
+            Assert.Equal(2, File.ReadAllLines(archivo).Count(Function(l) l.StartsWith("USER|")))
+        Next
         Assert.True(p.lblLog.Visible)
         Assert.Contains("Lopez Eva", File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log")))
         Assert.Equal("upload.log: OK", Assert.Single(ConDialogos(Sub() Clic(p.lblLog))))
+
+        For Each archivo In archivos
+            File.WriteAllText(archivo, "")
+        Next
+        p.chkHuella.Checked = False
+        p.btnSubirHuellas.PerformClick()
+        For Each archivo In archivos
+            Dim lineas = File.ReadAllLines(archivo)
+            Assert.DoesNotContain(lineas, Function(l) l.StartsWith("FP|"))
+            Assert.Equal(2, lineas.Count(Function(l) l.StartsWith("USER|")))
+        Next
 
         p.ToolStripButton2.PerformClick()
         Assert.False(p.panelRelojes.Visible)

@@ -110,15 +110,20 @@ Module Programa
 
     ''' <summary>
     ''' Runs accion while every message box or dialog that it opens is answered with OK (or the
-    ''' given button); returns the texts the boxes showed.
+    ''' given button), and a file dialog (Mono's: a form with a file name box) opens archivo;
+    ''' returns the texts the boxes showed.
     ''' </summary>
-    Public Function ConDialogos(accion As Action, Optional respuesta As DialogResult = DialogResult.OK) As List(Of String)
+    Public Function ConDialogos(accion As Action, Optional respuesta As DialogResult = DialogResult.OK, Optional archivo As String = Nothing) As List(Of String)
         Dim textos As New List(Of String)
         Dim abiertas As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
         Dim reloj As New Timer With {.Interval = 200}
         AddHandler reloj.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If Not abiertas.Contains(f) AndAlso f.Modal Then
+                                       Dim nombre = ControlesDe(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+                                       If Not abiertas.Contains(f) AndAlso f.Modal AndAlso archivo IsNot Nothing AndAlso nombre IsNot Nothing Then
+                                           nombre.Text = archivo
+                                           CType(f.AcceptButton, Button).PerformClick()
+                                       ElseIf Not abiertas.Contains(f) AndAlso f.Modal Then
                                            textos.Add(f.Text & ": " & String.Join(" ", TextosDe(f)))
                                            f.DialogResult = respuesta
                                        End If
@@ -134,10 +139,14 @@ Module Programa
     End Function
 
     Private Function TextosDe(c As Control) As IEnumerable(Of String)
-        Dim l As New List(Of String)
+        Return ControlesDe(c).Where(Function(h) h.Text <> "").Select(Function(h) h.Text)
+    End Function
+
+    Private Function ControlesDe(c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
         For Each h As Control In c.Controls
-            If h.Text <> "" Then l.Add(h.Text)
-            l.AddRange(TextosDe(h))
+            l.Add(h)
+            l.AddRange(ControlesDe(h))
         Next
         Return l
     End Function

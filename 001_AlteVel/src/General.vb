@@ -649,10 +649,14 @@ Partial Module General
             dr.Close()
             If ok < eOK Then Return ok
 
-            ' -1 means no enrol id. The lookup pads to five digits, so 42 is searched as '00042'.
+            ' -1 means no enrol id. The id is matched as stored and padded to five digits (42 and
+            ' '00042'), as fBuscarPersonaIdEnroll does.
             If oPersona.IDEnroll <> -1 Then
-                cmd.CommandText = "select * from persona WHERE fecha_baja is null AND id_empresa = " & oSistemaCFG.EmpresaID & " AND tarjeta = '" & Format(oPersona.IDEnroll, "00000") & "'"
+                cmd.CommandText = "select * from persona WHERE fecha_baja is null AND id_empresa = " & oSistemaCFG.EmpresaID & " AND (tarjeta = ? or tarjeta = ?)"
+                cmd.Parameters.AddWithValue("?", CStr(oPersona.IDEnroll))
+                cmd.Parameters.AddWithValue("?", Format(oPersona.IDEnroll, "00000"))
                 dr = cmd.ExecuteReader
+                cmd.Parameters.Clear()
                 ' Unlike the checks above, this one does not return at once. A later
                 ' payroll-number hit overwrites the code, so eLEGAJO wins when both collide.
                 While dr.Read

@@ -22,6 +22,8 @@ Partial Public Class formPersonas
         chkHuella.Checked = True
         chkInfoUsuario.Checked = True
         chkTarjetas.Checked = True
+        ' Mono lays out a toolbar text box with no width; the hosted box keeps the designer's.
+        txtBuscarApellido.TextBox.MinimumSize = New Size(100, 0)
 
         General.pCargarComboTS("select descripcion  from agrupacion where fecha_baja is null and  id_empresa = " & CStr(General.oSistemaCFG.EmpresaID) & " order by descripcion", cbAgrupacion, General.oCNX)
         General.pCargarComboTS("select descripcion  from grupo where  fecha_baja is null order by descripcion", cbGrupo, General.oCNX)
@@ -352,7 +354,6 @@ Partial Public Class formPersonas
     ''' </summary>
     Private Sub pGrabarPersona()
         Dim iRet As Integer
-        Dim ocmd As New OleDbCommand
         General.oPersona.Legajo = txtLegajo.Text
         General.oPersona.Apellido = txtApellido.Text
         General.oPersona.Nombre = txtNombre.Text
@@ -362,15 +363,8 @@ Partial Public Class formPersonas
         General.oPersona.FechaAlta = dtiFechaAlta.Text
         General.oPersona.PrivilegioReloj = cbTipoEnroll.Items.IndexOf(cbTipoEnroll.Text)
         If General.oPersona.Operacion = gEstado.eAgregar Then
-            iRet = General.fAltaPersona(General.oCNX, General.oPersona, True)
-            If iRet > 0 Then
-                General.oPersona.IDPersona = iRet
-                ocmd.Connection = General.oCNX
-                ocmd.CommandText = "insert into rel_grupo_persona (id_grupo, id_persona) select id_grupo, ? from rel_grupo_usuario where id_usuario = ?"
-                ocmd.Parameters.AddWithValue("@id_persona", iRet)
-                ocmd.Parameters.AddWithValue("@id_usuario", General.oUsuarioLogueado.id)
-                ocmd.ExecuteNonQuery()
-            End If
+            iRet = fAltaPersonaDelUsuario(General.oPersona)
+            If iRet > 0 Then General.oPersona.IDPersona = iRet
         Else
             iRet = General.fModificarPersona(General.oCNX, General.oPersona, True)
         End If
@@ -391,6 +385,23 @@ Partial Public Class formPersonas
         General.oPersona.Operacion = gEstado.eNavegacion
         pMostrarPersona()
     End Sub
+
+    ''' <summary>
+    ''' Adds a person with fAltaPersona and joins them to the groups of the logged user, the groups
+    ''' the list shows. Returns what fAltaPersona returns: the new id, or a negative e* code.
+    ''' </summary>
+    Private Function fAltaPersonaDelUsuario(ByVal oNueva As persona) As Integer
+        Dim ocmd As New OleDbCommand
+        Dim iRet As Integer = General.fAltaPersona(General.oCNX, oNueva, True)
+        If iRet > 0 Then
+            ocmd.Connection = General.oCNX
+            ocmd.CommandText = "insert into rel_grupo_persona (id_grupo, id_persona) select id_grupo, ? from rel_grupo_usuario where id_usuario = ?"
+            ocmd.Parameters.AddWithValue("@id_persona", iRet)
+            ocmd.Parameters.AddWithValue("@id_usuario", General.oUsuarioLogueado.id)
+            ocmd.ExecuteNonQuery()
+        End If
+        Return iRet
+    End Function
 
     Private Sub EditarPersonaToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles cmEditar.Click
         pEditarPersona()

@@ -75,7 +75,7 @@ Partial Public Class formPersonas
         Dim sabado As String
         Dim primeraUltima As String
         Dim tarjeta As String
-        Dim sSQL As String
+        Dim oNueva As persona
         Dim oCmd As New OleDbCommand
         ' Controls stay disabled while the dialog and import run. They are re-enabled at Fin on
         ' every path, including a cancelled dialog.
@@ -136,32 +136,20 @@ Partial Public Class formPersonas
                     primeraUltima = lr(10) 'Primera Ultima
                     tarjeta = lr(11) 'Tarjeta
 
-                    ' OleDb binds the ? placeholders by position, not by name. The AddWithValue
-                    ' calls below must stay in column order. per_tipo is always written as 0.
-                    sSQL = "insert into personas (per_nombre, per_apellido, per_numero, per_fecha_alta, " & _
-                        " per_legajo, per_agrupacion1, per_horario, per_categoria, per_extras, " & _
-                        " per_sabado_ingles, per_primera_ultima, per_tipo, per_tarjeta) " & _
-                        "values (?,?,?,?,?,?,?,?,?,?,?,0,?)"
-
-                    oCmd.CommandText = sSQL
-                    ' The same command is reused for every line, so the previous line's parameters
-                    ' must be cleared.
-                    oCmd.Parameters.Clear()
-                    oCmd.Parameters.AddWithValue("@nombre", nombre)
-                    oCmd.Parameters.AddWithValue("@apellido", nombreCompleto)
-                    oCmd.Parameters.AddWithValue("@numero", numero)
-                    oCmd.Parameters.AddWithValue("@fechaAlta", fechaAlta)
-                    oCmd.Parameters.AddWithValue("@legajo", legajo)
-                    oCmd.Parameters.AddWithValue("@agrupacion1", idAgrupacion1)
-                    oCmd.Parameters.AddWithValue("@horario", idHorario)
-                    oCmd.Parameters.AddWithValue("@categoria", idCategoria)
-                    oCmd.Parameters.AddWithValue("@extras", extras)
-                    oCmd.Parameters.AddWithValue("@sabado", sabado)
-                    oCmd.Parameters.AddWithValue("@primeraUltima", primeraUltima)
-                    oCmd.Parameters.AddWithValue("@tarjeta", tarjeta)
-                    oCmd.ExecuteNonQuery()
-                    ' Counts only rows that were actually inserted.
-                    i = i + 1
+                    ' Each line becomes a person of persona, as the screen's own save makes one:
+                    ' the number is the enroll id, and the date takes the screen's short form.
+                    ' Category, group, schedule, extras, sabado and primera/ultima have no place
+                    ' in persona.
+                    oNueva = New persona
+                    oNueva.Inicializar()
+                    oNueva.Legajo = legajo
+                    oNueva.Apellido = nombreCompleto
+                    oNueva.Nombre = nombre
+                    oNueva.IDEnroll = Val(numero)
+                    oNueva.Tarjeta = Val(tarjeta)
+                    oNueva.FechaAlta = DateSerial(Mid(fechaAlta, 1, 4), Mid(fechaAlta, 5, 2), Mid(fechaAlta, 7, 2)).ToShortDateString
+                    ' Counts only rows that were actually inserted; a duplicate is skipped.
+                    If fAltaPersonaDelUsuario(oNueva) > 0 Then i = i + 1
                 Catch ex As Exception
                     MessageBox.Show("Arhivo invalido. Error: " & ex.Message, "Rutina Importar Personas", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                     ' Skips the summary message but still re-enables the controls.
@@ -171,6 +159,7 @@ Partial Public Class formPersonas
             MessageBox.Show("Se importaron " & i & " registros", "Fin de la importacion", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 Fin:
+        formPersonas_Load(Me, EventArgs.Empty)
         pHabilitarControles()
     End Sub
 

@@ -102,11 +102,11 @@ Partial Public Class formPersonas
         lblInfo.Text = "Registrador: " & oRegistrador.Descripcion
         lblInfo.Refresh()
 
-        dwTMachineNumber = oRegistrador.Clave
+        dwTMachineNumber = Val(oRegistrador.Clave)
         v5 = fNumeroPuerto(oRegistrador.serie)
         dwMachineNumberMBW = oRegistrador.Numero
         v4 = oRegistrador.TCP
-        v2 = oRegistrador.Velocidad
+        v2 = Val(oRegistrador.Velocidad)
 
         bConecto = False
         sPasoCodigo = "por conectar con reloj"
@@ -145,7 +145,7 @@ Partial Public Class formPersonas
         ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
           ' Models 12 and 13 always connect by IP. The port is opened only if SetIPAddress
           ' succeeds, with Clave as the password.
-          If upFPClock.SetIPAddress(oRegistrador.IP, v4, oRegistrador.Clave) Then
+          If upFPClock.SetIPAddress(oRegistrador.IP, v4, Val(oRegistrador.Clave)) Then
             bConecto = upFPClock.OpenCommPort(dwMachineNumberMBW)
           End If
         End If
@@ -191,9 +191,21 @@ Partial Public Class formPersonas
                 upFPClock.EnableDevice(dwMachineNumberMBW, 0)
               End If
 
+              ' SBXPC and FP_CLOCK take the privilege and the password with every backup number
+              ' (info, face, fingers, card), so both are set whatever is ticked. An unmapped
+              ' PrivilegioReloj sends 0 instead of the previous person's value.
+              dwPrivilege = 0
+              If oPersona.PrivilegioReloj = 1 Then dwPrivilege = 2
+              If oPersona.PrivilegioReloj = 2 Or oPersona.PrivilegioReloj = 3 Then dwPrivilege = 1
+              ' An empty clock password reads as 0.
+              dwEnrollNumber = Val(Password)
+
               sPasoCodigo = "por subir info de usuario"
 
-              If oRegistrador.Modelo = 8 Then
+              ' Each part of the upload (info, face, fingerprints, card) is written only when its
+              ' box is ticked.
+              If Not chkInfoUsuario.Checked Then
+              ElseIf oRegistrador.Modelo = 8 Then
                 If oFaceTemplateNoBackup.SetUserInfo(dwMachineNumberMBW, oPersona.IDEnroll, oPersona.NombreCorto, Password, oPersona.PrivilegioReloj, True) Then
                   lblInfo.Text = oRegistrador.Descripcion & " .. " & oPersona.NombreCorto & ", idenroll: " & oPersona.IDEnroll & " info usuairo OK"
                   lblInfo.Refresh()
@@ -214,15 +226,6 @@ Partial Public Class formPersonas
                   oArchivoLog.WriteLine(" >>> Subiendo informacion de usuario. ERROR")
                 End If
               ElseIf oRegistrador.Modelo = 11 Then
-                If oPersona.PrivilegioReloj = 0 Then dwPrivilege = 0
-                If oPersona.PrivilegioReloj = 1 Then dwPrivilege = 2
-                If oPersona.PrivilegioReloj = 2 Or oPersona.PrivilegioReloj = 3 Then dwPrivilege = 1
-
-                ' CInt needs ClaveReloj to be numeric. An empty or non-numeric value throws
-                ' InvalidCastException. That exception is caught only by the outer Catch, which
-                ' ends the run for all remaining people and clocks.
-                dwEnrollNumber = CInt(Password)
-
                 ' Backup number 10 carries the password value, as the log text says. Later calls
                 ' use 17 for the face, the finger index for templates, and 11 for the card.
                 If upSBXPC.SetEnrollData1(dwMachineNumberMBW, sDwEnrollNumber, 10, dwPrivilege, pTmpImage, dwEnrollNumber) Then
@@ -244,15 +247,6 @@ Partial Public Class formPersonas
                   oArchivoLog.WriteLine(" >>> Subiendo nombre display FC ERROR")
                 End If
               ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
-                ' Reset first, so an unmapped PrivilegioReloj sends 0 instead of the previous
-                ' person's value.
-                dwPrivilege = 0
-                If oPersona.PrivilegioReloj = 0 Then dwPrivilege = 0
-                If oPersona.PrivilegioReloj = 1 Then dwPrivilege = 2
-                If oPersona.PrivilegioReloj = 2 Or oPersona.PrivilegioReloj = 3 Then dwPrivilege = 1
-
-                dwEnrollNumber = CInt(Password)
-
                 ' Backup number 10 again carries the password. The template buffer is passed with
                 ' whatever it already holds.
                 If upFPClock.SetEnrollData(dwMachineNumberMBW, sDwEnrollNumber, dwMachineNumberMBW, 10, dwPrivilege, TmpBufferVenezuela, dwEnrollNumber) Then
@@ -277,7 +271,8 @@ Partial Public Class formPersonas
               sPasoCodigo = "por subir rostro"
 
               'Subiendo Rostro  (IFace)
-              If (oPersona.iFacelen > 0 Or oPersona.iFacelenVL > 0 Or oPersona.iFacelenFC > 0) And (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
+              If Not chkRostro.Checked Then
+              ElseIf (oPersona.iFacelen > 0 Or oPersona.iFacelenVL > 0 Or oPersona.iFacelenFC > 0) And (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
                 sPasoCodigo = "subir rostro ZK"
 
                 If oRegistrador.Modelo = 7 Then
@@ -310,8 +305,8 @@ Partial Public Class formPersonas
                       End If
                     Next
 
-                    ' Sent with backup number 17, using dwPrivilege and dwEnrollNumber set by the
-                    ' user-info step above.
+                    ' Sent with backup number 17, using dwPrivilege and dwEnrollNumber set for this
+                    ' person above.
                     If upSBXPC.SetEnrollData1(dwMachineNumberMBW, sDwEnrollNumber, 17, dwPrivilege, pTmpImage, dwEnrollNumber) Then
                       lblInfo.Text = oRegistrador.Descripcion & " .. " & oPersona.NombreCorto & ", idenroll: " & oPersona.IDEnroll & ". Rostro FC OK"
                       lblInfo.Refresh()
@@ -403,7 +398,8 @@ Partial Public Class formPersonas
               sPasoCodigo = "por subir huellas"
 
               'subiendo huellas
-              If oRegistrador.Modelo = 8 Then
+              If Not chkHuella.Checked Then
+              ElseIf oRegistrador.Modelo = 8 Then
                 For i = 0 To oPersona.Huellas.Count - 1   'ciclo de huellas
                   Application.DoEvents()
                   templateStr = oPersona.Huellas(i).tmp
@@ -536,7 +532,8 @@ Partial Public Class formPersonas
 
               sPasoCodigo = "por subir tarjeta"
               'Subir tarjeta
-              If oRegistrador.Modelo = 8 Then
+              If Not chkTarjetas.Checked Then
+              ElseIf oRegistrador.Modelo = 8 Then
                 ' GetUserInfo writes back into strUsuario, Password and dwPrivilege, so the
                 ' SetUserInfo below sends the password read from the clock. If the read fails, the
                 ' SetUserInfo still runs, and its result is logged as the card result.
