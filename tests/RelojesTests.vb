@@ -14,12 +14,12 @@ Public Class RelojesTests
         Environment.SetEnvironmentVariable("ALTEVEL_RELOJES", sCarpeta)
     End Sub
 
-    ''' <summary>A ZK TFT clock on the network, of agent 1, seen by user 1.</summary>
-    Private Sub InsertarReloj(id As Integer, descripcion As String, ip As String)
+    ''' <summary>A clock of agent 1 (a ZK TFT on the network unless told), seen by user 1 unless told.</summary>
+    Private Sub InsertarReloj(id As Integer, descripcion As String, ip As String, Optional modelo As Integer = 7, Optional comunicacion As String = "2", Optional usuario As Integer = 1)
         Ejecutar("INSERT INTO reloj (id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, descripcion, velocidad, " &
                  "activo, ip_tcp, puerto_tcp, puerto_serie, clave_comunicacion, es_lector, es_enrolador) " &
-                 "VALUES (@p1, 1, 1, '1', 7, '2', @p2, '115200', 'S', @p3, 4370, 'COM1', '0', 'N', 'N')", id, descripcion, ip)
-        Ejecutar("INSERT INTO rel_reloj_usuario (id_reloj, id_usuario) VALUES (@p1, 1)", id)
+                 "VALUES (@p1, 1, 1, '1', @p4, @p5, @p2, '115200', 'S', @p3, 4370, 'COM1', '0', 'N', 'N')", id, descripcion, ip, modelo, comunicacion)
+        Ejecutar("INSERT INTO rel_reloj_usuario (id_reloj, id_usuario) VALUES (@p1, @p2)", id, usuario)
     End Sub
 
     ''' <summary>
@@ -93,14 +93,21 @@ Public Class RelojesTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The search, and the list after a column sort, a save and a delete, hold the clocks Load
+    ''' shows: the user's clocks of every model, an SBXPC among them, and not another user's. The
+    ''' actions stay enabled after a delete and after Cancelar from the list's menu.
+    ''' </summary>
     <Fact>
-    Public Sub BuscarYOrdenarListanLosRelojes()
+    Public Sub BuscarOrdenarGrabarYBorrarListanLosRelojesDeLaCarga()
         Iniciar()
         InsertarReloj(1, "Porton", "127.0.0.1")
         InsertarReloj(2, "Acceso", "127.0.0.2")
+        InsertarReloj(3, "Sbxpc", "127.0.0.3", modelo:=11)
+        InsertarReloj(4, "Ajeno", "127.0.0.4", usuario:=2)
         Dim f = Abrir()
         Try
-            Assert.Equal({"Acceso", "Porton"}, Lista(f))
+            Assert.Equal({"Acceso", "Porton", "Sbxpc"}, Lista(f))
             f.cbBuscarPor.Text = "Descripcion"
             f.txtDato.Text = "Port"
             Assert.Empty(ConDialogos(Sub() f.btnBuscar.PerformClick()))
@@ -108,7 +115,39 @@ Public Class RelojesTests
             f.txtDato.Text = ""
             Dim columna = f.lvRegistradores.GetType().GetMethod("OnColumnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
             Assert.Empty(ConDialogos(Sub() columna.Invoke(f.lvRegistradores, {New ColumnClickEventArgs(0)})))
-            Assert.Equal({"Porton", "Acceso"}, Lista(f))
+            Assert.Equal({"Porton", "Acceso", "Sbxpc"}, Lista(f))
+
+            Marcar(f, "Acceso")
+            f.cmEditar.PerformClick()
+            f.txtDescripcion.Text = "Acceso sur"
+            Assert.Single(ConDialogos(Sub() f.cmGrabar.PerformClick()))
+            Assert.Equal({"Acceso sur", "Porton", "Sbxpc"}, Lista(f))
+
+            Marcar(f, "Porton")
+            ConDialogos(Sub() f.cmBorrar.PerformClick())
+            Assert.Equal({"Acceso sur", "Sbxpc"}, Lista(f))
+            Assert.True(f.cmEditar.Enabled)
+            f.cmEditar.PerformClick()
+            f.cmCancelar.PerformClick()
+            Assert.True(f.cmEditar.Enabled And f.cmBorrar.Enabled)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>A serial clock (no IP) is edited while another serial clock exists.</summary>
+    <Fact>
+    Public Sub EditarUnRelojSerieJuntoAOtroRelojSerie()
+        Iniciar()
+        InsertarReloj(1, "Serie uno", "", comunicacion:="1")
+        InsertarReloj(2, "Serie dos", "", comunicacion:="1")
+        Dim f = Abrir()
+        Try
+            Marcar(f, "Serie uno")
+            f.cmEditar.PerformClick()
+            f.txtDescripcion.Text = "Serie norte"
+            ConDialogos(Sub() f.cmGrabar.PerformClick())
+            Assert.Equal("Serie norte", Valor("SELECT descripcion FROM reloj WHERE id_reloj = 1"))
         Finally
             f.Close()
         End Try
@@ -141,12 +180,18 @@ Public Class RelojesTests
     Public Sub FechaHoraAdministradoresYBorradoDeDatosQuedanEnElReloj()
         Iniciar()
         InsertarReloj(1, "Planta", "127.0.0.1")
+        InsertarReloj(2, "Vl", "127.0.0.2", modelo:=13)
         File.WriteAllLines(Archivo("127.0.0.1"), {"USER|1|Ana||14||1", "FP|1|0|1|ABC", "LOG|1|1|0|2024-03-01 08:00:00|0"})
+        File.WriteAllText(Archivo("127.0.0.2"), "")
         Dim f = Abrir()
         Try
+            Marcar(f, "Vl")
             Marcar(f, "Planta")
             ConDialogos(Sub() f.btnFechaHora.PerformClick())
-            Assert.Contains("TIME|" & Now.ToString("yyyy-MM-dd"), File.ReadAllText(Archivo("127.0.0.1")))
+            For Each ip In {"127.0.0.1", "127.0.0.2"}
+                Assert.Contains("TIME|" & Now.ToString("yyyy-MM-dd"), File.ReadAllText(Archivo(ip)))
+            Next
+            f.lvRegistradores.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "Vl").Checked = False
 
             ConDialogos(Sub() f.tsmAdministradores.PerformClick())
             Assert.Contains("USER|1|Ana||0||1", File.ReadAllLines(Archivo("127.0.0.1")))

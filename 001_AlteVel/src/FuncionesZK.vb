@@ -124,6 +124,7 @@ Module FuncionesZK
             If lvRegistradores.Items(j).Checked Then
 
                 sginOK = False
+                bConectado = False
 
                 oRegistrador = fBuscarRegistrador(CLng(lvRegistradores.Items(j).Text), oCNX)
 
@@ -134,8 +135,8 @@ Module FuncionesZK
                 i = fNumeroPuerto(oRegistrador.serie)
 
 
-                ' This runs on axCZKEM1 for every checked clock, including models 11 and 12 that
-                ' never use that object.
+                ' This runs on axCZKEM1 for every checked clock, including models 11, 12 and 13
+                ' that never use that object.
                 If Not axCZKEM1.SetCommPassword(iPassword) Then
 
                     MsgBox("Error al establecer la clave de comunicacion al registrador " & oRegistrador.Descripcion)
@@ -157,7 +158,7 @@ Module FuncionesZK
 
                     bConectado = frmRegistradores.abmSBXPC.ConnectTcpip(iPuerto, oRegistrador.IP, iTCP, oRegistrador.Clave)
 
-                ElseIf oRegistrador.Modelo = 12 Then
+                ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
 
                     ' The IP address, port and key must be accepted before the port is opened. If
                     ' they are rejected, OpenCommPort is not called.
@@ -192,7 +193,7 @@ Module FuncionesZK
 
                         frmRegistradores.abmSBXPC.Disconnect()
 
-                    ElseIf oRegistrador.Modelo = 12 Then
+                    ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
 
                         If frmRegistradores.abmFPClock.SetDeviceTime(iPuerto) Then
                             MsgBox("Fecha y hora actualizada correctamente en el regsitrador " & oRegistrador.Descripcion, MsgBoxStyle.Information, "Operacion exitosa")

@@ -601,8 +601,11 @@ Salida:
             pAgregarValor(cmd, oSistemaCFG.EmpresaID)
             dr = cmd.ExecuteReader
             While dr.Read
-                'Valor existente: IP
-                iRet = -7
+                ' As on insert, an existing IP counts only for an Ethernet row (type 2).
+                If dr("id_tipo_comunicacion") = 2 Then
+                    'Valor existente: IP
+                    iRet = -7
+                End If
             End While
             dr.Close()
             If iRet < 0 Then

@@ -16,6 +16,9 @@ Partial Public Class frmRegistradores
     Private Sub frmRegistradores_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim s As String
 
+        ' Mono lays out a toolbar text box with no width; the hosted box keeps the designer's.
+        txtDato.TextBox.MinimumSize = New Size(132, 0)
+
         Me.cbBuscarPor.Items.Clear()
         Me.cbBuscarPor.Items.Add("Numero")
         Me.cbBuscarPor.Items.Add("Descripcion")
@@ -71,9 +74,34 @@ Partial Public Class frmRegistradores
         Call pCargarCombo("SELECT  estacion AS descripcion FROM agente WHERE id_empresa = " & oSistemaCFG.EmpresaID & " AND fecha_baja IS NULL ORDER BY estacion", Me.cbEstacion, oCNX)
         Me.cbEstacion.Items.Add("Sin Estacion")
 
-        ' Lists only live clocks (no fecha_baja) of this station and company with id_reloj > 0 and
-        ' type 8, 7, 11, 12 or 13. Only clocks linked to the logged user in rel_reloj_usuario are
-        ' included.
+        ' ORDER BY is appended last because every WHERE condition must come before it.
+        s = fSQLRegistradores() & "  order by descripcion"
+        Call pCargarListaRegistradores(s, Me.lvRegistradores)
+
+        ' True selects from the focused item, falling back to the first row when nothing is
+        ' focused.
+        pSeleccionarRegistrador(True)
+
+        ' With an empty list there is no clock to show, so the detail fields are cleared instead.
+        If lvRegistradores.Items.Count > 0 Then
+            Call pMostrarRegistrador()
+        Else
+            Call pLimpiarControles()
+        End If
+
+        ' Disable everything first; pHabilitarControles only turns controls on, so calling it
+        ' alone would leave earlier states in place.
+        Call pInhabilitarControles()
+        Call pHabilitarControles()
+    End Sub
+
+    ''' <summary>
+    ''' The clocks the screen lists, without ORDER BY: live clocks (no fecha_baja) of this station
+    ''' and company with id_reloj > 0 and type 8, 7, 11, 12 or 13, linked to the logged user in
+    ''' rel_reloj_usuario. Load, the column sort and the reloads after save and delete use it.
+    ''' </summary>
+    Private Function fSQLRegistradores() As String
+        Dim s As String
         s = "SELECT id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, 
                          descripcion, velocidad, touch, activo, filtro, puerto_serie, 
                          ip_tcp, puerto_tcp, modelo_modem, telefono_modem, archivo_reg, 
@@ -96,27 +124,8 @@ Partial Public Class frmRegistradores
         If oComunicacionCFG.SoloAsistencia = "N" And oComunicacionCFG.SoloAccesos = "S" Then
             s = s & " and es_lector = 'S'"
         End If
-
-        ' ORDER BY is appended last because every WHERE condition above must come before it.
-        s = s & "  order by descripcion"
-        Call pCargarListaRegistradores(s, Me.lvRegistradores)
-
-        ' True selects from the focused item, falling back to the first row when nothing is
-        ' focused.
-        pSeleccionarRegistrador(True)
-
-        ' With an empty list there is no clock to show, so the detail fields are cleared instead.
-        If lvRegistradores.Items.Count > 0 Then
-            Call pMostrarRegistrador()
-        Else
-            Call pLimpiarControles()
-        End If
-
-        ' Disable everything first; pHabilitarControles only turns controls on, so calling it
-        ' alone would leave earlier states in place.
-        Call pInhabilitarControles()
-        Call pHabilitarControles()
-    End Sub
+        Return s
+    End Function
 
     ''' <summary>
     ''' Any change to the IP text, including one made by code, marks the clock as changed.
@@ -145,21 +154,7 @@ Partial Public Class frmRegistradores
         Dim s As String
 
         If e.Column = 0 Or e.Column = 1 Or e.Column = 2 Or e.Column = 3 Or e.Column = 4 Then
-            s = "SELECT id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, 
-                         descripcion, velocidad, touch, activo, filtro, puerto_serie, 
-                         ip_tcp, puerto_tcp, modelo_modem, telefono_modem, archivo_reg, 
-                         archivo_mascara, actualizar_hora, envia_reg_mail, envia_reg_ftp, 
-                         mail_destino, ftp_login, ftp_clave, domingo_uno, controla_permanencia, 
-                         estado_default, clave_comunicacion, id_tipo_acceso_reloj, 
-                         tiempo_acceso, es_lector, id_reloj_asoc, reloj_asistencia, es_enrolador
-                     FROM reloj 
-                     WHERE fecha_baja is null AND id_agente = " & oComunicacionCFG.Estacion & " AND id_reloj > 0 AND id_empresa = " & oSistemaCFG.EmpresaID
-            If oComunicacionCFG.SoloAsistencia = "S" And oComunicacionCFG.SoloAccesos = "N" Then
-                s = s & " and es_lector = 'N'"
-            End If
-            If oComunicacionCFG.SoloAsistencia = "N" And oComunicacionCFG.SoloAccesos = "S" Then
-                s = s & " and es_lector = 'S'"
-            End If
+            s = fSQLRegistradores()
             If Me.tscbModelos.Text = "Solo ZK" Then
                 s = s & " and id_tipo_reloj in (8,7)"
             End If
@@ -334,9 +329,9 @@ Partial Public Class frmRegistradores
         End If
 
         If oComunicacionCFG.SoloAccesos = "N" And oComunicacionCFG.SoloAsistencia = "N" Then
-            If (tscbModelos.Text = "Todos biometricos") Then s = s & " and id_tipo_reloj in (8,7,11,12)"
-            If (tscbModelos.Text = "Lector biometrico") Then s = s & " and id_tipo_reloj in (8,7,11,12) and es_lector = 'S'"
-            If (tscbModelos.Text = "Biometricos asistencia") Then s = s & " and id_tipo_reloj in (8,7,11,12) and es_lector = 'N'"
+            If (tscbModelos.Text = "Todos biometricos") Then s = s & " and id_tipo_reloj in (8,7,11,12,13)"
+            If (tscbModelos.Text = "Lector biometrico") Then s = s & " and id_tipo_reloj in (8,7,11,12,13) and es_lector = 'S'"
+            If (tscbModelos.Text = "Biometricos asistencia") Then s = s & " and id_tipo_reloj in (8,7,11,12,13) and es_lector = 'N'"
         End If
         If cbBuscarPor.Text = "Numero" Then
             s = s & " and id_fabrica like '%" & txtDato.Text.Replace("'", "''") & "%'"
@@ -375,6 +370,7 @@ Partial Public Class frmRegistradores
         Me.txtTCP.Text = "4370"
         Me.cbTipoComunicacion.Text = "Ethernet"
         Me.cbSerie.Enabled = False
+        Me.cbModelo.SelectedIndex = -1
         Me.cbModelo.Text = "Elija"
         Me.cbSerie.Text = "COM1"
         Me.cbVelocidad.Text = "115200"

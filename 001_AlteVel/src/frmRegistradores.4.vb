@@ -305,9 +305,8 @@ Partial Public Class frmRegistradores
             ' Resetting to 0 means the next save is refused until the terminal is put back into
             ' edit or new mode.
             oRegistrador.Operacion = 0
-            ' The list is reloaded only with model codes 8 and 7 (the ZK models) for the current
-            ' company and station.
-            pCargarListaRegistradores("SELECT * FROM reloj WHERE fecha_baja IS NULL AND id_reloj > 0 AND id_empresa = " & oSistemaCFG.EmpresaID & " AND id_tipo_reloj IN (8,7) AND id_agente = " & oComunicacionCFG.Estacion & " ORDER BY descripcion", lvRegistradores)
+            ' The list is reloaded with the clocks Load shows.
+            pCargarListaRegistradores(fSQLRegistradores() & " ORDER BY descripcion", lvRegistradores)
             pSeleccionarRegistrador(False)
             pMostrarRegistrador()
             pInhabilitarControles()
@@ -473,8 +472,8 @@ Partial Public Class frmRegistradores
                 MessageBox.Show("Se ha borrado correctamente al registrador", "Baja exitosa", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
-            ' This reload filters by company and model but not by station.
-            pCargarListaRegistradores("select * from reloj where fecha_baja is null and id_reloj > 0 and id_empresa = " & oSistemaCFG.EmpresaID & " and id_tipo_reloj in (8,7) order by descripcion", lvRegistradores)
+            ' The list is reloaded with the clocks Load shows.
+            pCargarListaRegistradores(fSQLRegistradores() & " order by descripcion", lvRegistradores)
             pSeleccionarRegistrador(True)
             ' When the list is empty after the reload there is no terminal to show, so the fields
             ' are cleared instead.
@@ -485,6 +484,7 @@ Partial Public Class frmRegistradores
             End If
         End If
         pInhabilitarControles()
+        pHabilitarControles()
 
     End Sub
 

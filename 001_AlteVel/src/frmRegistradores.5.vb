@@ -72,10 +72,7 @@ Partial Public Class frmRegistradores
         pGrabarRegistrador()
     End Sub
     Private Sub cmCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmCancelar.Click
-        ' Unlike pCancelarRegistradores, this leaves the controls disabled and does not call
-        ' pHabilitarControles.
-        pInhabilitarControles()
-        oRegistrador.Operacion = Operacion.Cancelar
+        pCancelarRegistradores()
     End Sub
 
     Private Sub SalirToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalirToolStripMenuItem1.Click
