@@ -119,11 +119,13 @@ Module Programa
         Dim reloj As New Timer With {.Interval = 200}
         AddHandler reloj.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       Dim nombre = ControlesDe(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
-                                       If Not abiertas.Contains(f) AndAlso f.Modal AndAlso archivo IsNot Nothing AndAlso nombre IsNot Nothing Then
+                                       If abiertas.Contains(f) OrElse Not f.Modal Then Continue For
+                                       Dim nombre = If(archivo Is Nothing, Nothing, ControlesDe(f).OfType(Of ComboBox).FirstOrDefault(
+                                           Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown))
+                                       If nombre IsNot Nothing Then
                                            nombre.Text = archivo
                                            CType(f.AcceptButton, Button).PerformClick()
-                                       ElseIf Not abiertas.Contains(f) AndAlso f.Modal Then
+                                       Else
                                            textos.Add(f.Text & ": " & String.Join(" ", TextosDe(f)))
                                            f.DialogResult = respuesta
                                        End If

@@ -61,29 +61,20 @@ Partial Public Class formPersonas
         Dim marcada As String
         Dim oDialogo As New OpenFileDialog()
         Dim i As Integer
-        Dim idHorario As String
-        Dim idCategoria As String
-        Dim idAgrupacion1 As String
         Dim legajo As String
         Dim numero As String
         Dim nombreCompleto As String
-        Dim extras As String
-        Dim fechaAlta As String
         Dim nombre As String
         Dim apellido As String
         Dim nombreCorto As String
-        Dim sabado As String
-        Dim primeraUltima As String
         Dim tarjeta As String
         Dim oNueva As persona
-        Dim oCmd As New OleDbCommand
         ' Controls stay disabled while the dialog and import run. They are re-enabled at Fin on
         ' every path, including a cancelled dialog.
         pInhabilitarControles()
         oDialogo.Filter = "Archivos de texto (*.txt)" + "|*.txt| Todos los archivos (*.*)|*.*"
         oDialogo.FilterIndex = 1
         If oDialogo.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            oCmd.Connection = oCNX
             Try
                 ' State 0 is Closed, so the connection is opened only when needed. An open failure
                 ' is swallowed, and the first insert then fails inside the loop.
@@ -105,12 +96,6 @@ Partial Public Class formPersonas
                     legajo = lr(0) 'codigo
                     numero = lr(1) 'numero
                     nombreCompleto = lr(2) 'nombre y apellido (se necesita apellido y nombre)
-                    ' Single quotes are doubled so the text can sit inside the quoted literal of
-                    ' the lookup query.
-                    idCategoria = fBuscarID("select idcategoria as id from categorias where cat_descripcion = '" & Replace(lr(3), "'", "''") & "'", oCNX)
-                    idAgrupacion1 = fBuscarID("select idagrupacion1 as id from agrupacion1 where agrup1_codigo = '" & Replace(lr(4), "'", "''") & "'", oCNX)
-                    extras = lr(5) 'S/N
-                    idHorario = fBuscarID("select idhorario as id from horarios  where hor_codigo = '" & Replace(lr(6), "'", "''") & "'", oCNX) 'codigo horario 
                     nombre = lr(7) 'nombre separado
                     ' With no separate first name in field 7, field 2 is split on spaces. The
                     ' first word becomes the surname and the second the first name. A one-word
@@ -121,25 +106,12 @@ Partial Public Class formPersonas
                         nombre = aNombre(1)
                         nombreCompleto = aNombre(0)
                     End If
-                    sabado = lr(8) ' sabado ingles (S/N)
-                    ' Only the exact texts "False" and "True" are converted to N/S. Any other
-                    ' value is stored unchanged.
-                    If sabado = "False" Then
-                        sabado = "N"
-                    ElseIf sabado = "True" Then
-                        sabado = "S"
-                    End If
-
-                    ' Field 9 is expected as dd/mm/yyyy. Characters 7-10, 4-5 and 1-2 are joined
-                    ' into yyyymmdd.
-                    fechaAlta = Mid(lr(9), 7, 4) & Mid(lr(9), 4, 2) & Mid(lr(9), 1, 2) 'fecha alta YYYYMMDD
-                    primeraUltima = lr(10) 'Primera Ultima
                     tarjeta = lr(11) 'Tarjeta
 
                     ' Each line becomes a person of persona, as the screen's own save makes one:
-                    ' the number is the enroll id, and the date takes the screen's short form.
-                    ' Category, group, schedule, extras, sabado and primera/ultima have no place
-                    ' in persona.
+                    ' the number is the enroll id, and the date (field 9, dd/mm/yyyy) takes the
+                    ' screen's short form. Category, group, extras, schedule, sabado and
+                    ' primera/ultima (fields 3 to 6, 8 and 10) have no place in persona.
                     oNueva = New persona
                     oNueva.Inicializar()
                     oNueva.Legajo = legajo
@@ -147,7 +119,7 @@ Partial Public Class formPersonas
                     oNueva.Nombre = nombre
                     oNueva.IDEnroll = Val(numero)
                     oNueva.Tarjeta = Val(tarjeta)
-                    oNueva.FechaAlta = DateSerial(Mid(fechaAlta, 1, 4), Mid(fechaAlta, 5, 2), Mid(fechaAlta, 7, 2)).ToShortDateString
+                    oNueva.FechaAlta = DateSerial(Mid(lr(9), 7, 4), Mid(lr(9), 4, 2), Mid(lr(9), 1, 2)).ToShortDateString
                     ' Counts only rows that were actually inserted; a duplicate is skipped.
                     If fAltaPersonaDelUsuario(oNueva) > 0 Then i = i + 1
                 Catch ex As Exception
