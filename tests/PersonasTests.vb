@@ -97,10 +97,44 @@ Public Class PersonasTests
         p.Close()
     End Sub
 
+    ''' <summary>A photo picked after Nuevo is the new person's once saved; the person shown before keeps theirs.</summary>
+    <Fact>
+    Public Sub LaFotoElegidaTrasNuevoEsDeLaPersonaNueva()
+        Dim fotos = Directory.CreateDirectory(Path.Combine(Carpeta, "FOTOS")).FullName
+        Dim imagen = Path.Combine(Path.GetTempPath(), "foto-" & Guid.NewGuid().ToString("N") & ".png")
+        Using b As New Bitmap(8, 8)
+            b.Save(imagen, Imaging.ImageFormat.Png)
+        End Using
+        Dim p = Abrir()
+        Dim id = CInt(Valor("SELECT nextval('seq_persona')"))
+        Persona(id, "Perez", "Juan", "5")
+        Dim anterior = Path.Combine(fotos, id & ".jpg")
+        File.Copy(imagen, anterior, True)
+        Dim antes = File.ReadAllBytes(anterior)
+        ' Each step waits for the photo box's load to end, as a user does.
+        Dim cargas = 0
+        AddHandler p.pbCamara.LoadCompleted, Sub() cargas += 1
+        p.Show()
+        Esperar(Function() cargas = 1)
+        p.btnNuevo.PerformClick()
+        Assert.EndsWith("silueta.gif", p.pbCamara.ImageLocation)
+        Esperar(Function() cargas = 2)
+        Cargar(p, "Lopez", "Eva", "002")
+        ConDialogos(Sub() Clic(p.pbCamara), archivo:=imagen)
+        Esperar(Function() cargas = 3)
+        p.btnGrabar.PerformClick()
+        Dim nueva = Path.Combine(fotos, Valor("SELECT id_persona FROM persona WHERE apellido = 'Lopez'") & ".jpg")
+        Assert.True(File.Exists(nueva))
+        Assert.Equal(antes, File.ReadAllBytes(anterior))
+        p.Close()
+        File.Delete(nueva)
+        File.Delete(anterior)
+    End Sub
+
     ''' <summary>
     ''' Two people made on the screen (no clock password) go to a ZK, an SBXPC and an FP_CLOCK
-    ''' clock with blank password and speed, each with the fingerprints of its model; with Huellas
-    ''' unticked, only the users go.
+    ''' clock with blank password and speed, each with the fingerprints of its model, and an absent
+    ''' clock is logged with none; with Huellas unticked, only the users go.
     ''' </summary>
     <Fact>
     Public Sub SubirDosPersonasConSusHuellasATresModelosDeReloj()
@@ -110,8 +144,8 @@ Public Class PersonasTests
         Dim p = Abrir()
         Ejecutar("INSERT INTO reloj (id_reloj, id_empresa, id_agente, id_fabrica, id_tipo_reloj, id_tipo_comunicacion, descripcion, ip_tcp, puerto_tcp, velocidad, clave_comunicacion, es_lector) " &
                  "VALUES (1, 1, 1, '1', 8, '2', 'Entrada', '127.0.0.1', 4370, '', '', 'N'), (2, 1, 1, '1', 11, '2', 'Fc', '127.0.0.2', 5005, '', '', 'N'), " &
-                 "(3, 1, 1, '1', 12, '2', 'Fp', '127.0.0.3', 5005, '', '', 'N')")
-        Ejecutar("INSERT INTO rel_reloj_usuario VALUES (1, 1), (2, 1), (3, 1)")
+                 "(3, 1, 1, '1', 12, '2', 'Fp', '127.0.0.3', 5005, '', '', 'N'), (4, 1, 1, '1', 8, '2', 'Salida', '127.0.0.4', 4370, '', '', 'N')")
+        Ejecutar("INSERT INTO rel_reloj_usuario VALUES (1, 1), (2, 1), (3, 1), (4, 1)")
         p.Show()
         For Each dato In {New String() {"Perez", "Juan", "001", "5"}, New String() {"Lopez", "Eva", "002", "6"}}
             p.btnNuevo.PerformClick()
@@ -139,7 +173,9 @@ Public Class PersonasTests
             Assert.Equal(2, File.ReadAllLines(archivo).Count(Function(l) l.StartsWith("USER|")))
         Next
         Assert.True(p.lblLog.Visible)
-        Assert.Contains("Lopez Eva", File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log")))
+        Dim log = File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+        Assert.Contains("Lopez Eva", log)
+        Assert.Contains("FIN registrador: Salida. Huellas subidas correctamente = 0. Huellas NO subidas = 0. Rostros subidos: 0", log)
         Assert.Equal("upload.log: OK", Assert.Single(ConDialogos(Sub() Clic(p.lblLog))))
 
         For Each archivo In archivos

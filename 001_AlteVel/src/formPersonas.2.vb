@@ -232,6 +232,9 @@ Partial Public Class formPersonas
         ' The format dd/MM/yyyy is exactly ten characters, so Mid keeps the whole date.
         txtFechaAlta.Text = Mid(Format(Now(), "dd/MM/yyyy"), 1, 10)
         dtiFechaAlta.Value = Now()
+        sFotoNueva = ""
+        Dim sSilueta As String = My.Application.Info.DirectoryPath & "\FOTOS\silueta.gif"
+        If Me.pbCamara.ImageLocation <> sSilueta Then Me.pbCamara.ImageLocation = sSilueta
         pInhabilitarControles()
         pHabilitarControlesEdicion()
     End Sub
@@ -365,6 +368,7 @@ Partial Public Class formPersonas
         If General.oPersona.Operacion = gEstado.eAgregar Then
             iRet = fAltaPersonaDelUsuario(General.oPersona)
             If iRet > 0 Then General.oPersona.IDPersona = iRet
+            If iRet > 0 And sFotoNueva <> "" Then fGuardarFoto(sFotoNueva, iRet)
         Else
             iRet = General.fModificarPersona(General.oCNX, General.oPersona, True)
         End If

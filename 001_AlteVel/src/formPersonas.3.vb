@@ -259,18 +259,33 @@ Fin:
         pMostrarPersona()
     End Sub
 
-    ''' <summary>Stores the photo picked as FOTOS\&lt;id&gt;.jpg, the file pMostrarPersona shows.</summary>
+    ''' <summary>
+    ''' Stores the photo picked as FOTOS\&lt;id&gt;.jpg, the file pMostrarPersona shows. A person
+    ''' being added has no id yet: the file is kept in sFotoNueva until pGrabarPersona gives one.
+    ''' </summary>
     Private Sub pbCamara_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbCamara.Click
         Dim oDialogo As New OpenFileDialog()
-        Dim sFoto As String = My.Application.Info.DirectoryPath & "\FOTOS\" & CStr(oPersona.IDPersona) & ".jpg"
         oDialogo.Filter = "Imagenes (*.jpg;*.jpeg;*.png;*.bmp;*.gif)|*.jpg;*.jpeg;*.png;*.bmp;*.gif"
         If oDialogo.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If oPersona.Operacion = gEstado.eAgregar Then
+            sFotoNueva = oDialogo.FileName
+            pbCamara.ImageLocation = sFotoNueva
+        Else
+            pbCamara.ImageLocation = fGuardarFoto(oDialogo.FileName, oPersona.IDPersona)
+        End If
+    End Sub
+
+    Private sFotoNueva As String = ""
+
+    ''' <summary>Saves the image sOrigen as FOTOS\&lt;id&gt;.jpg and returns that path.</summary>
+    Private Function fGuardarFoto(ByVal sOrigen As String, ByVal iIDPersona As Integer) As String
+        Dim sFoto As String = My.Application.Info.DirectoryPath & "\FOTOS\" & CStr(iIDPersona) & ".jpg"
         IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\FOTOS")
-        Using oFoto As Image = Image.FromFile(oDialogo.FileName), oArchivo As IO.Stream = IO.File.Create(sFoto)
+        Using oFoto As Image = Image.FromFile(sOrigen), oArchivo As IO.Stream = IO.File.Create(sFoto)
             oFoto.Save(oArchivo, Imaging.ImageFormat.Jpeg)
         End Using
-        pbCamara.ImageLocation = sFoto
-    End Sub
+        Return sFoto
+    End Function
 
 End Class
 End Namespace

@@ -108,6 +108,11 @@ Partial Public Class formPersonas
         v4 = oRegistrador.TCP
         v2 = Val(oRegistrador.Velocidad)
 
+        ' The counters are reset per clock, before it connects, so the FIN summary covers only
+        ' this clock, and an unreachable one shows 0.
+        contadorHuellas = 0
+        contadorHuellasSubidas = 0
+        contadorFacesFC = 0
         bConecto = False
         sPasoCodigo = "por conectar con reloj"
         If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
@@ -151,10 +156,6 @@ Partial Public Class formPersonas
         End If
 
         If bConecto Then
-          ' The counters are reset per clock, so the summary at 585 covers only this clock.
-          contadorHuellas = 0
-          contadorHuellasSubidas = 0
-          contadorFacesFC = 0
           sPasoCodigo = "por entrar al ciclo de personas"
           For j = 0 To lvPersonas.CheckedItems.Count - 1
             ' Lets the form repaint between people during a long upload.
