@@ -4,7 +4,7 @@ Module FuncionesProtocoloChkin
 
 
     Function fGenerarComandoPerfiles(ByVal oCNX As OleDbConnection) As Boolean
-        Dim oDR As OleDbDataReader
+        Dim oDR As OleDbDataReader = Nothing
         Dim oCmd As New OleDbCommand
         Dim CantidadBatchs As Integer
         Dim sCmdTotales As String
@@ -84,6 +84,10 @@ Module FuncionesProtocoloChkin
         Catch ex As Exception
             MessageBox.Show(ex.Message)
             Return False
+        Finally
+            If oDR IsNot Nothing AndAlso Not oDR.IsClosed Then oDR.Close()
+            oCmd.Dispose()
+            oCmdReg.Dispose()
         End Try
 
     End Function

@@ -68,6 +68,10 @@ Namespace System.Data.OleDb
             If oEnCurso IsNot Nothing Then oEnCurso.Cancel()
         End Sub
 
+        ''' <summary>Nothing to free: each run makes its own Npgsql command.</summary>
+        Public Sub Dispose()
+        End Sub
+
         Private Function fComandoPg() As NpgsqlCommand
             Dim oCnxPg As NpgsqlConnection = Nothing
             If Connection IsNot Nothing Then oCnxPg = Connection.ConexionPg

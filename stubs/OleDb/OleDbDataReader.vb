@@ -7,6 +7,7 @@ Namespace System.Data.OleDb
         Private ReadOnly aNombres As String()
         Private ReadOnly aFilas As List(Of Object())
         Private iFila As Integer = -1
+        Private bCerrado As Boolean
 
         Friend Sub New(nombres As String(), filas As List(Of Object()))
             aNombres = nombres
@@ -45,7 +46,14 @@ Namespace System.Data.OleDb
             End Get
         End Property
 
+        Public ReadOnly Property IsClosed As Boolean
+            Get
+                Return bCerrado
+            End Get
+        End Property
+
         Public Sub Close()
+            bCerrado = True
         End Sub
     End Class
 
