@@ -38,6 +38,7 @@ Module FuncionesZK
                 If (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
 
 
+                    iPassword = Val(oRegistrador.Clave)
                     If Not axCZKEM1.SetCommPassword(iPassword) Then
 
                         MsgBox("Error al establecer la clave de comunicacion al registrador " & oRegistrador.Descripcion)
@@ -137,6 +138,7 @@ Module FuncionesZK
 
                 ' This runs on axCZKEM1 for every checked clock, including models 11, 12 and 13
                 ' that never use that object.
+                iPassword = Val(oRegistrador.Clave)
                 If Not axCZKEM1.SetCommPassword(iPassword) Then
 
                     MsgBox("Error al establecer la clave de comunicacion al registrador " & oRegistrador.Descripcion)
@@ -255,6 +257,7 @@ Module FuncionesZK
                 i = fNumeroPuerto(oRegistrador.serie)
 
 
+                iPassword = Val(oRegistrador.Clave)
                 If Not axCZKEM1.SetCommPassword(iPassword) Then
 
                     MsgBox("Error al establecer la clave de comunicacion al registrador " & oRegistrador.Descripcion)
@@ -262,6 +265,7 @@ Module FuncionesZK
 
                 End If
 
+                bConectado = False
                 If (oRegistrador.Modelo = 7 Or oRegistrador.Modelo = 8) Then
 
                     If oRegistrador.TipoComunicacion = 1 Then
@@ -356,6 +360,7 @@ Module FuncionesZK
 
                     ' RetCode holds the serial port index here, not a result code.
                     RetCode = fNumeroPuerto(oRegistrador.serie)
+                    bConectado = False
 
                     If (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
 
@@ -492,7 +497,7 @@ Module FuncionesZK
                         axCZKEM1.Disconnect()
                     ElseIf oRegistrador.Modelo = 11 Then
                         frmRegistradores.abmSBXPC.Disconnect()
-                    ElseIf oRegistrador.Modelo = 12 Then
+                    ElseIf (oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13) Then
                         frmRegistradores.abmFPClock.CloseCommPort()
                     End If
 
