@@ -88,6 +88,7 @@ Partial Module General
                 pAsignarParametros(CMM)
                 dr = CMM.ExecuteReader
                 If dr.HasRows = False Then oCliente.id = -3
+                dr.Close()
             End If
 
         Catch ex As Exception
@@ -704,9 +705,9 @@ Partial Module General
                 pAsignarParametros(CMM, oferiado.Fecha, oferiado.FechaStr, oferiado.Descripcion, oferiado.PagaHsNormales, oferiado.PagaHsFeriado, oferiado.CruzaDia)
                 If CMM.ExecuteNonQuery > 0 Then
                     fEditarferiado = 0
-                    ' IDFeriado is reassigned from the last row read that has the new date.
-                    CMM.CommandText = "select * from feriados where fer_fecha = ?"
-                    pAsignarParametros(CMM, oferiado.Fecha)
+                    ' IDFeriado is read back from the edited row, which now has the new date.
+                    CMM.CommandText = "select * from feriados where fer_fecha = ? and idferiado = ?"
+                    pAsignarParametros(CMM, oferiado.Fecha, oferiado.IDFeriado)
                     dr = CMM.ExecuteReader
                     Do While dr.Read
                         oferiado.IDFeriado = dr("idferiado")
