@@ -122,6 +122,9 @@ Partial Module General
 
 
         Catch ex As Exception
+            If oDR IsNot Nothing AndAlso Not oDR.IsClosed Then
+                oDR.Close()
+            End If
             MessageBox.Show(ex.Message)
         End Try
     End Sub
