@@ -157,6 +157,7 @@ Partial Module General
         Catch ex As Exception
             ' After an error the partly filled object is still returned, so callers must check
             ' idHorario rather than assume success.
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             MessageBox.Show("buscar datos horario  " & ex.Message)
         End Try
 
@@ -323,6 +324,7 @@ Partial Module General
         Catch ex As Exception
             ' The message includes the SQL text that was running, which shows which of the two
             ' queries failed.
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             MessageBox.Show("Se ha producido error: " & ex.Message & ". cmd: " & cmd.CommandText, cFuncion, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
