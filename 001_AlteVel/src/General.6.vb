@@ -10,7 +10,7 @@ Partial Module General
     ''' must return aud_fecha, aud_idusuario, aud_funcion, aud_operacion, aud_Despues and aud_Antes.
     ''' </summary>
     Public Sub pCargarListaAuditoria(ByVal sComando As String, ByVal lvAuditoria As ListView)
-        Dim reader As OleDbDataReader
+        Dim reader As OleDbDataReader = Nothing
         Dim oCMD As New OleDbCommand(sComando, oCNX)
         Try
             ' Every list routine shares the module connection, opens it only when closed and never
@@ -29,7 +29,7 @@ Partial Module General
             Dim n As Integer = 0
             While reader.Read
                 Dim lItem As New ListViewItem
-                lItem.Text = Format(reader.Item("aud_fecha"), "dd/MM/yyyy hh:mm")
+                lItem.Text = Format(reader.Item("aud_fecha"), "dd/MM/yyyy HH:mm")
                 ' Runs a separate user-name lookup per audit row on the same connection while this
                 ' reader is still open.
                 lItem.SubItems.Add(fBuscarDescripcion("select usuario_apellido & "", "" & usuario_nombre as descripcion from usuarios where usuario_id = " & reader.Item("aud_idusuario"), oCNX))
@@ -53,6 +53,8 @@ Partial Module General
             reader.Close()
         Catch ex As OleDbException
             MessageBox.Show("Error en carga de lista auditoria. Error " & ex.Message & " CMD: " & oCMD.CommandText)
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
     End Sub
 
@@ -81,7 +83,7 @@ Partial Module General
                 ' Hora is minutes since midnight (0-1440). The first half matches the computed day
                 ' from the computed minute to the end of the day. The second half matches the
                 ' punch's own day from 0 up to the punch minute.
-                oCMD.CommandText = "select * from fichadas where ((fichada_fecha >= ? and fichada_hora >= " & sHoraPosterior & " and  fichada_hora <= 1440 ) or (fichada_fecha = ? and fichada_hora <= " & oFichada.Hora & " and  fichada_hora >= 0)) and fichada_numero = ?"
+                oCMD.CommandText = "select * from fichadas where ((fichada_fecha = ? and fichada_hora >= " & sHoraPosterior & " and  fichada_hora <= 1440 ) or (fichada_fecha = ? and fichada_hora <= " & oFichada.Hora & " and  fichada_hora >= 0)) and fichada_numero = ?"
                 ' OleDb binds ? placeholders by position and ignores these names, so the
                 ' AddWithValue calls must follow the order of the ? marks in CommandText.
                 oCMD.Parameters.AddWithValue("@fechaposterior", sFechaHoraPosterior)
