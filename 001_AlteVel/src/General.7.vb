@@ -97,7 +97,7 @@ Partial Module General
 
         ' CREATE TABLE throws if the table already exists, and the empty catch absorbs that.
         ' Running this step again after the table exists has no effect.
-        If fControlTabla("autditoria", oCNX) = False Then
+        If fControlTabla("Auditoria", oCNX) = False Then
             Try
                 fCmd.CommandText = "CREATE TABLE Auditoria (aud_Fecha DATETIME, aud_idusuario INTEGER, aud_funcion CHAR(15), aud_operacion CHAR(7), aud_antes CHAR(250), aud_despues CHAR(250), idAuditoria INTEGER);"
                 fCmd.ExecuteNonQuery()
