@@ -108,13 +108,13 @@ Partial Module General
             fCommand.Parameters.AddWithValue("?", ID)
             fReader = fCommand.ExecuteReader
             While fReader.Read
-                ' A failure here ends the loop without a message and returns the ids read so far.
+                ' A failure here ends the loop, shows the error and returns the ids read so far.
                 oGrupos.Add(fReader!id_reloj)
             End While
             fReader.Close()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
         Return oGrupos
     End Function
