@@ -37,10 +37,9 @@ Public Class cFiltroReporte
 
     Public Sub Inicializar()
         TipoReporte = "Entradas y Salidas"
-        ' This relies on Now converting to text as dd/MM/yyyy. Characters 7-10, 4-5 and 1-2 then
-        ' give yyyyMMdd. Other culture formats give a different string.
-        Desde = Mid$(DateAndTime.Now, 7, 4) & Mid$(DateAndTime.Now, 4, 2) & Mid$(DateAndTime.Now, 1, 2)
-        Hasta = Mid$(DateAndTime.Now, 7, 4) & Mid$(DateAndTime.Now, 4, 2) & Mid$(DateAndTime.Now, 1, 2)
+        ' Today's date as yyyyMMdd, whatever the regional date format.
+        Desde = DateAndTime.Now.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
+        Hasta = DateAndTime.Now.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
         Agrupacion1 = -1
         Agrupacion2 = -1
         Agrupacion3 = -1
