@@ -15,7 +15,7 @@ Public Class cProcesamiento
 
     Public Sub CargarListaPersonas(ByVal CNX As OleDbConnection)
         Dim COMM As New OleDbCommand
-        Dim DR As OleDbDataReader
+        Dim DR As OleDbDataReader = Nothing
 
         Dim fa As String
         ' Builds today as yyyyMMdd from characters 7-10, 4-5 and 1-2 of a dd/MM/yyyy string, for a
@@ -28,12 +28,11 @@ Public Class cProcesamiento
         COMM.Connection = CNX
         ' Selects only people whose start date is today or earlier and whose schedule is not 0.
         ' The date is compared as text.
-        COMM.CommandText = "SELECT  id_persona, id_empresa, id_tipo_persona, nombre, apellido, tarjeta, 
-                              email, foto, id_destino_sector, id_perfil_acceso, es_comensal, 
-                              lista_exclusion, id_destino_empleado, empresa_visita, control_personal, control_comedor,
-                              observacion, tarjeta_zk, legajo, login, clave, control_acceso, nombre_corto, tipo_privilegio_reloj,
-                              clave_reloj, id_superior_inmediato
-                            FROM persona
+        COMM.CommandText = "SELECT  idpersona, per_agrupacion1, per_agrupacion2, per_agrupacion3, per_apellido, 
+                              per_categoria, per_extras, per_fecha_alta, per_horario, per_numero, per_legajo, 
+                              per_nombre, per_nombre_corto, per_primera_ultima, per_tarjeta, per_inicio_rotacion,
+                              per_sabado_ingles, per_fecha_baja
+                            FROM personas
                             WHERE per_fecha_alta <= '" & fa & "' and not per_horario = 0"
 
         Try
@@ -81,13 +80,15 @@ Public Class cProcesamiento
             ' On any error a message is shown and ListaPersonas keeps only the rows added before
             ' the failure.
             MessageBox.Show("Error metodo CargarListaPersona de la clase Procesamiento = " & ex.Message)
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         End Try
     End Sub
 
 
     Public Sub CargarListaFichadas(ByVal CNX As OleDbConnection)
         Dim COMM As New OleDbCommand
-        Dim DR As OleDbDataReader
+        Dim DR As OleDbDataReader = Nothing
 
         ListaFichadas = New List(Of cFichada)
         ListaFichadas.Clear()
@@ -99,8 +100,7 @@ Public Class cProcesamiento
 
         COMM.Connection = CNX
 
-        ' Errors are caught with no action, so ListaFichadas then holds only the rows read before
-        ' the failure.
+        ' On any error a message is shown and ListaFichadas is left empty.
         Try
             If CNX.State = ConnectionState.Closed Then CNX.Open()
             DR = COMM.ExecuteReader
@@ -125,7 +125,10 @@ Public Class cProcesamiento
             DR.Close()
 
         Catch ex As Exception
-
+            ListaFichadas.Clear()
+            MessageBox.Show("Error metodo CargarListaFichadas de la clase Procesamiento = " & ex.Message)
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         End Try
     End Sub
 
