@@ -193,6 +193,7 @@ Public Class cResultado
 
         ' Totals start at 0 so later steps can add to them.
         hPausa = 0
+        hPausaSabadoIngles = 0
         hPausaExceso = 0
         vPausaExceso = 0
         vPausaFueraHora = 0
@@ -202,6 +203,7 @@ Public Class cResultado
         hExtrasIntermedias = 0
         hExtrasPosteriores = 0
         hPosibles = 0
+        hReales = 0
         hConcepto1 = 0
         hConcepto2 = 0
         hConcepto3 = 0
