@@ -591,7 +591,7 @@ Partial Module General
     ''' sComando must return a column named ID plus per_apellido and per_nombre. The list is cleared
     ''' before the query runs, so on an error it stays empty or partly filled.
     ''' </summary>
-    Public Sub pCargarPersonasNovedad(ByVal sComando As String, ByVal ocnx As OleDbConnection, ByVal oLista As System.Windows.Forms.ListView)
+    Public Sub pCargarPersonasNovedad(ByVal sComando As String, ByVal ocnx As OleDbConnection, ByVal oLista As System.Windows.Forms.ListView, Optional ByVal oIDNovedad As Object = Nothing)
         Dim oCMD As New OleDbCommand
         Dim oDR As OleDbDataReader
 
@@ -612,6 +612,7 @@ Partial Module General
                 ocnx.Open()
             End If
             oCMD.CommandText = sComando
+            If oIDNovedad IsNot Nothing Then oCMD.Parameters.AddWithValue("?", oIDNovedad)
             oDR = oCMD.ExecuteReader
             Dim nCuenta As Integer
             nCuenta = 0

@@ -76,13 +76,13 @@ Public Class formNovedadPersonas
         End If
 
         If sFiltro <> "" Then
-            sSQL = sSQL & sFiltro & " order by per_apellido, per_nombre"
+            sSQL = sSQL & sFiltro & " and idpersona not in (select idpersona from  rel_novedad_persona where idnovedad = ?) order by per_apellido, per_nombre"
         Else
-            sSQL = sSQL & " order by per_apellido, per_nombre"
+            sSQL = sSQL & " where idpersona not in (select idpersona from  rel_novedad_persona where idnovedad = ?) order by per_apellido, per_nombre"
         End If
         ' Both queries alias idpersona as id and return the same three columns in the same order
         ' for this loader.
-        pCargarPersonasNovedad(sSQL, oCNX, lvSeleccionPersonas)
+        pCargarPersonasNovedad(sSQL, oCNX, lvSeleccionPersonas, oNovedad.IDNovedad)
     End Sub
 
     Private Sub lblTodas_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblTodas.Click
