@@ -77,12 +77,13 @@ Partial Public Class formPersonas
         If oDialogo.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Try
                 ' State 0 is Closed, so the connection is opened only when needed. An open failure
-                ' is swallowed, and the first insert then fails inside the loop.
+                ' is reported and ends the import before the file is read.
                 If oCNX.State = 0 Then
                     oCNX.Open()
                 End If
             Catch ex As Exception
-
+                MessageBox.Show("No se pudo abrir la base de datos. Error: " & ex.Message, "Rutina Importar Personas", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                GoTo Fin
             End Try
             sr = New IO.StreamReader(oDialogo.FileName.ToString)
             i = 0
@@ -125,9 +126,11 @@ Partial Public Class formPersonas
                 Catch ex As Exception
                     MessageBox.Show("Arhivo invalido. Error: " & ex.Message, "Rutina Importar Personas", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                     ' Skips the summary message but still re-enables the controls.
+                    sr.Close()
                     GoTo Fin
                 End Try
             End While
+            sr.Close()
             MessageBox.Show("Se importaron " & i & " registros", "Fin de la importacion", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 Fin:
