@@ -546,7 +546,7 @@ Partial Module General
     ''' order matches the sorting in formRegistraciones: 0 id, 1 fecha, 2 hora, 3 numero,
     ''' 4 registrador, 5 apellido y nombre, 6 estado.
     ''' </summary>
-    Public Sub pCargarRegistraciones(ByVal sComando As String, ByVal lvRegistraciones As ListView)
+    Public Sub pCargarRegistraciones(ByVal sComando As String, ByVal lvRegistraciones As ListView, Optional ByVal sRegistrador As String = Nothing)
         Dim cmd As New OleDbCommand
         Dim dr As OleDbDataReader
 
@@ -565,6 +565,7 @@ Partial Module General
             If oCNX.State = ConnectionState.Closed Then oCNX.Open()
             cmd.Connection = oCNX
             cmd.CommandText = sComando
+            If sRegistrador IsNot Nothing Then cmd.Parameters.AddWithValue("?", sRegistrador)
             dr = cmd.ExecuteReader
             Dim iCont As Integer = 0
             While dr.Read

@@ -182,6 +182,7 @@ Public Class formRegistraciones
         pbProcesando.Visible = True
         Dim selRegistraciones As String
         Dim selWhere As String, selOrderBy As String
+        Dim sRegistrador As String = Nothing
 
         selRegistraciones = "select idfichada, fichada_fecha, fichada_hora, fichada_numero, fichada_registrador, fichada_estado, per_apellido, per_nombre from fichadas, personas"
         selWhere = " where fichada_idpersona = idpersona"
@@ -202,6 +203,12 @@ Public Class formRegistraciones
         ElseIf cbBuscar.Text = "No Asignadas" Then
             selRegistraciones = "select idfichada, fichada_fecha, fichada_hora, fichada_numero, fichada_registrador, fichada_estado, """"  as per_apellido, """" as per_nombre from fichadas"
             selWhere = " where fichada_idpersona = -1"
+        ElseIf cbBuscar.Text = "Registrador" Then
+            Dim oRegistrador As New cRegistrador
+            oRegistrador.IDRegistrador = -1
+            oRegistrador = fBuscarRegistradorPorDES(txtBuscar.Text, oCNX)
+            selWhere &= " and fichada_registrador = ?"
+            sRegistrador = If(oRegistrador.IDRegistrador > 0, oRegistrador.Numero, "-1")
         End If
 
         ' Column 0 sorts by id, 1-2 by date and time, 3-4 by punch number, 5 by name; any other
@@ -219,7 +226,7 @@ Public Class formRegistraciones
                 selOrderBy = ""
         End Select
         If selOrderBy <> "" Then
-            pCargarRegistraciones(selRegistraciones & selWhere & selOrderBy, lvRegistraciones)
+            pCargarRegistraciones(selRegistraciones & selWhere & selOrderBy, lvRegistraciones, sRegistrador)
         End If
         pbProcesando.Visible = False
     End Sub
@@ -239,6 +246,8 @@ Public Class formRegistraciones
             oComunicacionCFG.FormatoArchivoLectura = "0"
         ElseIf cbFormato.Text = "REIWIN" Then
             oComunicacionCFG.FormatoArchivoLectura = "N"
+        ElseIf cbFormato.Text = "ZK-2008" Then
+            oComunicacionCFG.FormatoArchivoLectura = "Z"
         End If
 
     End Sub
