@@ -10,13 +10,13 @@ Partial Public Class frmPrincipal
     ''' <summary>
     ''' Loads the agent row, then the company's general parameters, then applies fixed defaults, and
     ''' fills the screen only when ActualizarPantalla is True. Each query sits in its own Try whose
-    ''' Catch swallows the error, so a failing query leaves whatever values were set up to that
-    ''' point.
+    ''' Catch shows the error to the user when the screen is filled, and a failing query leaves
+    ''' whatever values were set up to that point.
     ''' </summary>
     Public Sub pLeerCFG(ByVal oCNX As OleDbConnection, ByVal ActualizarPantalla As Boolean)
 
         Dim oComD As New OleDbCommand
-        Dim oReader As OleDbDataReader
+        Dim oReader As OleDbDataReader = Nothing
 
         With oComD
             .Connection = oCNX
@@ -159,6 +159,8 @@ Partial Public Class frmPrincipal
             lblMonitorComunicacion.Text = "Monitoreando " & oSistemaCFG.Estacion
 
         Catch ex As Exception
+            If oReader IsNot Nothing AndAlso Not oReader.IsClosed Then oReader.Close()
+            If ActualizarPantalla Then MessageBox.Show("Error al leer la configuracion del agente: " & ex.Message, "Atencion", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
         End Try
 
@@ -275,6 +277,8 @@ Partial Public Class frmPrincipal
             End While
             oReader.Close()
         Catch ex As Exception
+            If oReader IsNot Nothing AndAlso Not oReader.IsClosed Then oReader.Close()
+            If ActualizarPantalla Then MessageBox.Show("Error al leer los parametros generales: " & ex.Message, "Atencion", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
         End Try
         ' These are set on every call whatever the database holds, so screen or database edits to
