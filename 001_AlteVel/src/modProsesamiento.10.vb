@@ -234,6 +234,7 @@ Partial Module modProsesamiento
                 iPuertoTCP = oRegistrador.TCP
                 iClave = Val(oRegistrador.Clave)
                 sProceso = "Conexion con registrador"
+                regFPClock = False
                 ' Only type 2 opens a connection, through SetIPAddress plus OpenCommPort. Other
                 ' types do not assign regFPClock here.
                 Select Case oRegistrador.TipoComunicacion
@@ -390,10 +391,10 @@ Partial Module modProsesamiento
                     End If
                     'Borrado de las fichadas
                     sProceso = "Borrado de fichadas"
-                    ' Reader clocks always get their log cleared, whatever the system and clock
-                    ' Borrar flags say.
+                    ' Reader clocks get their log cleared whatever the system and clock Borrar
+                    ' flags say, unless the log could not be read.
                     If oRegistrador.EsLector = "S" Then
-                        bDescargaOK = True
+                        bDescargaOK = bDescargaOK Or iAllLogData = 0
                     Else
                         ' Clearing needs the system flag, the clock flag, a download with no save
                         ' errors and at least one record read.
@@ -468,7 +469,7 @@ Partial Module modProsesamiento
                         frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Es enrolador", "Buscando y descarcando huellas nuevas", 0)
                         If frmPrincipal.regFPClock.ReadAllUserID(iNumeroMaquina) Then
                             Dim iIdEnrollAnt As Integer = -1
-                            While frmPrincipal.regFPClock.GetAllUserID(iNumeroMaquina, iIDEnroll, iNumeroMaquina, iBackup, iPrivilegio, iHabilitado)
+                            While frmPrincipal.regFPClock.GetAllUserID(iNumeroMaquina, iIDEnroll, iEMaquina, iBackup, iPrivilegio, iHabilitado)
                                 ' Consecutive rows with the same enroll number are handled only
                                 ' once.
                                 If iIdEnrollAnt <> iIDEnroll Then
@@ -783,6 +784,7 @@ Partial Module modProsesamiento
                             '---------------------------
                             '1) Ubico los dedos y seteo la calidad con el valor sDatos(1)
                             sProceso = "procesar cmd alta huellas FP_CLOCK"
+                            iHuellasOK = 0
                             For iHuella = 0 To oPersona.HuellasFPVL.Count - 1
                                 Application.DoEvents()
                                 ' A stored template splits into 355 values plus a trailing empty
@@ -800,6 +802,7 @@ Partial Module modProsesamiento
                                     frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.HuellasFPVL.Item(iHuella).Dedo & " OK", 0)
                                     fGrabarLogAgente(oCNX, ">> Subiendo huella: " & " >> Dedo: " & oPersona.HuellasFPVL.Item(iHuella).Dedo & " OK", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
                                 Else
+                                    frmPrincipal.regFPClock.GetLastError(iErrorCmd)
                                     swLog.WriteLine(" >>>>>> Subiendo huella: " & oPersona.HuellasFPVL.Item(iHuella).Dedo & " ERROR: " & iErrorCmd & " " & fDescripcionErrorCode(iErrorCmd))
                                     frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.HuellasFPVL.Item(iHuella).Dedo & " Error: " & fDescripcionErrorCode(iErrorCmd), 1)
                                     fGrabarLogAgente(oCNX, ">> Subiendo huella: >> Dedo: " & oPersona.HuellasFPVL.Item(iHuella).Dedo & " Error: " & fDescripcionErrorCode(iErrorCmd), oComunicacionCFG.Estacion, oRegistrador.Descripcion)
@@ -952,6 +955,11 @@ dFinComandos:
             ' Closing and resetting the shared connection lets the next pass reopen it from a
             ' clean state.
             oCNX.ResetState()
+            oCNXCC.Close()
+            If pstFoto <> IntPtr.Zero Then
+                Marshal.FreeHGlobal(pstFoto)
+                pstFoto = IntPtr.Zero
+            End If
             Try
                 ' swSalida is Nothing when the failure came before any clock was processed. The
                 ' inner Try absorbs that case.
