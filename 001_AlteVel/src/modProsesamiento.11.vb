@@ -200,6 +200,7 @@ Partial Module modProsesamiento
                         swLog.WriteLine(" >>> No se pudo varificar  la clave de comunicacion.")
                         frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, "Error", " No se pudo verificar la clave de comunicacion", 1)
                         fGrabarLogAgente(oCNX, "No se puedo verificar la clave de comunicacion", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        oLector1.Close()
                         Continue While
 
                     Else
@@ -450,6 +451,8 @@ Partial Module modProsesamiento
 
                                         Else
                                             swLog.WriteLine(" >>>>>> Subiendo tarjeta ERROR (obteniendo Info usuario)")
+                                            CreditCardNumber = oPersona.Tarjeta
+                                            zkFingerprint.CardNumber(0) = CreditCardNumber
 
                                         End If
 
@@ -528,7 +531,7 @@ Partial Module modProsesamiento
                                             ' template. If that write fails, the template is not
                                             ' sent and is counted as a failure.
                                             If zkFingerprint.SSR_SetUserInfo(oNumeroEnrolador, oPersona.IDEnroll.ToString, oPersona.NombreCorto, Password, oPersona.PrivilegioReloj, True) Then
-                                                If zkFingerprint.SetUserTmpExStr(oNumeroEnrolador, oPersona.IDEnroll.ToString, huella, 1, sfingerTMP) = True Then
+                                                If zkFingerprint.SetUserTmpExStr(oNumeroEnrolador, oPersona.IDEnroll.ToString, oPersona.Huellas(huella).Dedo, 1, sfingerTMP) = True Then
                                                     cantidadFacesBW += 1
                                                     swLog.WriteLine(" >>>>>> Subiendo huella: " & oPersona.Huellas(huella).Dedo & " OK.")
                                                     frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.Huellas(huella).Dedo & " OK", 0)
@@ -631,9 +634,12 @@ Partial Module modProsesamiento
                         End If
 
                         If leerComando Then
-                            ' The delete filters only on id_lote. It removes every row of that
-                            ' lote, including later orden rows and rows for other clocks.
-                            oComando.CommandText = "delete from lote_agente where id_lote = " & idLoteActual
+                            ' The delete filters on id_lote, id_reloj and orden, so only the row
+                            ' just handled is removed.
+                            oComando.CommandText = "delete from lote_agente where id_lote = " & idLoteActual & " and id_reloj = ? and orden = ?"
+                            oComando.Parameters.Clear()
+                            oComando.Parameters.AddWithValue("@idReloj", oRegistrador.IDRegistrador)
+                            oComando.Parameters.AddWithValue("@orden", oLector1.Item("orden"))
                             oComando.ExecuteNonQuery()
                             swLog.WriteLine(" >>>>>> Comando borrado id_lote = " & idLoteActual)
                         Else
@@ -689,6 +695,11 @@ Partial Module modProsesamiento
             oLector.Close()
 
         Catch ex As Exception
+            Try
+                zkFingerprint.Disconnect()
+            Catch exDesc As Exception
+
+            End Try
             ' ErrCode may still hold the code from an earlier SDK call, so the log calls it only a
             ' possible clock error code.
             swLog.WriteLine(" Excepcion en rutina pProcesarComandos. Detalle:  " & ex.Message &
