@@ -167,6 +167,7 @@ Partial Module modProsesamiento
                     estadoComando = "Conexion con registrador"
 
                     frmPrincipal.regSBXPC.DotNET()
+                    conxFC = False
                     ' Only communication types 1 (serial, using puerto_serie and velocidad) and 2
                     ' (TCP) open a connection here.
                     If oRegistrador.TipoComunicacion = 1 Then
@@ -358,6 +359,7 @@ Partial Module modProsesamiento
                                     frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.HuellasFC(indiceHuella).Dedo & " OK", 0)
                                     fGrabarLogAgente(oCNX, ">> Subiendo huella: Dedo: " & oPersona.HuellasFC(indiceHuella).Dedo & " OK", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
                                 Else
+                                    frmPrincipal.regSBXPC.GetLastError(iError)
                                     LogSBXPC.WriteLine(" >>>>>> Subiendo huella: " & oPersona.HuellasFC(indiceHuella).Dedo & " ERROR: " & iError & " " & fDescripcionErrorCode(iError))
                                     frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.HuellasFC(indiceHuella).Dedo & " Error: " & fDescripcionErrorCode(iError), 1)
                                     fGrabarLogAgente(oCNX, ">> Subiendo huella: Dedo: " & oPersona.HuellasFC(indiceHuella).Dedo & " Error: " & fDescripcionErrorCode(iError), oComunicacionCFG.Estacion, oRegistrador.Descripcion)
@@ -411,13 +413,15 @@ Partial Module modProsesamiento
 
 siguiente:
 
-                        ' The delete is keyed on id_lote alone, so it removes every row of that
-                        ' batch, not only the current command. puedeBorrar is reset to True for
+                        ' The delete is keyed on id_lote, id_reloj and orden, so it removes only
+                        ' the current command. puedeBorrar is reset to True for
                         ' each command at the top of the loop.
                         If puedeBorrar Then
-                            cmdSBXPC2.CommandText = "delete from lote_agente where id_lote = ?"
+                            cmdSBXPC2.CommandText = "delete from lote_agente where id_lote = ? and id_reloj = ? and orden = ?"
                             cmdSBXPC2.Parameters.Clear()
                             cmdSBXPC2.Parameters.AddWithValue("@idLote", lote)
+                            cmdSBXPC2.Parameters.AddWithValue("@idReloj", oRegistrador.IDRegistrador)
+                            cmdSBXPC2.Parameters.AddWithValue("@orden", drdrSBXPC.Item("orden"))
                             cmdSBXPC2.ExecuteNonQuery()
                             LogSBXPC.WriteLine(" >>>>>> Comando borrado id_lote = " & lote)
                         Else
@@ -478,6 +482,14 @@ salirBucleSBXPC:
 
             ' Any exception abandons the remaining terminals for this call and leaves the shared
             ' connection closed and reset.
+            Try
+                frmPrincipal.regSBXPC.Disconnect()
+                If drdrSBXPC IsNot Nothing Then drdrSBXPC.Close()
+                If lrdrSBXPC IsNot Nothing Then lrdrSBXPC.Close()
+            Catch exCierre As Exception
+
+            End Try
+            gcHandleHuella.Free()
             cmdSBXPC.Cancel()
             oCNX.Close()
             oCNX.ResetState()
@@ -488,6 +500,7 @@ salirBucleSBXPC:
             LogSBXPC.WriteLine(Now & " - Fin proceso de comandos SBXP")
             frmPrincipal.pAgregarItmMonitoreo(Now(), "--", "--", "Fin proceso de comando FC", 0)
         End If
+        gcHandleHuella.Free()
         LogSBXPC.Close()
     End Sub
 End Module
