@@ -319,6 +319,7 @@ Partial Module modProsesamiento
                                 ' A template longer than 400800 bytes would make Marshal.Copy
                                 ' throw.
                                 Dim ptrImageData As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(400800)
+                                Try
 
                                 sArchivo2 = My.Application.Info.DirectoryPath & "\FOTOS\" & oPersona.IDPersona & ".jpg"
 
@@ -375,10 +376,12 @@ Partial Module modProsesamiento
                                     End If
                                 End If
 
+                                Finally
                                 If ptrImageData <> IntPtr.Zero Then
                                     Runtime.InteropServices.Marshal.FreeHGlobal(ptrImageData)
                                     ptrImageData = IntPtr.Zero
                                 End If
+                                End Try
 
                             End If
 
@@ -390,12 +393,13 @@ Partial Module modProsesamiento
 
                                 strDatosTmp = Split(oPersona.HuellasFPVL.Item(i).Tmp, "+")
                                 ' Only indexes 0 to 354 are filled, and index 355 of the 356-slot
-                                ' buffer stays 0. The buffer is never cleared, so an empty field
-                                ' keeps the value left by the previous finger. A template with
+                                ' buffer stays 0. An empty field is written as 0. A template with
                                 ' fewer than 355 fields throws.
                                 For i3 = 0 To 354
                                     If strDatosTmp(i3).Length > 0 Then
                                         glngEnrollPData2(i3) = CInt(strDatosTmp(i3))
+                                    Else
+                                        glngEnrollPData2(i3) = 0
                                     End If
                                 Next i3
 
@@ -472,10 +476,12 @@ Partial Module modProsesamiento
 finComando:
 
                         If baccesoComando = True Then
-                            ' The delete filters only on id_lote, so every row of that lote goes
-                            ' in one statement, for every orden and every terminal, while rs2 is
-                            ' still reading rows of the same lote.
-                            miCmd3.CommandText = "delete from lote_agente where id_lote = " & idLote
+                            ' The delete filters on id_lote, terminal and orden, so only the
+                            ' row of the command just processed goes.
+                            miCmd3.CommandText = "delete from lote_agente where id_lote = " & idLote & " and id_reloj = ? and orden = ?"
+                            miCmd3.Parameters.Clear()
+                            miCmd3.Parameters.AddWithValue("@idReloj", oRegistrador.IDRegistrador)
+                            miCmd3.Parameters.AddWithValue("@orden", rs2.Item("orden"))
                             miCmd3.ExecuteNonQuery()
                             streamResultadoGris.WriteLine(" >>>>>> Comando borrado id_lote = " & idLote)
                         Else
@@ -524,6 +530,11 @@ finComando:
             fEscribirExcepcion(ex.Message, "pProcesarComandosFP_Clock", strEstado)
             frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, "error", ex.Message, 1)
             fGrabarLogAgente(oCNX, "Error: " & ex.Message, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+            Try
+                frmPrincipal.regFPClock.EnableDevice(iMaquina, -1)
+                frmPrincipal.regFPClock.CloseCommPort()
+            Catch
+            End Try
 
         Finally
             miCmd.Cancel()
