@@ -4,7 +4,7 @@ Partial Module modProsesamiento
 
     Function fAsignarFichadas(ByVal fResultado As cResultado, ByVal bReproceso As Boolean, cnx As OleDbConnection) As List(Of cFichada)
         Dim comando As New OleDbCommand
-        Dim lector As OleDbDataReader
+        Dim lector As OleDbDataReader = Nothing
         Dim lFichadas As New List(Of cFichada)
         Dim fichada As cFichada
         Dim fDesde, fHasta As String
@@ -41,7 +41,7 @@ Partial Module modProsesamiento
             If fResultado.ExE = -9999 And fResultado.E1 = -9999 Then
                 bHacerWhile = False
             ElseIf fResultado.ExE = -9999 And fResultado.E1 <> -9999 _
-                    Or fResultado.E1 < fResultado.ExE And fResultado.E1 > -9999 Then
+                    Or fResultado.E1 <= fResultado.ExE And fResultado.E1 > -9999 Then
                 horaDesde = fResultado.E1
             ElseIf fResultado.ExE <> -9999 And fResultado.E1 = -9999 _
                     Or fResultado.ExE < fResultado.E1 And fResultado.ExE > -9999 Then
@@ -151,6 +151,8 @@ Partial Module modProsesamiento
                 ' After an error, the list is still returned with whatever rows were read, so the
                 ' caller cannot tell a failure from a short or empty result.
                 MessageBox.Show(ex.Message & ". Ultimo comando: " & comando.CommandText, "Funcion Asignacion de fichadas", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If lector IsNot Nothing AndAlso Not lector.IsClosed Then lector.Close()
             End Try
         End If
         Return lFichadas
@@ -160,7 +162,7 @@ Partial Module modProsesamiento
     Function fBuscarResultado(ByVal ID As Long, cnx As OleDbConnection) As cResultado
         Dim resultado As New cResultado
         Dim comando As New OleDbCommand
-        Dim lector As OleDbDataReader
+        Dim lector As OleDbDataReader = Nothing
 
         resultado.lConceptosExpo = New List(Of cConceptoExpo)
         ' This is initialized first so that columns that are NULL keep the values set by
@@ -261,6 +263,8 @@ Partial Module modProsesamiento
 
             ' After an error, the result is returned partly filled rather than as Nothing.
             MessageBox.Show(ex.Message & ". Ultimo comando: " & comando.CommandText, "Error en funcion fBuscarResultados.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        Finally
+            If lector IsNot Nothing AndAlso Not lector.IsClosed Then lector.Close()
         End Try
 
         Return resultado
