@@ -3,7 +3,7 @@ Partial Module modProsesamiento
     Function fCalcularAnormalidades(ByVal fResultado As cResultado, ByVal fPersona As persona, ByVal cnx As OleDb.OleDbConnection) As cResultado
         Dim Resultado As New cResultado
         Dim Comando2 As New OleDb.OleDbCommand
-        Dim Lector2 As OleDb.OleDbDataReader
+        Dim Lector2 As OleDb.OleDbDataReader = Nothing
         Dim fCategoria As New cCatergoria
 
 
@@ -35,6 +35,9 @@ Partial Module modProsesamiento
             Loop
             Lector2.Close()
         Catch ex As Exception
+            If Lector2 IsNot Nothing AndAlso Not Lector2.IsClosed Then
+                Lector2.Close()
+            End If
         End Try
         ' Every anomaly field is cleared first because later steps add to hTarde, hAnticipado and
         ' hAnormalidad4 instead of assigning them, and marks from an earlier pass would otherwise
@@ -432,11 +435,11 @@ NoCalculaAnormalidades:
             Resultado.justificacion4 = -1
         End If
 
+        Dim lector As OleDb.OleDbDataReader = Nothing
         Try
             If cnx.State = ConnectionState.Closed Then
                 cnx.Open()
             End If
-            Dim lector As OleDb.OleDbDataReader
             lector = comando.ExecuteReader
             Do While lector.Read()
                 If Resultado.AnorE1 <> "" And Resultado.justificacion1 < 0 Then
@@ -452,6 +455,9 @@ NoCalculaAnormalidades:
             lector.Close()
 
         Catch ex As Exception
+            If lector IsNot Nothing AndAlso Not lector.IsClosed Then
+                lector.Close()
+            End If
             MessageBox.Show(ex.Message, "Error en la rutina fAplicarNovedadJustificacion", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
