@@ -1021,13 +1021,12 @@ Partial Module modProsesamiento
                         End If
 
 
-                        If gResultado.PausaDescontar = "T" Then
+                        If gResultado.PausaDescontar = "T" And gResultado.PauT <> -9999 Then
                             If gResultado.hExtrasPosteriores > gResultado.PauT Then
                                 gResultado.hExtrasPosteriores -= gResultado.PauT
                             ElseIf gResultado.hSabadoIngles > gResultado.PauT Then
                                 gResultado.hSabadoIngles -= gResultado.PauT
                             End If
-                            gResultado.hExtrasPosteriores -= gResultado.PauT
                         End If
                         ' With "R", the pause is charged against these extras, and the Saturday
                         ' pause against hSabadoIngles.
