@@ -35,6 +35,7 @@ Partial Module modProsesamiento
                 idResultado = -1
                 fechereso = ""
                 idResultadoActual = -1
+                hoResRepetido = -1
                 Do While rs.Read()
                     Application.DoEvents()
                     idResultadoActual = rs("res_idpersona")
@@ -125,7 +126,7 @@ Partial Module modProsesamiento
 
                 ' When no window matched but the query returned rows, the punch goes to the
                 ' same-day record kept above, dated the punch day.
-                If idResultado < 0 And idResultadoActual > 0 Then
+                If idResultado < 0 And idResultadoActual > 0 And hoResRepetido > 0 Then
                     idResultado = hoResRepetido
                     fechereso = pProcesamiento.ListaFichadas(i).Fecha
                 End If
@@ -165,6 +166,9 @@ Partial Module modProsesamiento
                     pActualizarResultado(fAplicarNovedadesJustificacion(fCalcularAnormalidades(res, oPersona, CNX), CNX), CNX, False)
                 End If
             Catch ex As Exception
+                If rs IsNot Nothing AndAlso Not rs.IsClosed Then
+                    rs.Close()
+                End If
                 MessageBox.Show(ex.Message)
             End Try
         Next
@@ -308,9 +312,9 @@ Partial Module modProsesamiento
                     Case "A"
                         fResultado.hNormales += fResultado.hAusente
                         ResNoc = fCalcularNocturnidad(fResultado.E1, fResultado.S1, oAsistenciaCFG)
-                        ResNoc = fCalcularNocturnidad(fResultado.E2, fResultado.S2, oAsistenciaCFG)
+                        ResNoc += fCalcularNocturnidad(fResultado.E2, fResultado.S2, oAsistenciaCFG)
 
-                        fResultado.hNocturnasNormales = ResNoc
+                        fResultado.hNocturnasNormales += ResNoc
                         fResultado.hAusente = 0
                         fResultado.dAusente = 0
                         fResultado.hAnormalidad1 = 0
