@@ -198,6 +198,7 @@ Partial Module modProsesamiento
         Catch ex As Exception
             ' The last command text is shown with the error. For failures inside the row loop,
             ' that is still the select on resultados.
+            If readerWrk IsNot Nothing AndAlso Not readerWrk.IsClosed Then readerWrk.Close()
             System.Windows.Forms.MessageBox.Show(ex.Message & " " & cmdWrk.CommandText, "Rutina de reprocesamiento")
         End Try
     End Sub
