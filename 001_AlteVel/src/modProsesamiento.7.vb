@@ -192,7 +192,7 @@ Partial Module modProsesamiento
     Public Function fCargarConceptosExpo(ByVal oCNX As OleDb.OleDbConnection) As List(Of cConceptoExpo)
         Dim lRetorno As New List(Of cConceptoExpo)
         Dim oConceptosExpo As cConceptoExpo
-        Dim oReader As OleDb.OleDbDataReader
+        Dim oReader As OleDb.OleDbDataReader = Nothing
         Dim oCom As New OleDb.OleDbCommand
 
         lRetorno.Clear()
@@ -274,6 +274,7 @@ Partial Module modProsesamiento
             oReader.Close()
 
         Catch ex As Exception
+            If oReader IsNot Nothing AndAlso Not oReader.IsClosed Then oReader.Close()
             ' On error the list loaded so far is still returned, so it may be partial.
             MessageBox.Show("Error cargando lista de conceptos de exportacion. Detalle: " & ex.Message, "Rutina fCargarConceptosExpo", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
