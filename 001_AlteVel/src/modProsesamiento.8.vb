@@ -50,6 +50,7 @@ Namespace AlteVel
             Dim UserName As String = ""
             Dim XCardnumber As String = ""
             Dim XCardnumber2 As String = ""
+            Dim axCZKEM1 As zkemkeeper.CZKEM
 
             ' paso names the current step and is written out with any exception, so the log shows
             ' where the pass stopped.
@@ -154,7 +155,6 @@ Namespace AlteVel
                     Dim strTmp As String
                     Dim vFlag, rTmpLength As Integer
                     Dim saux As String
-                    Dim axCZKEM1 As zkemkeeper.CZKEM
 
                     Try
                         ' A name with no folder part is placed under the application folder,
@@ -217,6 +217,7 @@ Namespace AlteVel
                         oLog.WriteLine(" >>> No se pudo varificar  la clave de comunicacion.")
                         frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Error", " No se pudo verificar la clave de comunicacion", 1)
                         fGrabarLogAgente(oCNX, "No se puedo verificar la clave de comunicacion", oComunicacionCFG.Estacion, oRelog.Descripcion)
+                        oFichadaSalida.Close()
                     Else
                         paso = "Conexion con registrador"
                         ' 1 connects over serial and 2 over TCP/IP, with the address from ip_tcp
@@ -383,16 +384,15 @@ Namespace AlteVel
 
                                         frmPrincipal.lblComInfo.Text = oFichada.Numero & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & oFichada.Evento
                                         frmPrincipal.lblComInfo.Refresh()
-                                        ' CInt requires a numeric user id here and in the log line
-                                        ' below. The TFT user id is a string, and a non-numeric
-                                        ' one raises an exception that ends the pass through the
-                                        ' outer Catch.
-                                        frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Descargando", "Reg: " & Format(jj, "000") & " - " & Format(CInt(oFichada.Numero), "00000") & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, 0)
-                                        fGrabarLogAgente(oCNX, "Reg: " & Format(jj, "000") & " - " & Format(CInt(oFichada.Numero), "00000") & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, oComunicacionCFG.Estacion, oRelog.Descripcion)
+                                        ' The TFT user id is a string and may be non-numeric, so
+                                        ' here and in the log line below it is padded to five
+                                        ' characters instead of being converted.
+                                        frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Descargando", "Reg: " & Format(jj, "000") & " - " & CStr(oFichada.Numero).PadLeft(5, "0"c) & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, 0)
+                                        fGrabarLogAgente(oCNX, "Reg: " & Format(jj, "000") & " - " & CStr(oFichada.Numero).PadLeft(5, "0"c) & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, oComunicacionCFG.Estacion, oRelog.Descripcion)
 
                                         xFecha = Format(vDia, "00") & "/" & Format(vMes, "00") & "/" & Format(vAnio, "0000")
                                         oFichadaSalida.WriteLine(fFormatearFichadaSalida(oFichada, oComunicacionCFG.FormatoSalida))
-                                        oLog.WriteLine(" >>> " & Format(CInt(oFichada.Numero), "00000") & " " & xFecha & " " & fHoraIntStr(oFichada.Hora) & " " & Format(CInt(oFichada.Registrador), "00") & " " & oFichada.Evento)
+                                        oLog.WriteLine(" >>> " & CStr(oFichada.Numero).PadLeft(5, "0"c) & " " & xFecha & " " & fHoraIntStr(oFichada.Hora) & " " & Format(CInt(oFichada.Registrador), "00") & " " & oFichada.Evento)
                                         oFichada.id = 0
                                         If oFichada.id < 0 Then
                                             kk = kk + 1
@@ -536,11 +536,17 @@ Namespace AlteVel
                                 frmPrincipal.lblComInfo.Text = "Reloj " & oRelog.Descripcion
                                 frmPrincipal.lblComEstado.Refresh()
                                 frmPrincipal.lblComInfo.Refresh()
-                                axCZKEM1.ClearGLog(rMachine)
-                                x = 0
-                                oLog.WriteLine(" >>> Borrado de registraciones OK")
-                                frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Borrando", "Registraciones borradas con exito", 0)
-                                fGrabarLogAgente(oCNX, "Registraciones borradas con exito", oComunicacionCFG.Estacion, oRelog.Descripcion)
+                                If axCZKEM1.ClearGLog(rMachine) Then
+                                    x = 0
+                                    oLog.WriteLine(" >>> Borrado de registraciones OK")
+                                    frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Borrando", "Registraciones borradas con exito", 0)
+                                    fGrabarLogAgente(oCNX, "Registraciones borradas con exito", oComunicacionCFG.Estacion, oRelog.Descripcion)
+                                Else
+                                    axCZKEM1.GetLastError(vErrorReloj)
+                                    oLog.WriteLine(" >>> No se borran las registraciones. Error: " & vErrorReloj)
+                                    frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Borrando", "No se borran las registraciones. Error: " & vErrorReloj, 1)
+                                    fGrabarLogAgente(oCNX, "No se borran las registraciones. Error: " & vErrorReloj, oComunicacionCFG.Estacion, oRelog.Descripcion)
+                                End If
                                 axCZKEM1.EnableDevice(rMachine, True)
 
                             Else
@@ -588,6 +594,7 @@ Namespace AlteVel
                                 fGrabarLogAgente(oCNX, "Es enrolador: Buscando y descargando huellas nuevas", oComunicacionCFG.Estacion, oRelog.Descripcion)
                                 If oRelog.Modelo = 8 Then
 
+                                    axCZKEM1.ReadAllUserID(rMachine)
                                     Do While (axCZKEM1.GetAllUserInfo(rMachine, rEnrollNumber, UserName, XCardnumber, Uprivilage, Uenabled))
                                         ' An IDPersona of zero or less is treated as not found,
                                         ' and that user is skipped.
@@ -631,6 +638,7 @@ Namespace AlteVel
                                         End If
                                     Loop
                                 ElseIf oRelog.Modelo = 7 Then
+                                    axCZKEM1.ReadAllUserID(rMachine)
                                     Do While (axCZKEM1.SSR_GetAllUserInfo(rMachine, rEnrollNumber, UserName, XCardnumber, Uprivilage, Uenabled))
                                         oPersona = fBuscarPersonaIdEnroll(rEnrollNumber, oCNX, oSistemaCFG)
                                         If oPersona.IDPersona > 0 Then
@@ -958,7 +966,7 @@ Namespace AlteVel
                                                     ' The user record is written again before every
                                                     ' template. If that write fails, the template is not
                                                     ' sent and counts as a failed fingerprint.
-                                                    If (axCZKEM1.SSR_SetUserInfo(rMachine, oPersona.IDEnroll.ToString, oPersona.NombreCorto, XCardnumber, oPersona.PrivilegioReloj, True)) Then
+                                                    If (axCZKEM1.SSR_SetUserInfo(rMachine, oPersona.IDEnroll.ToString, oPersona.NombreCorto, oPersona.ClaveReloj, oPersona.PrivilegioReloj, True)) Then
                                                         If (axCZKEM1.SetUserTmpExStr(rMachine, oPersona.IDEnroll.ToString, oPersona.Huellas.Item(ix).Dedo, 1, strTmp)) Then
                                                             ci = ci + 1
                                                             oLog.WriteLine(" >>>>>> Subiendo huella: " & oPersona.Huellas.Item(ix).Dedo & " OK.")
@@ -1064,12 +1072,15 @@ siguienteRegistroLecturaLote:
                                 paso = "Procesar comandos - borrando comando procesado"
                                 'borra el comando del agente de la base de la estacion de trabajo
                                 If loteOk Then
-                                    ' The delete matches id_lote only, so any other queued rows
-                                    ' that share this id_lote are removed with it, even ones not
-                                    ' yet processed. Commands left with loteOk False stay queued
+                                    ' The delete matches id_lote, id_reloj and orden, so only this
+                                    ' row is removed and other queued rows of the same id_lote remain.
+                                    ' Commands left with loteOk False stay queued
                                     ' and are tried again on the next pass.
-                                    cmdCNX.CommandText = "delete from lote_agente where id_lote = " & pident
+                                    cmdCNX.CommandText = "delete from lote_agente where id_lote = " & pident & " and id_reloj = ? and orden = ?"
+                                    cmdCNX.Parameters.AddWithValue("@idReloj", oRelog.IDRegistrador)
+                                    cmdCNX.Parameters.AddWithValue("@orden", drLoteAgente.Item("orden"))
                                     cmdCNX.ExecuteNonQuery()
+                                    cmdCNX.Parameters.Clear()
                                     oLog.WriteLine(" >>>>>> Comando borrado id_lote = " & pident)
                                     cf = cf + 1
                                 Else
@@ -1175,8 +1186,10 @@ siguienteRegistroLecturaLote:
                 ' Any exception ends the pass for all remaining terminals. x1 is the last code
                 ' fetched by GetLastError in the command section, or 0 when none was fetched. The
                 ' log is closed here because Exit Sub skips the normal Close at the end.
-                oLog.WriteLine(" Excepcion en rutina pLeerReloj. Detalle:  " & ex.Message & ". Estado de la rutina: " & paso & ", posible codigo error del reloj: " & x1 & ", CMD: " & cmdReloj.CommandText)
-                oLog.Close()
+                If oLog IsNot Nothing Then
+                    oLog.WriteLine(" Excepcion en rutina pLeerReloj. Detalle:  " & ex.Message & ". Estado de la rutina: " & paso & ", posible codigo error del reloj: " & x1 & ", CMD: " & cmdReloj.CommandText)
+                    oLog.Close()
+                End If
 
                 'guardar en db_control
                 fEscribirExcepcion(ex.Message, "pLeerRelojes", paso)
@@ -1191,6 +1204,15 @@ siguienteRegistroLecturaLote:
                     ' errors here are ignored.
                     oFichadaSalida.Close()
                 Catch ex2 As Exception
+                End Try
+                Try
+                    If drLoteAgente IsNot Nothing Then drLoteAgente.Close()
+                    cnxCCL.Close()
+                Catch ex3 As Exception
+                End Try
+                Try
+                    If axCZKEM1 IsNot Nothing Then axCZKEM1.Disconnect()
+                Catch ex4 As Exception
                 End Try
                 Exit Sub
             End Try

@@ -179,6 +179,10 @@ Namespace zkemkeeper
 
         '---------------- users
 
+        Public Function ReadAllUserID(ByVal dwMachineNumber As Integer) As Boolean
+            Return oReloj.LeerUsuarios()
+        End Function
+
         Public Function GetAllUserInfo(ByVal dwMachineNumber As Integer, ByRef dwEnrollNumber As Integer, ByRef Name As String,
                                        ByRef Password As String, ByRef Privilege As Integer, ByRef Enabled As Boolean) As Boolean
             Dim sId As String = ""

@@ -30,8 +30,8 @@
 '        DeviceStatus:<n>. A key not in the file answers "" or 0.
 ' The file is read when the program connects, and every change is written back to it at once,
 ' in the order DATO, TIME, USER, FP, FACE, LOG. Downloads walk the records in file order from
-' the first (again after each ReadAll... call): at the end the Get... call answers False and the
-' next one starts over. Reading an empty list, or a user or template that is not there, answers
+' the first, only after a Read... call (ReadAllUserID, ReadAllGLogData...): before it the Get...
+' call answers False; at the end it answers False and the next one starts over. Reading an empty list, or a user or template that is not there, answers
 ' False with error 0; any call while not connected, or connecting to an absent clock, answers
 ' False with error -1.
 Imports System.Collections.Generic
@@ -131,8 +131,8 @@ Namespace Dispositivos
                 End Select
             Next
             sArchivo = s
-            iProximaFichada = 0
-            iProximoUsuario = 0
+            iProximaFichada = -1
+            iProximoUsuario = -1
             Return True
         End Function
 
@@ -261,11 +261,11 @@ Namespace Dispositivos
             Return True
         End Function
 
-        ''' <summary>The next item of a walk of lista, or Nothing (error 0) at the end, where the walk starts over.</summary>
+        ''' <summary>The next item of a walk of lista, or Nothing (error 0) before a walk starts and at the end, where it starts over.</summary>
         Public Function Siguiente(Of T As Class)(ByVal lista As List(Of T), ByRef proximo As Integer) As T
             If Not Conectado() Then Return Nothing
-            If proximo >= lista.Count Then
-                proximo = 0
+            If proximo < 0 OrElse proximo >= lista.Count Then
+                If proximo >= 0 Then proximo = 0
                 UltimoError = cERROR_SIN_DATO
                 Return Nothing
             End If
