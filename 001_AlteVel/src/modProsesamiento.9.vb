@@ -228,7 +228,7 @@ Partial Module modProsesamiento
                 ' within the same second share one file. Any other format appends to the clock's
                 ' configured archivo_reg.
                 If oComunicacionCFG.FormatoSalida = "S" Then
-                    sArchivoSalida = My.Application.Info.DirectoryPath & "\AR_2011_" & Format(Now(), "yyyyMMdd") & "_" & Format(Now(), "hhmmss") & ".txt"
+                    sArchivoSalida = My.Application.Info.DirectoryPath & "\AR_2011_" & Format(Now(), "yyyyMMdd") & "_" & Format(Now(), "HHmmss") & ".txt"
                 ElseIf oComunicacionCFG.FormatoSalida = "F" Then
                     sArchivoSalida = My.Application.Info.DirectoryPath & "\CRONOS_OUT_" & Format(Now(), "yyyyMMdd") & Format(Now(), "HHmmss") & ".txt"
                 Else
@@ -291,6 +291,7 @@ Partial Module modProsesamiento
                 frmPrincipal.regSBXPC.DotNET()
 
                 ' Only communication types 1 (serial) and 2 (TCP/IP) attempt a connection.
+                bRet = False
                 If oRegistrador.TipoComunicacion = 1 Then
                     bRet = frmPrincipal.regSBXPC.ConnectSerial(iNumero, iPuerto, iBaud)
                 ElseIf oRegistrador.TipoComunicacion = 2 Then
@@ -511,8 +512,9 @@ Partial Module modProsesamiento
                                     End If
                                 End If
                             Else
-                                ' Nothing was read and the clock reports 0 punches, so there is
-                                ' nothing to clear.
+                                ' Nothing was read, so the clock is not cleared. When it reports
+                                ' 0 punches there is nothing to clear.
+                                Success = False
                                 If iCantFichadas = 0 Then
                                     Success = False
                                     sMensaje = "Reloj sin registraciones"
@@ -540,13 +542,20 @@ Partial Module modProsesamiento
                         ' The device is switched off with 0 while its log is emptied, then
                         ' switched back on with -1.
                         frmPrincipal.regSBXPC.EnableDevice(iNumero, 0)
-                        frmPrincipal.regSBXPC.EmptyGeneralLogData(iNumero)
+                        Success = frmPrincipal.regSBXPC.EmptyGeneralLogData(iNumero)
                         frmPrincipal.regSBXPC.EnableDevice(iNumero, -1)
 
-                        iCantFichadas = 0
-                        swLog.WriteLine(" >>> Borrado de registraciones OK")
-                        frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "Registraciones borradas con exito", 0)
-                        fGrabarLogAgente(oCNX, "Borrando: " & "Registraciones borradas con exito", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        If Success = True Then
+                            iCantFichadas = 0
+                            swLog.WriteLine(" >>> Borrado de registraciones OK")
+                            frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "Registraciones borradas con exito", 0)
+                            fGrabarLogAgente(oCNX, "Borrando: " & "Registraciones borradas con exito", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        Else
+                            frmPrincipal.regSBXPC.GetLastError(iErrorCode)
+                            swLog.WriteLine(" >>> Error borrando registraciones. Error: " & iErrorCode)
+                            frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se pudieron borrar las registraciones. Error: " & iErrorCode, 1)
+                            fGrabarLogAgente(oCNX, "Borrando: " & "No se pudieron borrar las registraciones. Error: " & iErrorCode, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        End If
                     Else
                         swLog.WriteLine(" >>> No se borran las registraciones. " & sMensaje)
                         frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se borran las registraciones. " & sMensaje, 2)
@@ -783,6 +792,7 @@ Partial Module modProsesamiento
                             If oPersona.Tarjeta > 0 Then
                                 sEvento = "alta tarjeta SBXPC tarjeta"
                                 MachineCardNumber = oPersona.Tarjeta
+                                tarjeta = MachineCardNumber
 
                                 If (True = frmPrincipal.regSBXPC.SetEnrollData1(iNumero, oPersona.IDEnroll, 11, MachinePrivilege, pVar, MachineCardNumber)) Then
                                     frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, ">> Subiendo tarjeta", "Tarjeta: " & tarjeta & " OK", 0)
@@ -797,11 +807,14 @@ Partial Module modProsesamiento
                         End If
 
 proximo_comando:
-                        ' The delete filters only by id_lote, so one successful command removes
-                        ' every row of that lote from lote_agente.
+                        ' The delete filters by id_lote, id_reloj and orden, so one successful
+                        ' command removes only its own row from lote_agente.
                         If bOkRegistro Then
-                            cmd.CommandText = "delete from lote_agente where id_lote = " & idLote
+                            cmd.CommandText = "delete from lote_agente where id_lote = " & idLote & " and id_reloj = ? and orden = ?"
+                            cmd.Parameters.AddWithValue("@idReloj", oRegistrador.IDRegistrador)
+                            cmd.Parameters.AddWithValue("@orden", driCmd("orden"))
                             cmd.ExecuteNonQuery()
+                            cmd.Parameters.Clear()
                             swLog.WriteLine(" >>>>>> Comando borrado id_lote = " & idLote)
                         Else
                             swLog.WriteLine(" >>>>>> No se borra el comando.")
@@ -918,10 +931,17 @@ proximo_comando:
                 sw.Close()
             Catch exx As Exception
             End Try
+            Try
+                If driCmd IsNot Nothing Then driCmd.Close()
+                oCnxCronos.Close()
+            Catch exx As Exception
+            End Try
+            gch.Free()
             Exit Sub
         End Try
         ' On the normal path the log writer is closed only after all clocks are done.
         swLog.Close()
+        gch.Free()
     End Sub
 
 
