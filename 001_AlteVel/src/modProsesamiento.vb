@@ -113,10 +113,10 @@ MBR:
 
             rsLocal = cmdLocal.ExecuteReader
             While rsLocal.Read
-                ' The query always returns one row. On an empty table the value is NULL, the
-                ' string assignment throws, the catch swallows it, and "sinProceso" is kept. Any
+                ' The query always returns one row. On an empty table the value is NULL, nothing
+                ' is assigned, and "sinProceso" is kept. Any
                 ' other error also returns the sentinel.
-                sRetorno = rsLocal("maxfecha")
+                If IsDBNull(rsLocal("maxfecha")) = False Then : sRetorno = rsLocal("maxfecha") : End If
             End While
             rsLocal.Close()
 
@@ -148,7 +148,7 @@ MBR:
                 Application.DoEvents()
                 ' Only punches with fichada_estado = 'N' count. With none, MIN is NULL and
                 ' "sinFichadas" is returned in the same way.
-                sRetorno = rsLocal("minfecha")
+                If IsDBNull(rsLocal("minfecha")) = False Then : sRetorno = rsLocal("minfecha") : End If
             End While
 
             rsLocal.Close()
