@@ -100,7 +100,7 @@ reintentar:
                             ' 1440, or rows on the punch day from 0 to the punch time. For
                             ' example, a 10-minute window before a punch at minute 5 starts at
                             ' minute 1435 of the previous day.
-                            oCmd.CommandText = "select * from fichadas where ((fichada_fecha >= ? and fichada_hora >= " & minutosDuplicado & " and " _
+                            oCmd.CommandText = "select * from fichadas where ((fichada_fecha = ? and fichada_hora >= " & minutosDuplicado & " and " _
                             & " fichada_hora <= 1440 ) or (fichada_fecha = ? and fichada_hora <= " & CLng(regFichada.Hora) & " and " _
                             & " fichada_hora >= 0)) and (fichada_numero = ? or fichada_numero = ?)"
                             ' OLE DB binds ? placeholders by position, not by name, so the
