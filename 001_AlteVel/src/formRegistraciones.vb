@@ -19,10 +19,8 @@ Public Class formRegistraciones
             .Text = "Fecha"
         End With
         Dim stringFechaActual As String
-        ' Now is turned into text by the current culture, and the slices assume dd/MM/yyyy order:
-        ' characters 7-10, 4-5 and 1-2 give yyyymmdd, the text form fichada_fecha is compared
-        ' with.
-        stringFechaActual = Mid(Now, 7, 4) & Mid(Now, 4, 2) & Mid(Now, 1, 2)
+        ' Today as yyyymmdd, the text form fichada_fecha is compared with.
+        stringFechaActual = Format(Now, "yyyyMMdd")
         txtBuscar.Text = Mid(Now, 1, 10)
         ' yyyymmdd text sorts the same as the date, so ">=" lists punches from today onward,
         ' newest first.

@@ -25,9 +25,8 @@ Partial Public Class frmPrincipal
         Dim grabadosErroneos As Integer
         Dim archivoLog As String
         Dim dlg As New OpenFileDialog
-        ' The backup name takes fixed character positions from Now's text and assumes the layout
-        ' dd/MM/yyyy HH:mm. The result is "bk" followed by yyyyMMddHHmm and ".txt".
-        archivoLog = My.Application.Info.DirectoryPath & "\" & oSistemaCFG.dirLog & "\bk" & Mid(Now, 7, 4) & Mid(Now, 4, 2) & Mid(Now, 1, 2) & Mid(Now, 12, 2) & Mid(Now, 15, 2) & ".txt"
+        ' The backup name is "bk" followed by yyyyMMddHHmm and ".txt".
+        archivoLog = My.Application.Info.DirectoryPath & "\" & oSistemaCFG.dirLog & "\bk" & Format(Now, "yyyyMMddHHmm") & ".txt"
 
 
         lblComEstado.Visible = True

@@ -133,7 +133,7 @@ Partial Module modProsesamiento
             End If
         End If
         '   Fin del calculo de la segunda anormalidad
-        Dim DiaActual As String = Mid(Now, 7, 4) & Mid(Now, 4, 2) & Mid(Now, 1, 2)   '' Dia actual AAAAMMDD
+        Dim DiaActual As String = Format(Now, "yyyyMMdd")   '' Dia actual AAAAMMDD
         ' Positions 12 to 16 of the formatted text hold HH:mm, converted to the same scale as the
         ' schedule times.
         Dim HoraActual As Integer = Funciones.fHoraStrInt(Mid(Format(Now, "dd/MM/aaaa HH:mm"), 12, 5))    '' Hora actual en formato numerico

@@ -402,7 +402,7 @@ cError:
         auxResultado.idHorario = fHorario.idHorario
         auxResultado.Calculo = fHorario.Calculo
         ' Fecha is stored as yyyymmdd text, the format fBuscarFechaUltimoProceso reads back.
-        auxResultado.Fecha = Mid(dFecha, 7, 4) + Mid(dFecha, 4, 2) + Mid(dFecha, 1, 2)
+        auxResultado.Fecha = Format(dFecha, "yyyyMMdd")
         auxResultado.idPersona = fPersona.IDPersona
         auxResultado.PausaDescontar = fHorario.PausaDdescontar
         auxResultado.PausaPagaExtras = fHorario.PausaPagaExtras
