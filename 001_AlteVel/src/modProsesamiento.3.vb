@@ -378,7 +378,7 @@ Partial Module modProsesamiento
                         ' hPausa keeps the whole pause; only the part over PauT goes to
                         ' hPausaExceso and hAnormalidad4, so 75 minutes against PauT = 60 record
                         ' 15.
-                        If Resultado.hPausa > Resultado.PauT And fCategoria.ControlPausa = "S" Then
+                        If Resultado.hPausa > Resultado.PauT And Resultado.PauT <> -9999 And fCategoria.ControlPausa = "S" Then
                             Resultado.AnorS2 = "E"
                             Resultado.vPausaExceso = 1
                             Resultado.hPausaExceso = Resultado.hPausa - Resultado.PauT
