@@ -79,7 +79,7 @@ Partial Module modProsesamiento
                                 ixE1 = rs("res_exe")
                             ElseIf rs("res_e1") <> -9999 And rs("res_exe") = -9999 And rs("res_e1") < 0 Then
                                 ixE1 = rs("res_e1")
-                            ElseIf rs("res_e1") <> -9999 And rs("res_exe") <> -9999 And rs("res_e1") < rs("res_exe") And rs("res_e1") < 0 Then
+                            ElseIf rs("res_e1") <> -9999 And rs("res_exe") <> -9999 And rs("res_e1") <= rs("res_exe") And rs("res_e1") < 0 Then
                                 ixE1 = rs("res_e1")
                             End If
                             If ixE1 <> -9999 And ixE1 < 0 Then
