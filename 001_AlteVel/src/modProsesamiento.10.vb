@@ -859,9 +859,12 @@ dFinComandos:
                         sProceso = "borrado de comando procesado"
                         'Borro el comando
                         If bGrabarArchivo = True Then
-                            ' Deleting by id_lote removes every row of that batch, not only the
-                            ' row just processed.
-                            oCmdFichadas.CommandText = "delete from lote_agente where id_lote = " & lIdLote
+                            ' Deleting by id_lote, id_reloj and orden removes only the row just
+                            ' processed.
+                            oCmdFichadas.CommandText = "delete from lote_agente where id_lote = " & lIdLote & " and id_reloj = ? and orden = ?"
+                            oCmdFichadas.Parameters.Clear()
+                            oCmdFichadas.Parameters.AddWithValue("@idReloj", oRegistrador.IDRegistrador)
+                            oCmdFichadas.Parameters.AddWithValue("@orden", oRdrComandos("orden"))
                             oCmdFichadas.ExecuteNonQuery()
                             swLog.WriteLine(" >>>>>> Comando borrado id_lote = " & lIdLote)
                         Else
