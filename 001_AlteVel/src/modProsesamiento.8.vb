@@ -482,12 +482,12 @@ Namespace AlteVel
                             paso = "Borrado de fichadas"
 
                             ' Clearing is decided here. A reader terminal (EsLector "S") is
-                            ' cleared whenever it connected, whatever happened while reading and
+                            ' cleared whenever its log was read or it reported no records,
                             ' whatever the Borrar settings say, because the read loop never stores
                             ' its punches in the database. Any other terminal needs rDll still
                             ' True, meaning no read, store or FTP failure earlier in this pass.
                             If oRelog.EsLector = "S" Then
-                                rDll = True
+                                rDll = rDll Or x = 0
                             ElseIf rDll Then
                                 ' Both the system-wide switch and the terminal's
                                 ' borrar_al_descargar must be on. When both checks below match,

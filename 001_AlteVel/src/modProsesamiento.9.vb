@@ -487,10 +487,10 @@ Partial Module modProsesamiento
                     End If
 
                     sEvento = "Borrado de fichadas"
-                    ' A reader clock is always cleared, whatever happened during the download,
-                    ' because its punches never go to the database or FTP.
+                    ' A reader clock is cleared when its log was read or it reported no punches,
+                    ' whatever else happened, because its punches never go to the database or FTP.
                     If oRegistrador.EsLector = "S" Then
-                        Success = True
+                        Success = Success Or iCantFichadas = 0
                     Else
                         If oComunicacionCFG.Borrar = True And oRegistrador.Borrar = True Then
                             ' Clearing also needs at least one punch read in this pass. Success
