@@ -410,8 +410,8 @@ Partial Module modProsesamiento
                                     End If
                                 End If
                             Else
+                                bDescargaOK = False
                                 If iAllLogData = 0 Then
-                                    bDescargaOK = False
                                     oFechaDuplicado = "Reloj sin registraciones"
                                 End If
                             End If

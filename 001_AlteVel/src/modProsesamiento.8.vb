@@ -507,10 +507,9 @@ Namespace AlteVel
                                             End If
                                         End If
                                     Else
-                                        ' With nothing read, clearing is refused only when the
-                                        ' terminal also reported zero records. If x is above zero
-                                        ' and the loop returned nothing, rDll keeps its earlier
-                                        ' value.
+                                        ' With nothing read, clearing is refused; a terminal that
+                                        ' also reported zero records is logged as empty.
+                                        rDll = False
                                         If x = 0 Then
                                             rDll = False
                                             Motivo_Falla = "Reloj sin registraciones"
