@@ -435,12 +435,18 @@ Partial Module modProsesamiento
                         ' The clock is disabled while its log is emptied so no punch is taken
                         ' mid-erase. EnableDevice with -1 turns it back on and must always follow.
                         frmPrincipal.regFPClock.EnableDevice(iNumeroMaquina, 0)
-                        frmPrincipal.regFPClock.EmptyGeneralLogData(iNumeroMaquina)
+                        bDescargaOK = frmPrincipal.regFPClock.EmptyGeneralLogData(iNumeroMaquina)
                         frmPrincipal.regFPClock.EnableDevice(iNumeroMaquina, -1)
-                        iAllLogData = 0
-                        swLog.WriteLine(" >>> Borrado de registraciones OK")
-                        frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "Registraciones borradas con exito", 0)
-                        fGrabarLogAgente(oCNX, "Borrando ... Registraciones borradas con exito", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        If bDescargaOK Then
+                            iAllLogData = 0
+                            swLog.WriteLine(" >>> Borrado de registraciones OK")
+                            frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "Registraciones borradas con exito", 0)
+                            fGrabarLogAgente(oCNX, "Borrando ... Registraciones borradas con exito", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        Else
+                            frmPrincipal.regFPClock.GetLastError(iError)
+                            swLog.WriteLine(" >>> Error borrando registraciones. Error: " & iError)
+                            frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se pudieron borrar las registraciones. Error: " & iError, 1)
+                        End If
                     Else
                         swLog.WriteLine(" >>> No se borran las registraciones. " & oFechaDuplicado)
                         frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se borran las registraciones. " & oFechaDuplicado, 2)
