@@ -182,7 +182,7 @@ Partial Module modProsesamiento
 
                 'Defino el nombre del archivo en el que voy a grabar la salida
                 If oComunicacionCFG.FormatoSalida = "S" Then
-                    sArchivoSalida = My.Application.Info.DirectoryPath & "\AR_2011_" & Format(Now, "yyyyMMdd") & "_" & Format(Now, "hhmmss") & ".txt"
+                    sArchivoSalida = My.Application.Info.DirectoryPath & "\AR_2011_" & Format(Now, "yyyyMMdd") & "_" & Format(Now, "HHmmss") & ".txt"
                 ElseIf oComunicacionCFG.FormatoSalida = "F" Then
                     sArchivoSalida = My.Application.Info.DirectoryPath & "\CRONOS_OUT_" & Format(Now, "yyyyMMdd") & Format(Now, "HHmmss") & ".txt"
                 Else

@@ -141,11 +141,11 @@ Namespace AlteVel
                     'formato de salida archivos
                     If oComunicacionCFG.FormatoSalida = "S" Then
                         ' FormatoSalida "S" and "F" create a new timestamped file for each
-                        ' terminal on each pass. "S" uses the 12-hour hh pattern, while "F" uses
-                        ' the 24-hour HH pattern. Any other value appends to the terminal's
-                        ' archivo_reg, so that file, and each FTP upload of it, keeps growing
+                        ' terminal on each pass, named with the 24-hour HH pattern. Any other
+                        ' value appends to the terminal's archivo_reg, so that file, and each
+                        ' FTP upload of it, keeps growing
                         ' across passes until the size check below rotates it.
-                        vArchivo = My.Application.Info.DirectoryPath & "\AR_2011_" & Format(Now, "yyyyMMdd") & "_" & Format(Now, "hhmmss") & ".txt"
+                        vArchivo = My.Application.Info.DirectoryPath & "\AR_2011_" & Format(Now, "yyyyMMdd") & "_" & Format(Now, "HHmmss") & ".txt"
                     ElseIf oComunicacionCFG.FormatoSalida = "F" Then
                         vArchivo = My.Application.Info.DirectoryPath & "\CRONOS_OUT_" & Format(Now, "yyyyMMdd") & Format(Now, "HHmmss") & ".txt"
                     Else
