@@ -909,6 +909,8 @@ Namespace AlteVel
                                                     axCZKEM1(0) = ValorCampo
                                                 Else
                                                     oLog.WriteLine(" >>>>>> Subiendo tarjeta ERROR (obteniendo Info usuario)")
+                                                    ValorCampo = oPersona.Tarjeta
+                                                    axCZKEM1(0) = ValorCampo
                                                 End If
 
 
