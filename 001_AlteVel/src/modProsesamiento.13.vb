@@ -410,6 +410,7 @@ Partial Module modProsesamiento
                                     frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.HuellasFPVL.Item(i).Dedo & " OK")
                                     fGrabarLogAgente(oCNX, ">> Subiendo huella: " & " >> Dedo: " & oPersona.HuellasFPVL.Item(i).Dedo & " OK", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
                                 Else
+                                    frmPrincipal.regFPClock.GetLastError(iResult)
                                     streamResultadoGris.WriteLine(" >>>>>> Subiendo huella: " & oPersona.HuellasFPVL.Item(i).Dedo & " ERROR: " & iResult & " " & fDescripcionErrorCode(iResult))
                                     frmPrincipal.pAgregarItmMonitoreo(Now(), oRegistrador.Descripcion, ">> Subiendo huella", " >> Dedo: " & oPersona.HuellasFPVL.Item(i).Dedo & " Error: " & fDescripcionErrorCode(iResult), 1)
                                     fGrabarLogAgente(oCNX, ">> Subiendo huella: >> Dedo: " & oPersona.HuellasFPVL.Item(i).Dedo & " Error: " & fDescripcionErrorCode(iResult), oComunicacionCFG.Estacion, oRegistrador.Descripcion)
