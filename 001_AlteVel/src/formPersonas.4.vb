@@ -294,7 +294,7 @@ Partial Public Class formPersonas
                 sPasoCodigo = "subir rostro SBXPC"
                 Try
                   ' The FC face is sent only when it has exactly 6917 values. Tokens are split on
-                  ' "+", and an empty token leaves the previous value in that slot. Fewer than
+                  ' "+", and an empty token writes 0 in that slot. Fewer than
                   ' 6917 tokens raises IndexOutOfRangeException, which the Catch below logs
                   ' without stopping the person.
                   If oPersona.iFacelenFC = 6917 Then
@@ -303,6 +303,8 @@ Partial Public Class formPersonas
                     For v1 = 0 To 6917 - 1
                       If TemplatesHuellasStr(v1).Length > 0 Then
                         TmpBufferMexico(v1) = TemplatesHuellasStr(v1)
+                      Else
+                        TmpBufferMexico(v1) = 0
                       End If
                     Next
 
@@ -482,6 +484,8 @@ Partial Public Class formPersonas
                     For v1 = 0 To 354 - 1
                       If TemplatesHuellasStr(v1).Length > 0 Then
                         TmpBufferMexico(v1) = TemplatesHuellasStr(v1)
+                      Else
+                        TmpBufferMexico(v1) = 0
                       End If
                     Next
 
@@ -508,11 +512,12 @@ Partial Public Class formPersonas
                 For i = 0 To oPersona.HuellasFPVL.Count - 1   'ciclo de huellas FPVL
                   TemplatesHuellasStr = Split(oPersona.HuellasFPVL(i).tmp, "+")
 
-                  ' The first 355 tokens go into the 356-slot buffer. Slots are overwritten in
-                  ' place, so an empty token keeps the value from the previous template or person.
+                  ' The first 355 tokens go into the 356-slot buffer, and an empty token writes 0.
                   For v1 = 0 To 355 - 1
                     If TemplatesHuellasStr(v1).Length > 0 Then
                       TmpBufferVenezuela(v1) = TemplatesHuellasStr(v1)
+                    Else
+                      TmpBufferVenezuela(v1) = 0
                     End If
                   Next
 

@@ -799,6 +799,8 @@ Partial Module modProsesamiento
                                 For iPos = 0 To 354
                                     If asTmp(iPos).Length > 0 Then
                                         iDedos(iPos) = asTmp(iPos)
+                                    Else
+                                        iDedos(iPos) = 0
                                     End If
                                 Next
                                 pmsg = New VariantWrapper(iDedos)

@@ -316,6 +316,8 @@ Partial Module modProsesamiento
                                 For posHuella = 0 To 6916
                                     If Not arrHuellaDecod(posHuella).Length = 0 Then
                                         arrHuella(posHuella) = arrHuellaDecod(posHuella)
+                                    Else
+                                        arrHuella(posHuella) = 0
                                     End If
                                 Next
 
@@ -343,13 +345,15 @@ Partial Module modProsesamiento
                                 System.Windows.Forms.Application.DoEvents()
 
                                 arrHuellaDecod = Split(oPersona.HuellasFC(indiceHuella).Tmp, "+")
-                                ' Only the first 354 slots are rewritten, and an empty field skips
-                                ' its slot. Any slot beyond or skipped keeps whatever the previous
-                                ' face or fingerprint left there. The template must split into at
+                                ' Only the first 354 slots are rewritten, and an empty field writes
+                                ' 0. Any slot beyond keeps whatever the previous face or
+                                ' fingerprint left there. The template must split into at
                                 ' least 354 parts, or the index throws into the outer Catch.
                                 For posHuella = 0 To 353
                                     If Not arrHuellaDecod(posHuella).Length = 0 Then
                                         arrHuella(posHuella) = arrHuellaDecod(posHuella)
+                                    Else
+                                        arrHuella(posHuella) = 0
                                     End If
                                 Next
 

@@ -722,11 +722,12 @@ Partial Module modProsesamiento
 
                                 ' The face template is '+'-separated and needs at least 6917
                                 ' fields, or the index fails and the outer handler ends the run.
-                                ' An empty field leaves that buffer entry holding whatever an
-                                ' earlier upload wrote there.
+                                ' An empty field writes 0.
                                 For i_ = 0 To 6916
                                     If (tmpx(i_).Length > 0) Then
                                         value(i_) = CInt(tmpx(i_))
+                                    Else
+                                        value(i_) = 0
                                     End If
                                 Next
 
@@ -758,10 +759,12 @@ Partial Module modProsesamiento
 
                                 ' Only the first 354 fields of each fingerprint template are
                                 ' copied. Entries beyond 353 keep data from any face uploaded
-                                ' before, and empty fields keep earlier values.
+                                ' before, and empty fields write 0.
                                 For i_ = 0 To 353
                                     If (tmpx(i_).Length > 0) Then
                                         value(i_) = CInt(tmpx(i_))
+                                    Else
+                                        value(i_) = 0
                                     End If
                                 Next
 
