@@ -87,7 +87,9 @@ Public Class ComunicacionTests
     ''' One pass reads a ZK B/W, an SBXPC and an FP_CLOCK clock: every punch reaches fichadas and
     ''' the clock's export file, the file reaches the FTP server, each clock is cleared and its
     ''' time set, and the queued bajaTarjeta of the ZK and of the SBXPC (for a person with no clock
-    ''' password) remove the user from the clock and leave the queue.
+    ''' password) remove the user from the clock and leave the queue, also when one lote holds
+    ''' commands for several clocks. A TFT clock's punch with a text user id is read too, and a
+    ''' punch just after midnight is no duplicate of one read before it for a later day.
     ''' </summary>
     <Fact>
     Public Sub UnaLecturaGrabaLasFichadasDeLosTresModelosYCorreLosComandos()
@@ -97,12 +99,14 @@ Public Class ComunicacionTests
         Servidor("-m pyftpdlib -i 127.0.0.1 -p 2121 -w -u ftp -P clave -d " & sFTP, 2121)
         Reloj(1, 8, "zk", 4370, "USER|7|Baja||0||1", "LOG|5|1|0|2024-03-01 08:05:00|0", "LOG|6|1|1|2024-03-01 17:30:00|0")
         Reloj(2, 11, "sbxpc", 5005, "USER|4|Baja||0|123|1", "LOG|8|1|0|2024-03-01 08:10:00|0")
-        Reloj(3, 12, "fpclock", 5005, "LOG|9|1|0|2024-03-01 08:15:00|3")
-        Ejecutar("INSERT INTO lote_agente (id_lote, id_reloj, orden, cmd, params) VALUES (1, 1, 1, 'bajaTarjeta', '7;'), (2, 2, 1, 'bajaTarjeta', '4;')")
+        Reloj(3, 12, "fpclock", 5005, "USER|9|Baja||0||1", "FP|9|0|1|1+2+3", "LOG|9|1|0|2024-03-01 08:15:00|3")
+        Reloj(4, 7, "tft", 4370, "DATO|TFT|1", "LOG|A12|1|0|2024-03-01 08:20:00|0", "LOG|12|1|0|2024-03-02 23:58:00|0", "LOG|12|1|0|2024-03-01 00:05:00|0")
+        Ejecutar("UPDATE parametro_general SET diff_duplicada_generico = 10")
+        Ejecutar("INSERT INTO lote_agente (id_lote, id_reloj, orden, cmd, params) VALUES (1, 1, 1, 'bajaTarjeta', '7;'), (2, 2, 1, 'bajaTarjeta', '4;'), (1, 3, 1, 'bajaTarjeta', '9;')")
 
         LeerUnaVez(f)
 
-        Assert.Equal("1:5:485 1:6:1050 2:8:490 3:9:495", Valor("SELECT string_agg(fichada_idreloj || ':' || fichada_numero || ':' || fichada_hora, ' ' " &
+        Assert.Equal("4:12:5 1:5:485 1:6:1050 2:8:490 3:9:495 4:A12:500", Valor("SELECT string_agg(fichada_idreloj || ':' || fichada_numero || ':' || fichada_hora, ' ' " &
                                                                 "ORDER BY fichada_numero) FROM fichadas WHERE fichada_fecha = '20240301'"))
         Assert.Equal({"00005 01/03/2024 08:05 01 0", "00006 01/03/2024 17:30 01 1"}, File.ReadAllLines(Path.Combine(sLogs, "zk.txt")))
         Assert.Equal({"00009 01/03/2024 08:15 01 3"}, File.ReadAllLines(Path.Combine(sLogs, "fpclock.txt")))
@@ -116,20 +120,23 @@ Public Class ComunicacionTests
         Next
         Assert.DoesNotContain("USER|7|", File.ReadAllText(Path.Combine(sRelojes, "127.0.0.1_4370.txt")))
         Assert.DoesNotContain("USER|4|", File.ReadAllText(Path.Combine(sRelojes, "127.0.0.2_5005.txt")))
+        Assert.DoesNotContain("USER|9|", File.ReadAllText(Path.Combine(sRelojes, "127.0.0.3_5005.txt")))
         Assert.Equal(0, CInt(Valor("SELECT count(*) FROM lote_agente")))
     End Sub
 
     ''' <summary>
     ''' Descargar on FormDownload hands the chosen enrolling clocks' fingerprints to huella_persona
-    ''' (ZK) and their users' cards to persona (FP_CLOCK): a user with no card or password gets none.
+    ''' (ZK TFT and B/W) and their users' cards to persona (FP_CLOCK): a user with no card or
+    ''' password gets none.
     ''' </summary>
     <Fact>
     Public Sub DescargarLasHuellasDeUnRelojEnrolador()
         Preparar()
         Reloj(5, 7, "enrolador", 4370, "DATO|TFT|1", "USER|200|Gomez Ana||0||1", "FP|200|3|1|PLANTILLA_ANA")
+        Reloj(7, 8, "enrolador bn", 4370, "USER|400|Paz||0||1", "FP|400|2|1|PLANTILLA_PAZ")
         Reloj(6, 12, "enrolador fp", 5005, "USER|300|Ruiz|12|0|555|1", "USER|301|Sosa||0||1", "FP|301|1|1|7+8+9")
         Ejecutar("UPDATE reloj SET es_enrolador = 'S'")
-        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre, tarjeta) VALUES (2, 1, 'Gomez', 'Ana', '200'), (3, 1, 'Ruiz', 'Ana', '300'), (4, 1, 'Sosa', 'Eva', '301')")
+        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre, tarjeta) VALUES (2, 1, 'Gomez', 'Ana', '200'), (3, 1, 'Ruiz', 'Ana', '300'), (4, 1, 'Sosa', 'Eva', '301'), (5, 1, 'Paz', 'Eva', '400')")
         Dim d As FormDownload = Instancia("FormDownload")
         d.Show()
         For Each item As ListViewItem In d.lvRegistradores.Items
@@ -137,8 +144,8 @@ Public Class ComunicacionTests
         Next
         d.btnDescargar.PerformClick()
         d.Close()
-        Assert.Equal("PLANTILLA_ANA", Valor("SELECT huella FROM huella_persona WHERE id_persona = 2 AND dedo = 3"))
-        Assert.Equal("555:12 0:0", Valor("SELECT string_agg(tarjeta_zk || ':' || clave_reloj, ' ' ORDER BY id_persona) FROM persona WHERE id_persona > 2"))
+        Assert.Equal("2:3:PLANTILLA_ANA 5:2:PLANTILLA_PAZ", Valor("SELECT string_agg(id_persona || ':' || dedo || ':' || huella, ' ' ORDER BY id_persona) FROM huella_persona"))
+        Assert.Equal("555:12 0:0", Valor("SELECT string_agg(tarjeta_zk || ':' || clave_reloj, ' ' ORDER BY id_persona) FROM persona WHERE id_persona IN (3, 4)"))
     End Sub
 
     ''' <summary>A clock with no file writes the technical alert log and mails the alert to the agent's SMTP server.</summary>
