@@ -19,16 +19,16 @@ Module FuncionesZK
 
         Dim bConectado As Boolean
         Dim iPassword As Integer
-        Dim sginOK As Boolean
-        sginOK = True
+        Dim bSinSeleccion As Boolean
+        bSinSeleccion = True
 
         For a = 0 To lvRegistradores.Items.Count - 1
 
             If lvRegistradores.Items(a).Checked Then
 
-                ' sginOK stays True only while no row is checked; it drives the warning after the
-                ' loop.
-                sginOK = False
+                ' bSinSeleccion stays True only while no row is checked; it drives the warning after
+                ' the loop.
+                bSinSeleccion = False
 
                 ' CLng throws if the row text is not numeric, which aborts the remaining rows.
                 ' oRegistrador is reassigned for every checked row.
@@ -95,7 +95,7 @@ Module FuncionesZK
             End If
         Next
 
-        If sginOK Then
+        If bSinSeleccion Then
             MsgBox("No selecciono ningun reloj para operar", MsgBoxStyle.Exclamation, "Borrado de administradores")
         End If
 
@@ -110,10 +110,10 @@ Module FuncionesZK
         Dim iPuerto, i, iVelocidad, iTCP As Integer
 
         Dim axCZKEM1 As New zkemkeeper.CZKEM
-        Dim sginOK As Boolean
+        Dim bSinSeleccion As Boolean
         Dim bConectado As Boolean
 
-        sginOK = True  '  habilitar operacion
+        bSinSeleccion = True  '  habilitar operacion
 
         Dim iPassword As Integer
 
@@ -124,7 +124,7 @@ Module FuncionesZK
 
             If lvRegistradores.Items(j).Checked Then
 
-                sginOK = False
+                bSinSeleccion = False
                 bConectado = False
 
                 oRegistrador = fBuscarRegistrador(CLng(lvRegistradores.Items(j).Text), oCNX)
@@ -216,7 +216,7 @@ Module FuncionesZK
             End If
 
         Next
-        If sginOK Then
+        If bSinSeleccion Then
 
             MsgBox("No selecciono ningun reloj para operar", MsgBoxStyle.Exclamation, "Actualizacion Fecha y hora")
         End If
@@ -232,10 +232,10 @@ Module FuncionesZK
         Dim iPuerto, i, iVelocidad, iTCP As Integer
 
         Dim axCZKEM1 As New zkemkeeper.CZKEM
-        Dim sginOK As Boolean
+        Dim bSinSeleccion As Boolean
         Dim bConectado As Boolean
 
-        sginOK = True  '  habilitar operacion
+        bSinSeleccion = True  '  habilitar operacion
 
         Dim iPassword As Integer
 
@@ -246,7 +246,7 @@ Module FuncionesZK
 
             If lvRegistradores.Items(j).Checked Then
 
-                sginOK = False
+                bSinSeleccion = False
 
                 oRegistrador = fBuscarRegistrador(CLng(lvRegistradores.Items(j).Text), oCNX)
 
@@ -305,7 +305,7 @@ Module FuncionesZK
             End If
 
         Next
-        If sginOK Then
+        If bSinSeleccion Then
 
             MsgBox("No selecciono ningun reloj para operar", MsgBoxStyle.Exclamation, "Actualizacion Fecha y hora")
         End If
@@ -323,7 +323,7 @@ Module FuncionesZK
 
         Dim bRetorno As Boolean
         Dim axCZKEM1 As New zkemkeeper.CZKEM
-        Dim bError, sginOK As Boolean
+        Dim bError, bSinSeleccion As Boolean
         Dim bConectado As Boolean = False
 
         Dim j As Integer
@@ -341,12 +341,12 @@ Module FuncionesZK
 
             ' bError starts True and is set to False on any failed step, so True means success.
             bError = True
-            sginOK = True  '  habilitar operacion
+            bSinSeleccion = True  '  habilitar operacion
 
             For j = 0 To lvRegistradores.Items.Count - 1
 
                 If lvRegistradores.Items(j).Checked Then
-                    sginOK = False
+                    bSinSeleccion = False
 
                     oRegistrador = fBuscarRegistrador(CLng(lvRegistradores.Items(j).Text), oCNX)
 
@@ -505,7 +505,7 @@ Module FuncionesZK
 
             Next
 
-            If sginOK Then
+            If bSinSeleccion Then
 
                 MsgBox("No selecciono ningun reloj para operar", MsgBoxStyle.Exclamation, "Actualizacion Fecha y hora")
             End If
