@@ -47,7 +47,7 @@ Partial Module modProsesamiento
         Dim bDescargaOK As Boolean
         Dim iEntrada As Integer
         Dim iSalida As Integer
-        Dim iDuplicado As Integer
+        Dim iGrabados As Integer
         Dim oFichada As New cFichada
         Dim swSalida As StreamWriter
         Dim swAlertaTecnico As StreamWriter
@@ -64,7 +64,7 @@ Partial Module modProsesamiento
         ' sProceso names the current step and is written with any exception, so keep it updated
         ' when adding steps.
         Dim sProceso As String = "Comienzo"
-        Dim oFechaDuplicado As String = ""
+        Dim sMotivoFalla As String = ""
         Dim oRegistrador As New cRegistrador
         Dim iContadorComandos As Integer
         Dim iPos As Integer
@@ -260,7 +260,7 @@ Partial Module modProsesamiento
                     swLog.WriteLine(" >>> Cantidad de fichadas: " & iAllLogData)
                     iEntrada = 0
                     iSalida = 0
-                    iDuplicado = 0
+                    iGrabados = 0
                     iDuplicadoCC = 0
                     'Recorre el reloj
                     sProceso = "Conexion base de datos"
@@ -318,12 +318,12 @@ Partial Module modProsesamiento
                                 ' Punches from clocks marked as readers ("S") go to the output
                                 ' file only and are never written to Cronos Control.
                                 If oRegistrador.EsLector = "N" Then
-                                    ' A True result counts as saved in iDuplicado. On False,
+                                    ' A True result counts as saved in iGrabados. On False,
                                     ' oFichada.Fecha is read as the reason: "Duplicado" only
                                     ' counts as a duplicate, anything else sets bDescargaOK to
                                     ' False so the clock log is kept.
                                     If fGrabarCC(oFichada, oCNXCC) Then
-                                        iDuplicado = iDuplicado + 1
+                                        iGrabados = iGrabados + 1
                                     Else
                                         If oFichada.Fecha = "Duplicado" Then
                                             swLog.WriteLine(" >>> No se graba el registro en Cronos Control. Registro " & oFichada.Fecha)
@@ -335,7 +335,7 @@ Partial Module modProsesamiento
                                             frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "No grabo el registro", oFichada.Fecha, 1)
                                             fGrabarLogAgente(oCNX, "No grabo el registro por " & oFichada.Fecha, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
                                             bDescargaOK = False
-                                            oFechaDuplicado = "no se pudo grabar en cronos control"
+                                            sMotivoFalla = "no se pudo grabar en cronos control"
                                             iSalida = iSalida + 1
                                         End If
                                     End If
@@ -344,7 +344,7 @@ Partial Module modProsesamiento
 
                             End If
                         End While
-                        swLog.WriteLine(" >>> Registros grabados: " & iDuplicado)
+                        swLog.WriteLine(" >>> Registros grabados: " & iGrabados)
 
                     Else
                         ' Clearing is blocked whenever ReadAllGLogData fails, whether the clock is
@@ -356,14 +356,14 @@ Partial Module modProsesamiento
                             swLog.WriteLine(" >>> Equipo sin registraciones")
                             frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Inicializando", "Equipo sin registraciones", 2)
                             fGrabarLogAgente(oCNX, "Inicializando ... Equipo sin registraciones", oComunicacionCFG.Estacion, oRegistrador.Descripcion)
-                            oFechaDuplicado = "equipo sin registraciones"
+                            sMotivoFalla = "equipo sin registraciones"
                         Else
                             frmPrincipal.regFPClock.GetLastError(iError)
                             If iError <> 0 Then
                                 swLog.WriteLine("Error leyendo registrador. Error: " & iError)
                                 frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Inicializando", "Error: " & iError, 1)
                                 fGrabarLogAgente(oCNX, "Inicializando ... Error: " & iError, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
-                                oFechaDuplicado = "Error: " & iError
+                                sMotivoFalla = "Error: " & iError
                             End If
                         End If
                     End If
@@ -386,7 +386,7 @@ Partial Module modProsesamiento
                             swLog.WriteLine(" >>> Error en el envio FTP. Detalle: " & sRetorno)
                             frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Envio FTP", "Error de envio, archivo: " & oRegistrador.Archivo & ". Error: " & sRetorno, 1)
                             fGrabarLogAgente(oCNX, "Envio FTP: Error de envio, archivo: " & oRegistrador.Archivo & ". Error: " & sRetorno, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
-                            oFechaDuplicado = "No se pudo subir al FTP"
+                            sMotivoFalla = "No se pudo subir al FTP"
                         End If
                     End If
                     'Borrado de las fichadas
@@ -402,17 +402,17 @@ Partial Module modProsesamiento
                             If bDescargaOK = True And iEntrada > 0 Then
                                 'iEntrada tiene la cantidad de datos que se descargaron de los equipos
                                 'iAllLogData tiene la cantidad registrada al inicializar el FP_CLOCK
-                                'Significa que la suma de iDuplicado + duplicadoCC debe ser = a la inicializacion
+                                'Significa que la suma de iGrabados + duplicadoCC debe ser = a la inicializacion
                                 If iAllLogData <> iEntrada Then
-                                    If Not ((iEntrada = iDuplicado And iEntrada > 0 Or iEntrada = iDuplicadoCC Or iEntrada = iDuplicado + iDuplicadoCC)) Then
+                                    If Not ((iEntrada = iGrabados And iEntrada > 0 Or iEntrada = iDuplicadoCC Or iEntrada = iGrabados + iDuplicadoCC)) Then
                                         bDescargaOK = False
-                                        oFechaDuplicado = "No coincide la inicializacion con la cantidad de fichadas leidas, ni las leidas con las grabadas. iCantFichadas: " & iAllLogData & ", iLeidos: " & iEntrada & ", iGrabados: " & iDuplicado & ", iDuplicados: " & iDuplicadoCC
+                                        sMotivoFalla = "No coincide la inicializacion con la cantidad de fichadas leidas, ni las leidas con las grabadas. iCantFichadas: " & iAllLogData & ", iLeidos: " & iEntrada & ", iGrabados: " & iGrabados & ", iDuplicados: " & iDuplicadoCC
                                     End If
                                 End If
                             Else
                                 bDescargaOK = False
                                 If iAllLogData = 0 Then
-                                    oFechaDuplicado = "Reloj sin registraciones"
+                                    sMotivoFalla = "Reloj sin registraciones"
                                 End If
                             End If
                         Else
@@ -420,10 +420,10 @@ Partial Module modProsesamiento
                             ' the one reported.
                             bDescargaOK = False
                             If oComunicacionCFG.Borrar = False Then
-                                oFechaDuplicado = "La funcion de borrar del sistema esta desactivada."
+                                sMotivoFalla = "La funcion de borrar del sistema esta desactivada."
                             End If
                             If oRegistrador.Borrar = False Then
-                                oFechaDuplicado = "La funcion de borrar del registrador esta desactivada."
+                                sMotivoFalla = "La funcion de borrar del registrador esta desactivada."
                             End If
                         End If
                     End If
@@ -448,9 +448,9 @@ Partial Module modProsesamiento
                             frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se pudieron borrar las registraciones. Error: " & iError, 1)
                         End If
                     Else
-                        swLog.WriteLine(" >>> No se borran las registraciones. " & oFechaDuplicado)
-                        frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se borran las registraciones. " & oFechaDuplicado, 2)
-                        fGrabarLogAgente(oCNX, "Borrando: No se borran las registraciones: " & oFechaDuplicado, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
+                        swLog.WriteLine(" >>> No se borran las registraciones. " & sMotivoFalla)
+                        frmPrincipal.pAgregarItmMonitoreo(Now, oRegistrador.Descripcion, "Borrando", "No se borran las registraciones. " & sMotivoFalla, 2)
+                        fGrabarLogAgente(oCNX, "Borrando: No se borran las registraciones: " & sMotivoFalla, oComunicacionCFG.Estacion, oRegistrador.Descripcion)
                     End If
                     'Actualizo la fecha y hora del reloj
                     sProceso = "Actualizacion fecha y hroa"
