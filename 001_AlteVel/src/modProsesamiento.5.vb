@@ -10,8 +10,8 @@ Partial Module modProsesamiento
         Dim hoRes As Integer
         Dim idResultado As Long
         Dim idResultadoActual As Long
-        Dim hoResRepetido As Long
-        Dim fechereso As String
+        Dim idResultadoMismoDia As Long
+        Dim fechaFichadaRes As String
         For i = 0 To pProcesamiento.ListaFichadas.Count - 1
             ' Lets the form repaint and respond during a long run of punches.
             Application.DoEvents()
@@ -33,9 +33,9 @@ Partial Module modProsesamiento
                 End If
                 rs = cmd.ExecuteReader()
                 idResultado = -1
-                fechereso = ""
+                fechaFichadaRes = ""
                 idResultadoActual = -1
-                hoResRepetido = -1
+                idResultadoMismoDia = -1
                 Do While rs.Read()
                     Application.DoEvents()
                     idResultadoActual = rs("res_idpersona")
@@ -67,7 +67,7 @@ Partial Module modProsesamiento
                                 ixS1 = ixS1 - 1440
                                 If ixS1 >= pProcesamiento.ListaFichadas(i).Hora Then
                                     idResultado = rs("idresultado")
-                                    fechereso = pProcesamiento.ListaFichadas(i).Fecha
+                                    fechaFichadaRes = pProcesamiento.ListaFichadas(i).Fecha
                                 End If
                             End If
                         ElseIf rs("res_fecha") > pProcesamiento.ListaFichadas(i).Fecha And idResultado < 0 Then
@@ -87,12 +87,12 @@ Partial Module modProsesamiento
                                 ixE1 = ixE1 + 1440
                                 If ixE1 <= pProcesamiento.ListaFichadas(i).Hora Then
                                     idResultado = rs("idresultado")
-                                    fechereso = rs("res_fecha")
+                                    fechaFichadaRes = rs("res_fecha")
                                 End If
                             End If
                         ElseIf rs("res_fecha") = pProcesamiento.ListaFichadas(i).Fecha And idResultado < 0 Then
                             ' Kept as a fallback for a punch that fits no window on its own date.
-                            hoResRepetido = rs("idresultado")
+                            idResultadoMismoDia = rs("idresultado")
 
                             If rs("res_exe") < rs("res_e1") And rs("res_exe") <> -9999 And rs("res_e1") <> -9999 Then
                                 ixE1 = rs("res_exe")
@@ -116,7 +116,7 @@ Partial Module modProsesamiento
 
                                 If pProcesamiento.ListaFichadas(i).Hora >= ixE1 And pProcesamiento.ListaFichadas(i).Hora <= ixS1 And ixE1 <> -9999 Then
                                     idResultado = rs("idresultado")
-                                    fechereso = rs("res_fecha")
+                                    fechaFichadaRes = rs("res_fecha")
                                 End If
                             End If
                         End If
@@ -126,17 +126,17 @@ Partial Module modProsesamiento
 
                 ' When no window matched but the query returned rows, the punch goes to the
                 ' same-day record kept above, dated the punch day.
-                If idResultado < 0 And idResultadoActual > 0 And hoResRepetido > 0 Then
-                    idResultado = hoResRepetido
-                    fechereso = pProcesamiento.ListaFichadas(i).Fecha
+                If idResultado < 0 And idResultadoActual > 0 And idResultadoMismoDia > 0 Then
+                    idResultado = idResultadoMismoDia
+                    fechaFichadaRes = pProcesamiento.ListaFichadas(i).Fecha
                 End If
                 If idResultado > 0 Then
                     ' The stored time is relative to the record's own date. A punch made the day
                     ' after the record gets 1440 added, and one made the day before gets 1440
                     ' subtracted.
-                    If fechereso < pProcesamiento.ListaFichadas(i).Fecha Then
+                    If fechaFichadaRes < pProcesamiento.ListaFichadas(i).Fecha Then
                         hoRes = pProcesamiento.ListaFichadas(i).Hora + 1440
-                    ElseIf fechereso > pProcesamiento.ListaFichadas(i).Fecha Then
+                    ElseIf fechaFichadaRes > pProcesamiento.ListaFichadas(i).Fecha Then
                         hoRes = pProcesamiento.ListaFichadas(i).Hora - 1440
                     Else
                         hoRes = pProcesamiento.ListaFichadas(i).Hora
@@ -150,7 +150,7 @@ Partial Module modProsesamiento
                     cmd.CommandText = "insert into fichadasresultado (idresultado, fichada_res_fecha, fichada_res_hora) " & _
                     " values (" & idResultado & ", ?," & hoRes & ")"
                     cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@fecha", fechereso)
+                    cmd.Parameters.AddWithValue("@fecha", fechaFichadaRes)
                     cmd.ExecuteNonQuery()
                     ' The punch is marked as processed only after its link row is stored. If the
                     ' insert throws, the punch stays pending.
