@@ -387,12 +387,12 @@ Namespace AlteVel
                                         ' The TFT user id is a string and may be non-numeric, so
                                         ' here and in the log line below it is padded to five
                                         ' characters instead of being converted.
-                                        frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Descargando", "Reg: " & Format(jj, "000") & " - " & CStr(oFichada.Numero).PadLeft(5, "0"c) & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, 0)
-                                        fGrabarLogAgente(oCNX, "Reg: " & Format(jj, "000") & " - " & CStr(oFichada.Numero).PadLeft(5, "0"c) & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, oComunicacionCFG.Estacion, oRelog.Descripcion)
+                                        frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Descargando", "Reg: " & Format(jj, "000") & " - " & oFichada.Numero.PadLeft(5, "0"c) & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, 0)
+                                        fGrabarLogAgente(oCNX, "Reg: " & Format(jj, "000") & " - " & oFichada.Numero.PadLeft(5, "0"c) & " " & oFichada.Fecha & " " & fHoraIntStr(oFichada.Hora) & " " & oFichada.Registrador & " " & oFichada.Evento, oComunicacionCFG.Estacion, oRelog.Descripcion)
 
                                         xFecha = Format(vDia, "00") & "/" & Format(vMes, "00") & "/" & Format(vAnio, "0000")
                                         oFichadaSalida.WriteLine(fFormatearFichadaSalida(oFichada, oComunicacionCFG.FormatoSalida))
-                                        oLog.WriteLine(" >>> " & CStr(oFichada.Numero).PadLeft(5, "0"c) & " " & xFecha & " " & fHoraIntStr(oFichada.Hora) & " " & Format(CInt(oFichada.Registrador), "00") & " " & oFichada.Evento)
+                                        oLog.WriteLine(" >>> " & oFichada.Numero.PadLeft(5, "0"c) & " " & xFecha & " " & fHoraIntStr(oFichada.Hora) & " " & Format(CInt(oFichada.Registrador), "00") & " " & oFichada.Evento)
                                         oFichada.id = 0
                                         If oFichada.id < 0 Then
                                             kk = kk + 1
@@ -679,10 +679,10 @@ Namespace AlteVel
                                                 ' Faces are fetched in their own Try, so a model
                                                 ' without face support only logs a line.
                                                 Try
-                                                    Dim xxx As String
-                                                    xxx = ""
-                                                    If (axCZKEM1.GetUserFaceStr(rMachine, oPersona.IDEnroll, 50, xxx, rRostroLen)) Then
-                                                        oPersona.sFaceTmp = xxx
+                                                    Dim sRostro As String
+                                                    sRostro = ""
+                                                    If (axCZKEM1.GetUserFaceStr(rMachine, oPersona.IDEnroll, 50, sRostro, rRostroLen)) Then
+                                                        oPersona.sFaceTmp = sRostro
                                                         oPersona.iFacelen = rRostroLen
                                                         cmdCNX.CommandText = "UPDATE persona SET rostro_template = ?, rostro_longitud = " & oPersona.iFacelen & " WHERE id_persona = " & oPersona.IDPersona
                                                         cmdCNX.Parameters.AddWithValue("@rostro_template", If(oPersona.sFaceTmp, ""))
