@@ -181,15 +181,13 @@ Public Class FormURU
 
         'dibuja la imagen en el control
         If bEnrolando Then 'Estoy enrolando?
-            Dim hola As Color = Color.White
             ' Draws the image in a 120x150 ellipse at (1,1) inside lblImage.
-            uru.PrintImageEllipseAt(drawHDC, x, y, 120, 150, hola.ToKnownColor)
+            uru.PrintImageEllipseAt(drawHDC, x, y, 120, 150, Color.White.ToKnownColor)
             lblStatus.Text = "Levante el dedo."
             ' One decrement per image, so three images bring the count from 3 to 0.
             iVeces -= 1
         Else
-            Dim hola1 As Color = Color.White
-            uru.PrintImageEllipseAt(drawHDC, x, y, 120, 150, hola1.ToKnownColor)
+            uru.PrintImageEllipseAt(drawHDC, x, y, 120, 150, Color.White.ToKnownColor)
         End If
 
     End Sub
