@@ -35,7 +35,7 @@ Module FuncionesZK
                 oRegistrador = fBuscarRegistrador(CLng(lvRegistradores.Items(a).Text), oCNX)
 
 
-                If (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
+                If (oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT) Then
 
 
                     iPassword = Val(oRegistrador.Clave)
@@ -146,7 +146,7 @@ Module FuncionesZK
 
                 End If
 
-                If (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
+                If (oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT) Then
 
                     If oRegistrador.TipoComunicacion = 1 Then
                         bConectado = axCZKEM1.Connect_Com(i, iPuerto, iVelocidad)
@@ -156,11 +156,11 @@ Module FuncionesZK
                         bConectado = axCZKEM1.Connect_USB(iPuerto)
                     End If
 
-                ElseIf oRegistrador.Modelo = 11 Then
+                ElseIf oRegistrador.Modelo = mSBXPC Then
 
                     bConectado = frmRegistradores.abmSBXPC.ConnectTcpip(iPuerto, oRegistrador.IP, iTCP, oRegistrador.Clave)
 
-                ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+                ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
 
                     ' The IP address, port and key must be accepted before the port is opened. If
                     ' they are rejected, OpenCommPort is not called.
@@ -175,7 +175,7 @@ Module FuncionesZK
                 ' after the device call.
                 If bConectado Then
 
-                    If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+                    If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
 
                         If axCZKEM1.SetDeviceTime(iPuerto) Then
                             MsgBox("Fecha y hora actualizada correctamente en el regsitrador " & oRegistrador.Descripcion, MsgBoxStyle.Information, "Operacion exitosa")
@@ -185,7 +185,7 @@ Module FuncionesZK
 
                         axCZKEM1.Disconnect()
 
-                    ElseIf oRegistrador.Modelo = 11 Then
+                    ElseIf oRegistrador.Modelo = mSBXPC Then
 
                         If frmRegistradores.abmSBXPC.SetDeviceTime(iPuerto) Then
                             MsgBox("Fecha y hora actualizada correctamente en el regsitrador " & oRegistrador.Descripcion, MsgBoxStyle.Information, "Operacion exitosa")
@@ -195,7 +195,7 @@ Module FuncionesZK
 
                         frmRegistradores.abmSBXPC.Disconnect()
 
-                    ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+                    ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
 
                         If frmRegistradores.abmFPClock.SetDeviceTime(iPuerto) Then
                             MsgBox("Fecha y hora actualizada correctamente en el regsitrador " & oRegistrador.Descripcion, MsgBoxStyle.Information, "Operacion exitosa")
@@ -266,7 +266,7 @@ Module FuncionesZK
                 End If
 
                 bConectado = False
-                If (oRegistrador.Modelo = 7 Or oRegistrador.Modelo = 8) Then
+                If (oRegistrador.Modelo = mTFT Or oRegistrador.Modelo = mBW) Then
 
                     If oRegistrador.TipoComunicacion = 1 Then
                         bConectado = axCZKEM1.Connect_Com(i, iPuerto, iVelocidad)
@@ -276,7 +276,7 @@ Module FuncionesZK
                         bConectado = axCZKEM1.Connect_USB(iPuerto)
                     End If
 
-                ElseIf (oRegistrador.Modelo = 11 Or oRegistrador.Modelo = 12) Then
+                ElseIf (oRegistrador.Modelo = mSBXPC Or oRegistrador.Modelo = mFPCLOCK) Then
 
                     MessageBox.Show("LOs equipos TIMMY Facial y FP no soportan este comando. PAra reiniciarlo debe hacerlo desde el equipo.", "Atencion!!!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ' Stops the whole procedure at the first checked model 11 or 12 clock. Clocks
@@ -362,7 +362,7 @@ Module FuncionesZK
                     RetCode = fNumeroPuerto(oRegistrador.serie)
                     bConectado = False
 
-                    If (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
+                    If (oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT) Then
 
                         If Not axCZKEM1.SetCommPassword(iPassword) Then
 
@@ -378,7 +378,7 @@ Module FuncionesZK
                             bConectado = axCZKEM1.Connect_USB(iPuerto)
                         End If
 
-                    ElseIf oRegistrador.Modelo = 11 Then 'MB20
+                    ElseIf oRegistrador.Modelo = mSBXPC Then 'MB20
 
                         If oRegistrador.TipoComunicacion = 1 Then
                             bConectado = frmRegistradores.abmSBXPC.ConnectSerial(iPuerto, RetCode, iVelocidad)
@@ -388,7 +388,7 @@ Module FuncionesZK
 
                         End If
 
-                    ElseIf (oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13) Then
+                    ElseIf (oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL) Then
 
                         ' The IP is trimmed before it is set, so padded stored values still
                         ' connect.
@@ -404,7 +404,7 @@ Module FuncionesZK
                         ' punches. Each one resets mensaje and shows its own box.
                         If borrarInfo Then
                             mensaje = " Borrando Info de Personas del reloj " & oRegistrador.Descripcion & ": "
-                            If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+                            If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
 
                                 If axCZKEM1.ClearData(oRegistrador.Numero, 5) Then
                                     mensaje += " OK."
@@ -414,7 +414,7 @@ Module FuncionesZK
                                     bError = False
                                 End If
 
-                            ElseIf oRegistrador.Modelo = 11 Then '  MB20
+                            ElseIf oRegistrador.Modelo = mSBXPC Then '  MB20
 
                                 If frmRegistradores.abmSBXPC.EmptyEnrollData(iPuerto) Then
                                     mensaje += " OK."
@@ -422,7 +422,7 @@ Module FuncionesZK
                                     bError = False
                                 End If
 
-                            ElseIf (oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13) Then
+                            ElseIf (oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL) Then
 
                                 If frmRegistradores.abmFPClock.EmptyEnrollData(iPuerto) Then
                                     mensaje += " OK."
@@ -435,7 +435,7 @@ Module FuncionesZK
 
                         If borrarHuellas Then
                             mensaje = " Borrando huellas del reloj " & oRegistrador.Descripcion & ": "
-                            If (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
+                            If (oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT) Then
 
                                 If axCZKEM1.ClearData(oRegistrador.Numero, 2) Then
                                     mensaje += " OK."
@@ -453,7 +453,7 @@ Module FuncionesZK
 
                         If borrarFichadas Then
                             mensaje = " Borrando fichadas del reloj " & oRegistrador.Descripcion & ": "
-                            If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+                            If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
 
                                 If axCZKEM1.ClearData(oRegistrador.Numero, 1) Then
                                     mensaje += " Fichadas OK."
@@ -467,7 +467,7 @@ Module FuncionesZK
                                     mensaje += ", Reg de operaciones OK."
                                 End If
 
-                            ElseIf oRegistrador.Modelo = 11 Then
+                            ElseIf oRegistrador.Modelo = mSBXPC Then
 
                                 If frmRegistradores.abmSBXPC.EmptyGeneralLogData(iPuerto) Then
                                     mensaje += " OK."
@@ -475,7 +475,7 @@ Module FuncionesZK
                                     bError = False
                                 End If
 
-                            ElseIf (oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13) Then
+                            ElseIf (oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL) Then
 
                                 If frmRegistradores.abmFPClock.EmptyGeneralLogData(iPuerto) Then
                                     mensaje += " OK."
@@ -493,11 +493,11 @@ Module FuncionesZK
 
                     ' Disconnect runs whether or not the connect succeeded, so each clock's
                     ' session is closed before the next row.
-                    If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+                    If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
                         axCZKEM1.Disconnect()
-                    ElseIf oRegistrador.Modelo = 11 Then
+                    ElseIf oRegistrador.Modelo = mSBXPC Then
                         frmRegistradores.abmSBXPC.Disconnect()
-                    ElseIf (oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13) Then
+                    ElseIf (oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL) Then
                         frmRegistradores.abmFPClock.CloseCommPort()
                     End If
 

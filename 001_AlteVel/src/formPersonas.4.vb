@@ -115,7 +115,7 @@ Partial Public Class formPersonas
         contadorFacesFC = 0
         bConecto = False
         sPasoCodigo = "por conectar con reloj"
-        If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+        If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
           ' Set before any other call, so the string-based template calls on this object use
           ' Base64 text.
           oFaceTemplateNoBackup.BASE64 = 1
@@ -138,7 +138,7 @@ Partial Public Class formPersonas
           Else
             bConecto = oFaceTemplateNoBackup.Connect_Net(oRegistrador.IP, v4)
           End If
-        ElseIf oRegistrador.Modelo = 11 Then
+        ElseIf oRegistrador.Modelo = mSBXPC Then
           upSBXPC.DotNET()
           ' Model 11 accepts only types 1 and 2. Any other type leaves bConecto False, and the
           ' clock is logged as unreachable.
@@ -147,7 +147,7 @@ Partial Public Class formPersonas
           ElseIf oRegistrador.TipoComunicacion = 2 Then
             bConecto = upSBXPC.ConnectTcpip(dwMachineNumberMBW, Trim(oRegistrador.IP), v4, dwTMachineNumber)
           End If
-        ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+        ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
           ' Models 12 and 13 always connect by IP. The port is opened only if SetIPAddress
           ' succeeds, with Clave as the password.
           If upFPClock.SetIPAddress(oRegistrador.IP, v4, Val(oRegistrador.Clave)) Then
@@ -183,12 +183,12 @@ Partial Public Class formPersonas
             Else
               ' The clock is disabled while this person's data is written and re-enabled at 558.
               ' Each person gets their own disable and enable cycle.
-              If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+              If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
                 oFaceTemplateNoBackup.EnableDevice(dwMachineNumberMBW, False)
                 oFaceTemplateNoBackup.RefreshData(dwMachineNumberMBW)
-              ElseIf oRegistrador.Modelo = 11 Then
+              ElseIf oRegistrador.Modelo = mSBXPC Then
                 upSBXPC.EnableDevice(dwMachineNumberMBW, 0)
-              ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+              ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
                 upFPClock.EnableDevice(dwMachineNumberMBW, 0)
               End If
 
@@ -206,7 +206,7 @@ Partial Public Class formPersonas
               ' Each part of the upload (info, face, fingerprints, card) is written only when its
               ' box is ticked.
               If Not chkInfoUsuario.Checked Then
-              ElseIf oRegistrador.Modelo = 8 Then
+              ElseIf oRegistrador.Modelo = mBW Then
                 If oFaceTemplateNoBackup.SetUserInfo(dwMachineNumberMBW, oPersona.IDEnroll, oPersona.NombreCorto, Password, oPersona.PrivilegioReloj, True) Then
                   lblInfo.Text = oRegistrador.Descripcion & " .. " & oPersona.NombreCorto & ", idenroll: " & oPersona.IDEnroll & " info usuairo OK"
                   lblInfo.Refresh()
@@ -216,7 +216,7 @@ Partial Public Class formPersonas
                   lblInfo.Refresh()
                   oArchivoLog.WriteLine(" >>> Subiendo info de usuario ERROR")
                 End If
-              ElseIf oRegistrador.Modelo = 7 Then
+              ElseIf oRegistrador.Modelo = mTFT Then
                 If oFaceTemplateNoBackup.SSR_SetUserInfo(dwMachineNumberMBW, sDwEnrollNumber, oPersona.NombreCorto, Password, oPersona.PrivilegioReloj, True) Then
                   lblInfo.Text = oRegistrador.Descripcion & ".. " & oPersona.NombreCorto & ", idenroll:  " & oPersona.IDEnroll & " info usuairo OK"
                   lblInfo.Refresh()
@@ -226,7 +226,7 @@ Partial Public Class formPersonas
                   lblInfo.Refresh()
                   oArchivoLog.WriteLine(" >>> Subiendo informacion de usuario. ERROR")
                 End If
-              ElseIf oRegistrador.Modelo = 11 Then
+              ElseIf oRegistrador.Modelo = mSBXPC Then
                 ' Backup number 10 carries the password value, as the log text says. Later calls
                 ' use 17 for the face, the finger index for templates, and 11 for the card.
                 If upSBXPC.SetEnrollData1(dwMachineNumberMBW, sDwEnrollNumber, 10, dwPrivilege, pTmpImage, dwEnrollNumber) Then
@@ -247,7 +247,7 @@ Partial Public Class formPersonas
                 Else
                   oArchivoLog.WriteLine(" >>> Subiendo nombre display FC ERROR")
                 End If
-              ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+              ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
                 ' Backup number 10 again carries the password. The template buffer is passed with
                 ' whatever it already holds.
                 If upFPClock.SetEnrollData(dwMachineNumberMBW, sDwEnrollNumber, dwMachineNumberMBW, 10, dwPrivilege, TmpBufferVenezuela, dwEnrollNumber) Then
@@ -273,10 +273,10 @@ Partial Public Class formPersonas
 
               'Subiendo Rostro  (IFace)
               If Not chkRostro.Checked Then
-              ElseIf (oPersona.iFacelen > 0 Or oPersona.iFacelenVL > 0 Or oPersona.iFacelenFC > 0) And (oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7) Then
+              ElseIf (oPersona.iFacelen > 0 Or oPersona.iFacelenVL > 0 Or oPersona.iFacelenFC > 0) And (oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT) Then
                 sPasoCodigo = "subir rostro ZK"
 
-                If oRegistrador.Modelo = 7 Then
+                If oRegistrador.Modelo = mTFT Then
                   Try
                     ' 50 is the face index passed to the clock. An exception here, for example
                     ' from a clock without face support, is logged and does not stop the
@@ -290,7 +290,7 @@ Partial Public Class formPersonas
                     oArchivoLog.WriteLine(" >>> Subiendo ROSTRO TFT ERROR. Posiblemente el reloj no admita esta funcionalidad")
                   End Try
                 End If
-              ElseIf oRegistrador.Modelo = 11 Then
+              ElseIf oRegistrador.Modelo = mSBXPC Then
                 sPasoCodigo = "subir rostro SBXPC"
                 Try
                   ' The FC face is sent only when it has exactly 6917 values. Tokens are split on
@@ -325,7 +325,7 @@ Partial Public Class formPersonas
                 Catch ex As Exception
                   oArchivoLog.WriteLine(" >>> Subiendo ROSTRO FC ERROR. Excepcion msg: " & ex.Message & ". ifcLen: " & oPersona.iFacelenFC & " priv: " & oPersona.PrivilegioReloj)
                 End Try
-              ElseIf oRegistrador.Modelo = 13 Then
+              ElseIf oRegistrador.Modelo = mFPVL Then
                 sPasoCodigo = "subir rostro VL"
 
                 Dim p_idBuff As System.IntPtr
@@ -394,7 +394,7 @@ Partial Public Class formPersonas
                   System.Runtime.InteropServices.Marshal.FreeHGlobal(p_idBuff)
                   p_idBuff = IntPtr.Zero
                 End If
-              ElseIf oPersona.iFacelenVL > 0 And oRegistrador.Modelo = 12 Then
+              ElseIf oPersona.iFacelenVL > 0 And oRegistrador.Modelo = mFPCLOCK Then
                 oArchivoLog.WriteLine(" >>> Subiendo rostro: No se sube por que el modelo FP no gestiona.")
               End If
 
@@ -402,7 +402,7 @@ Partial Public Class formPersonas
 
               'subiendo huellas
               If Not chkHuella.Checked Then
-              ElseIf oRegistrador.Modelo = 8 Then
+              ElseIf oRegistrador.Modelo = mBW Then
                 For i = 0 To oPersona.Huellas.Count - 1   'ciclo de huellas
                   Application.DoEvents()
                   templateStr = oPersona.Huellas(i).tmp
@@ -439,7 +439,7 @@ Partial Public Class formPersonas
                   pgProgreso.Value = pgProgreso.Value + porcionProgreso
                   pgProgreso.Refresh()
                 Next
-              ElseIf oRegistrador.Modelo = 7 Then
+              ElseIf oRegistrador.Modelo = mTFT Then
                 For i = 0 To oPersona.Huellas.Count - 1   'ciclo de huellas
                   Application.DoEvents()
                   templateStr = oPersona.Huellas(i).tmp
@@ -470,7 +470,7 @@ Partial Public Class formPersonas
                   pgProgreso.Refresh()
                 Next
 
-              ElseIf oRegistrador.Modelo = 11 Then
+              ElseIf oRegistrador.Modelo = mSBXPC Then
                 sPasoCodigo = "huella FC"
 
                 Try
@@ -507,7 +507,7 @@ Partial Public Class formPersonas
                   oArchivoLog.WriteLine(" >>>> Subiendo huella FC" & oPersona.HuellasFC(i).Dedo & " Excepcion msg: " & ex.Message)
                   fEscribirExcepcion(ex.Message, "subiendo huellas FC", sPasoCodigo)
                 End Try
-              ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+              ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
                 sPasoCodigo = "subiendo huella FPVL"
                 For i = 0 To oPersona.HuellasFPVL.Count - 1   'ciclo de huellas FPVL
                   TemplatesHuellasStr = Split(oPersona.HuellasFPVL(i).tmp, "+")
@@ -539,7 +539,7 @@ Partial Public Class formPersonas
               sPasoCodigo = "por subir tarjeta"
               'Subir tarjeta
               If Not chkTarjetas.Checked Then
-              ElseIf oRegistrador.Modelo = 8 Then
+              ElseIf oRegistrador.Modelo = mBW Then
                 ' GetUserInfo writes back into strUsuario, Password and dwPrivilege, so the
                 ' SetUserInfo below sends the password read from the clock. If the read fails, the
                 ' SetUserInfo still runs, and its result is logged as the card result.
@@ -563,7 +563,7 @@ Partial Public Class formPersonas
                   lblInfo.Refresh()
                   oArchivoLog.WriteLine(" >>> Subiendo tarjeta " & dwCardNo & " ERROR")
                 End If
-              ElseIf oRegistrador.Modelo = 7 Then
+              ElseIf oRegistrador.Modelo = mTFT Then
                 ' SetStrCardNumber only stages the card. It is stored by the SSR_SetUserInfo that
                 ' follows, so this order must stay.
                 If oFaceTemplateNoBackup.SSR_GetUserInfo(dwMachineNumberMBW, sDwEnrollNumber, strUsuario, Password, dwPrivilege, enableflag) Then
@@ -586,7 +586,7 @@ Partial Public Class formPersonas
                   lblInfo.Refresh()
                   oArchivoLog.WriteLine(" >>> Subiendo tarjeta " & dwCardNo & " ERROR: " & oError)
                 End If
-              ElseIf oRegistrador.Modelo = 11 Then
+              ElseIf oRegistrador.Modelo = mSBXPC Then
                 ' Only card numbers below 2^32 are sent. Values above Int32.MaxValue are folded to
                 ' their signed 32-bit form, e.g. 3000000000 - 4294967296 = -1294967296. Negative
                 ' values pass unchanged. The screen then shows the folded number, while the OK log
@@ -612,7 +612,7 @@ Partial Public Class formPersonas
                   lblInfo.Refresh()
                   oArchivoLog.WriteLine(" >>> Subiendo tarjeta " & oPersona.Tarjeta & ". Error: Excede el rango de valores permitidos. Maximo valor posible 4294967295")
                 End If
-              ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+              ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
                 ' Same 32-bit range check and signed fold as for model 11, e.g. 4294967295 becomes
                 ' -1.
                 If dwCardNo < 4294967296 Then
@@ -639,12 +639,12 @@ Partial Public Class formPersonas
 
               ' Re-enabling and refreshing after each person makes the new data active before the
               ' next person is written.
-              If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+              If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
                 oFaceTemplateNoBackup.EnableDevice(dwMachineNumberMBW, True)
                 oFaceTemplateNoBackup.RefreshData(dwMachineNumberMBW)
-              ElseIf oRegistrador.Modelo = 11 Then
+              ElseIf oRegistrador.Modelo = mSBXPC Then
                 upSBXPC.EnableDevice(dwMachineNumberMBW, -1)
-              ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+              ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
                 upFPClock.EnableDevice(dwMachineNumberMBW, -1)
               End If
 
@@ -663,11 +663,11 @@ Partial Public Class formPersonas
 
         ' Disconnect runs even when the connection failed, so the shared objects are closed before
         ' the next clock.
-        If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+        If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
           oFaceTemplateNoBackup.Disconnect()
-        ElseIf oRegistrador.Modelo = 11 Then
+        ElseIf oRegistrador.Modelo = mSBXPC Then
           upSBXPC.Disconnect()
-        ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+        ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
           upFPClock.CloseCommPort()
         End If
         oArchivoLog.WriteLine(" > FIN registrador: " & oRegistrador.Descripcion & ". Huellas subidas correctamente = " & contadorHuellasSubidas & ". Huellas NO subidas = " & contadorHuellas & ". Rostros subidos: " & contadorFacesFC)
@@ -708,7 +708,7 @@ salto_logout:
       iNumero = oRegistrador.Numero
       iBorradas = 0
       bConecto = False
-      If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+      If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
         oZK.SetCommPassword(Val(oRegistrador.Clave))
         If oRegistrador.TipoComunicacion = 1 Then
           bConecto = oZK.Connect_Com(fNumeroPuerto(oRegistrador.serie), iNumero, Val(oRegistrador.Velocidad))
@@ -717,14 +717,14 @@ salto_logout:
         Else
           bConecto = oZK.Connect_Net(oRegistrador.IP, oRegistrador.TCP)
         End If
-      ElseIf oRegistrador.Modelo = 11 Then
+      ElseIf oRegistrador.Modelo = mSBXPC Then
         upSBXPC.DotNET()
         If oRegistrador.TipoComunicacion = 1 Then
           bConecto = upSBXPC.ConnectSerial(iNumero, fNumeroPuerto(oRegistrador.serie), Val(oRegistrador.Velocidad))
         ElseIf oRegistrador.TipoComunicacion = 2 Then
           bConecto = upSBXPC.ConnectTcpip(iNumero, Trim(oRegistrador.IP), oRegistrador.TCP, Val(oRegistrador.Clave))
         End If
-      ElseIf oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+      ElseIf oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
         If upFPClock.SetIPAddress(oRegistrador.IP, oRegistrador.TCP, Val(oRegistrador.Clave)) Then bConecto = upFPClock.OpenCommPort(iNumero)
       End If
 
@@ -732,11 +732,11 @@ salto_logout:
         For Each oItemPersona As ListViewItem In lvPersonas.CheckedItems
           oPersonaBorrar = fBuscarPersona(oItemPersona.Text, oCNX, oSistemaCFG)
           For iDedo = 0 To 9
-            If oRegistrador.Modelo = 7 Then
+            If oRegistrador.Modelo = mTFT Then
               bBorro = oZK.SSR_DeleteEnrollData(iNumero, CStr(oPersonaBorrar.IDEnroll), iDedo)
-            ElseIf oRegistrador.Modelo = 8 Then
+            ElseIf oRegistrador.Modelo = mBW Then
               bBorro = oZK.DeleteEnrollData(iNumero, oPersonaBorrar.IDEnroll, iNumero, iDedo)
-            ElseIf oRegistrador.Modelo = 11 Then
+            ElseIf oRegistrador.Modelo = mSBXPC Then
               bBorro = upSBXPC.DeleteEnrollData(iNumero, oPersonaBorrar.IDEnroll, iNumero, iDedo)
             Else
               bBorro = upFPClock.DeleteEnrollData(iNumero, oPersonaBorrar.IDEnroll, iNumero, iDedo)
@@ -744,10 +744,10 @@ salto_logout:
             If bBorro Then iBorradas += 1
           Next
         Next
-        If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Then
+        If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Then
           oZK.RefreshData(iNumero)
           oZK.Disconnect()
-        ElseIf oRegistrador.Modelo = 11 Then
+        ElseIf oRegistrador.Modelo = mSBXPC Then
           upSBXPC.Disconnect()
         Else
           upFPClock.CloseCommPort()

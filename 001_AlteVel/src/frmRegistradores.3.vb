@@ -436,7 +436,7 @@ Partial Public Class frmRegistradores
         End If
         ' For model codes 8, 7, 11, 12 and 13, the administrator, date/time and connection actions
         ' are enabled whatever the user's permission.
-        If oRegistrador.Modelo = 8 Or oRegistrador.Modelo = 7 Or oRegistrador.Modelo = 11 Or oRegistrador.Modelo = 12 Or oRegistrador.Modelo = 13 Then
+        If oRegistrador.Modelo = mBW Or oRegistrador.Modelo = mTFT Or oRegistrador.Modelo = mSBXPC Or oRegistrador.Modelo = mFPCLOCK Or oRegistrador.Modelo = mFPVL Then
 
             Me.btnAdministradores.Enabled = True
             Me.btnFechaHora.Enabled = True

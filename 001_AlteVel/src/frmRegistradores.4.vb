@@ -137,17 +137,17 @@ Partial Public Class frmRegistradores
             ' Modelo, so adding a model means changing both lists.
             Select Case cbModelo.Text
                 Case "OPTUM"
-                    oRegistrador.Modelo = 1
+                    oRegistrador.Modelo = mOPTUM
                 Case "ZK - BW"
-                    oRegistrador.Modelo = 8
+                    oRegistrador.Modelo = mBW
                 Case "ZK - TFT"
-                    oRegistrador.Modelo = 7
+                    oRegistrador.Modelo = mTFT
                 Case "Chekin II"
-                    oRegistrador.Modelo = 2
+                    oRegistrador.Modelo = mCHK2
                 Case "Chekin XXI"
-                    oRegistrador.Modelo = 9
+                    oRegistrador.Modelo = mCHK3
                 Case "Punto de Entrada"
-                    oRegistrador.Modelo = 5
+                    oRegistrador.Modelo = mPE
             End Select
 
 
@@ -287,7 +287,7 @@ Partial Public Class frmRegistradores
             ' Codes 2 and 9 are Chekin II and Chekin XXI in the mapping above. Only these get a
             ' state command queued in comandos. An Estado other than 1, 2 or 3 leaves the command
             ' text empty.
-            If oRegistrador.Modelo = 2 Or oRegistrador.Modelo = 9 Then
+            If oRegistrador.Modelo = mCHK2 Or oRegistrador.Modelo = mCHK3 Then
                 If oRegistrador.Estado = 1 Then
                     tagAuditoria = "3"
                 End If

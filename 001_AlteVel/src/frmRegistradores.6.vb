@@ -60,7 +60,7 @@ Partial Public Class frmRegistradores
         bConexion = False
         ' Models 7 and 8 share one path. TipoComunicacion 1 means serial and 2 means network; any
         ' other value is treated as USB.
-        If General.oRegistrador.Modelo = 8 Or General.oRegistrador.Modelo = 7 Then
+        If General.oRegistrador.Modelo = mBW Or General.oRegistrador.Modelo = mTFT Then
             'si es modelo de registrador antiguo
             If General.oRegistrador.TipoComunicacion = 1 Then
                 bConexion = oEquipo.Connect_Com(iCOMPort, iMachineNumber, iBaudRate)
@@ -72,7 +72,7 @@ Partial Public Class frmRegistradores
                 'CONEXION POR USB
                 bConexion = oEquipo.Connect_USB(iMachineNumber)
             End If
-        ElseIf General.oRegistrador.Modelo = 11 Then
+        ElseIf General.oRegistrador.Modelo = mSBXPC Then
             'si es modelo 628
             ' modelo = 11
             If abmSBXPC.ConnectTcpip(iMachineNumber, Trim(txtIP.Text), txtTCP.Text, txtClave.Text) Then
@@ -80,7 +80,7 @@ Partial Public Class frmRegistradores
             Else
                 abmSBXPC.GetLastError(iError)
             End If
-        ElseIf General.oRegistrador.Modelo = 12 Or General.oRegistrador.Modelo = 13 Then
+        ElseIf General.oRegistrador.Modelo = mFPCLOCK Or General.oRegistrador.Modelo = mFPVL Then
             'si es modelo CF_01
             'registradores iCLock u U-Clock
             'modelo = 12 0 modelo = 13 
@@ -103,7 +103,7 @@ Partial Public Class frmRegistradores
             formResultado.lvResultado.Items.Add("==================")
             formResultado.lvResultado.Items.Add("Estado del registrador:")
 
-            If General.oRegistrador.Modelo = 8 Or General.oRegistrador.Modelo = 7 Then
+            If General.oRegistrador.Modelo = mBW Or General.oRegistrador.Modelo = mTFT Then
                 ''Si es reloj antiguo
                 For i = 1 To 22
                     ' Status indexes 5 and 10 to 20 are read but produce no row. Only 1 to 4, 6 to
@@ -144,13 +144,13 @@ Partial Public Class frmRegistradores
                         ' written back to the combo and to General.oRegistrador. The stored
                         ' setting therefore follows the detected hardware.
                         cbModelo.Text = "ZK - TFT"
-                        General.oRegistrador.Modelo = 7
+                        General.oRegistrador.Modelo = mTFT
                         ' sRet is reused for every text value below, so each If only lists it when
                         ' its own call reports success.
                         sRet = sRet + " (TFT)"
                     Else
                         cbModelo.Text = "ZK - BW"
-                        General.oRegistrador.Modelo = 8
+                        General.oRegistrador.Modelo = mBW
                         sRet = sRet + " (B&W)"
                     End If
 
@@ -223,7 +223,7 @@ Partial Public Class frmRegistradores
                 ' their own objects.
                 oEquipo.Disconnect()
 
-            ElseIf General.oRegistrador.Modelo = 11 Then
+            ElseIf General.oRegistrador.Modelo = mSBXPC Then
                 ' sSerie is scratch text reused by every case to turn a code into a label.
                 Dim sSerie As String
                 sSerie = ""
@@ -357,7 +357,7 @@ Partial Public Class frmRegistradores
                 ' This closes the abmSBXPC connection opened by ConnectTcpip.
                 abmSBXPC.Disconnect()
 
-            ElseIf General.oRegistrador.Modelo = 12 Or General.oRegistrador.Modelo = 13 Then
+            ElseIf General.oRegistrador.Modelo = mFPCLOCK Or General.oRegistrador.Modelo = mFPVL Then
                 'si es modelo U CLock o Clock
                 Dim sSerie As String
                 sSerie = ""

@@ -733,7 +733,7 @@ Partial Module modProsesamiento
                             'Subo el rostro
                             sProceso = "procesar cmd alta rostro FP_CLOCK"
                             ' Faces are uploaded only to clocks of type 13.
-                            If oRegistrador.Modelo = 13 Then
+                            If oRegistrador.Modelo = mFPVL Then
                                 pstFoto = Marshal.AllocHGlobal(400800)
                                 ' A saved JPG takes priority over the template stored in persona.
                                 sNombreFoto = My.Application.Info.DirectoryPath & "\FOTOS\" & oPersona.IDPersona & ".jpg"

@@ -290,7 +290,7 @@ Partial Module modProsesamiento
 
                                 ' For deletion the device family is chosen by id_tipo_reloj. For
                                 ' registration it is chosen by IsTFTMachine.
-                                If oRegistrador.Modelo = 8 Then
+                                If oRegistrador.Modelo = mBW Then
                                     pasoProceso = "baja tarjeta BW"
                                     ' Backup number 12 removes the whole user from the clock, not
                                     ' a single template.

@@ -263,7 +263,7 @@ Namespace AlteVel
 
                             ' Model 8 reads numeric enroll numbers through the B/W calls. Model 7
                             ' uses the SSR_ calls, which return the user id as a string.
-                            If oRelog.Modelo = 8 Then
+                            If oRelog.Modelo = mBW Then
                                 'reloj blanco y negro B/N
                                 If axCZKEM1.ReadAllGLogData(rMachine) Then
                                     paso = "lectura reloj BW"
@@ -361,7 +361,7 @@ Namespace AlteVel
                                 End If
 
                                 'reloj a color TFT
-                            ElseIf oRelog.Modelo = 7 Then
+                            ElseIf oRelog.Modelo = mTFT Then
                                 paso = "lectura reloj TFT"
                                 If axCZKEM1.ReadGeneralLogData(rMachine) Then
                                     oLog.WriteLine(" >>> Descargando fichadas ...")
@@ -591,7 +591,7 @@ Namespace AlteVel
                                 oLog.WriteLine(" > Funcion ES ENROLADOR activa ")
                                 frmPrincipal.pAgregarItmMonitoreo(Now, oRelog.Descripcion, "Es enrolador", "Buscando y descargando huellas nuevas", 0)
                                 fGrabarLogAgente(oCNX, "Es enrolador: Buscando y descargando huellas nuevas", oComunicacionCFG.Estacion, oRelog.Descripcion)
-                                If oRelog.Modelo = 8 Then
+                                If oRelog.Modelo = mBW Then
 
                                     axCZKEM1.ReadAllUserID(rMachine)
                                     Do While (axCZKEM1.GetAllUserInfo(rMachine, rEnrollNumber, UserName, XCardnumber, Uprivilage, Uenabled))
@@ -636,7 +636,7 @@ Namespace AlteVel
                                             End If
                                         End If
                                     Loop
-                                ElseIf oRelog.Modelo = 7 Then
+                                ElseIf oRelog.Modelo = mTFT Then
                                     axCZKEM1.ReadAllUserID(rMachine)
                                     Do While (axCZKEM1.SSR_GetAllUserInfo(rMachine, rEnrollNumber, UserName, XCardnumber, Uprivilage, Uenabled))
                                         oPersona = fBuscarPersonaIdEnroll(rEnrollNumber, oCNX, oSistemaCFG)
@@ -788,7 +788,7 @@ Namespace AlteVel
                                 If drLoteAgente.Item("cmd") = "bajaTarjeta" Then
                                     vCantBajas = vCantBajas + 1
 
-                                    If oRelog.Modelo = 8 Then
+                                    If oRelog.Modelo = mBW Then
                                         paso = "baja tarjeta BW"
                                         If axCZKEM1.DeleteEnrollData(rMachine, vIdenroll, rMachine, 12) Then 'borra todo el usuario
                                             ' RefreshData makes the terminal apply the deletion.
