@@ -445,7 +445,6 @@ Partial Module modProsesamiento
                                         ' current value for the SetUserInfo below. The card number
                                         ' is staged in CardNumber(0), and SetUserInfo saves it.
                                         If zkFingerprint.GetUserInfo(oNumeroEnrolador, oPersona.IDEnroll, Name, Password, oPersona.PrivilegioReloj, True) Then
-                                            CreditCardNumber = zkFingerprint.CardNumber(0)
                                             CreditCardNumber = oPersona.Tarjeta
                                             zkFingerprint.CardNumber(0) = CreditCardNumber
 

@@ -904,7 +904,6 @@ Namespace AlteVel
                                             ' A card is sent only when Tarjeta is above zero.
                                             If oPersona.Tarjeta > 0 Then
                                                 If axCZKEM1.GetUserInfo(rMachine, oPersona.IDEnroll, UserName, XCardnumber, oPersona.PrivilegioReloj, True) Then
-                                                    ValorCampo = axCZKEM1(0)
                                                     ValorCampo = oPersona.Tarjeta
                                                     axCZKEM1(0) = ValorCampo
                                                 Else

@@ -516,7 +516,6 @@ Partial Module modProsesamiento
                                 ' 0 punches there is nothing to clear.
                                 Success = False
                                 If iCantFichadas = 0 Then
-                                    Success = False
                                     sMensaje = "Reloj sin registraciones"
                                 End If
                             End If
