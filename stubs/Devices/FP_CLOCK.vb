@@ -1,5 +1,5 @@
 ' Stands in for FP_CLOCKLib.FP_CLOCK, the SDK object of the FP and VL clocks, with the
-' signatures of 002_FPCLOCKLib (_DFP_CLOCK) for the methods the program calls. It is a class
+' signatures of FP_CLOCKLib (_DFP_CLOCK) for the methods the program calls. It is a class
 ' here, declared in source so that it is used instead of the interop's COM class, which Mono
 ' cannot create. It opens no socket and no port: the clock is the text file that
 ' Dispositivos.MemoriaReloj describes, <ip>_<port>.txt after SetIPAddress, or COM<n>.txt (n the
