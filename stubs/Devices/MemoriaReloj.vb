@@ -31,9 +31,9 @@
 ' The file is read when the program connects, and every change is written back to it at once,
 ' in the order DATO, TIME, USER, FP, FACE, LOG. Downloads walk the records in file order from
 ' the first, only after a Read... call (ReadAllUserID, ReadAllGLogData...): before it the Get...
-' call answers False; at the end it answers False and the next one starts over. Reading an empty list, or a user or template that is not there, answers
-' False with error 0; any call while not connected, or connecting to an absent clock, answers
-' False with error -1.
+' call answers False; at the end it answers False and the next one starts over. Reading an empty
+' list, or a user or template that is not there, answers False with error 0; any call while not
+' connected, or connecting to an absent clock, answers False with error -1.
 Imports System.Collections.Generic
 Imports System.Globalization
 Imports System.IO
