@@ -29,7 +29,7 @@ Module Programa
     ''' <summary>Empties the tables the tests write and inserts the company, agent and user.</summary>
     Public Sub BaseLimpia()
         Ejecutar("TRUNCATE empresa, agente, usuario, persona, huella_persona, reloj, lote_agente, log_agente, fichadas, " &
-                 "rel_grupo_persona, rel_grupo_usuario, rel_reloj_usuario, grupo, parametro_general")
+                 "rel_grupo_persona, rel_grupo_usuario, rel_reloj_usuario, grupo, parametro_general, auditoria")
         Ejecutar("ALTER SEQUENCE seq_persona RESTART")
         Ejecutar("INSERT INTO empresa (id_empresa, razon_social, cuit) VALUES (1, 'Empresa de prueba', '30-00000000-0')")
         Ejecutar("INSERT INTO agente (id_agente, id_empresa, estacion, id_tipo_agente, directorio_log, max_comandos_reloj, frecuencia_prog, " &

@@ -88,6 +88,7 @@ Public Class RelojesTests
             ConDialogos(Sub() f.cmBorrar.PerformClick())
             Assert.Empty(Lista(f))
             Assert.Equal(0L, Valor("SELECT count(*) FROM reloj"))
+            Assert.Equal("Alta Baja Edicion", Valor("SELECT string_agg(aud_operacion, ' ' ORDER BY aud_operacion) FROM auditoria WHERE aud_idusuario = 1 AND aud_funcion = 'Registradores'"))
         Finally
             f.Close()
         End Try
@@ -96,7 +97,8 @@ Public Class RelojesTests
     ''' <summary>
     ''' The search, and the list after a column sort, a save and a delete, hold the clocks Load
     ''' shows: the user's clocks of every model, an SBXPC among them, and not another user's. The
-    ''' actions stay enabled after a delete and after Cancelar from the list's menu.
+    ''' actions stay enabled after a delete and after Cancelar from the list's menu. A search by the
+    ''' connection type's name lists a clock of any model.
     ''' </summary>
     <Fact>
     Public Sub BuscarOrdenarGrabarYBorrarListanLosRelojesDeLaCarga()
@@ -130,6 +132,17 @@ Public Class RelojesTests
             f.cmEditar.PerformClick()
             f.cmCancelar.PerformClick()
             Assert.True(f.cmEditar.Enabled And f.cmBorrar.Enabled)
+
+            ' A serial clock of a model with no name; the search takes the connection types' names.
+            InsertarReloj(5, "Viejo", "", modelo:=6, comunicacion:="1")
+            f.tscbModelos.Text = "Todos"
+            f.cbBuscarPor.Text = "Tipo comunicacion"
+            f.txtDato.Text = "Ethernet"
+            Assert.Empty(ConDialogos(Sub() f.btnBuscar.PerformClick()))
+            Assert.Equal({"Acceso sur", "Sbxpc"}, Lista(f))
+            f.txtDato.Text = "Serie"
+            Assert.Empty(ConDialogos(Sub() f.btnBuscar.PerformClick()))
+            Assert.Equal({"Viejo"}, Lista(f))
         Finally
             f.Close()
         End Try

@@ -294,6 +294,7 @@ Salida:
         lvRegistradores.View = View.Details
 
         cmd.CommandText = ""
+        Dim dr As OleDbDataReader = Nothing
         Try
             cmd.CommandText = sSeleccion
             cmd.Connection = oCNX
@@ -304,7 +305,6 @@ Salida:
 
             lvRegistradores.Items.Clear()
 
-            Dim dr As OleDbDataReader
             dr = cmd.ExecuteReader
 
             Dim iCont As Integer
@@ -361,9 +361,7 @@ Salida:
                                                         If dr("id_tipo_reloj") = 13 Then
                                                             lvi.SubItems.Add(msgFP_VL)
                                                         Else
-                                                            If IsDBNull(dr("id_tipo_reloj")) Then
-                                                                lvi.SubItems.Add("")
-                                                            End If
+                                                            lvi.SubItems.Add("")
                                                         End If
                                                     End If
                                                 End If
@@ -456,6 +454,7 @@ Salida:
 
             dr.Close()
         Catch ex As Exception
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             MessageBox.Show(ex.Message & ".  CMD: " & cmd.CommandText, "Error en rutina pCargarListaRegistradores", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -522,8 +521,8 @@ Salida:
             pAgregarParametro(cmd, Registrador.Archivo)
             pAgregarParametro(cmd, Registrador.Clave)
             pAgregarParametro(cmd, If(Registrador.Activo, "S", "N"))
-            pAgregarValor(cmd, oRegistrador.Estacion)
-            pAgregarParametro(cmd, oRegistrador.Estado)
+            pAgregarValor(cmd, Registrador.Estacion)
+            pAgregarParametro(cmd, Registrador.Estado)
             pAgregarParametro(cmd, If(Registrador.ActualizarFechaHora, "S", "N"))
             pAgregarParametro(cmd, Registrador.EsLector)
             Dim iCant As Integer
@@ -533,7 +532,7 @@ Salida:
             If iCant > 0 Then
                 cmd.CommandText = "select * from reloj where descripcion =  ?"
                 cmd.Parameters.Clear()
-                pAgregarParametro(cmd, oRegistrador.Descripcion)
+                pAgregarParametro(cmd, Registrador.Descripcion)
                 dr = cmd.ExecuteReader
                 While dr.Read
                     iRet = dr("id_reloj")
@@ -613,14 +612,14 @@ Salida:
             End If
 
             Dim sActivo As String
-            If oRegistrador.Activo Then
+            If Registrador.Activo Then
                 sActivo = "S"
             Else
                 sActivo = "N"
             End If
 
             Dim sActualizar As String
-            If oRegistrador.ActualizarFechaHora Then
+            If Registrador.ActualizarFechaHora Then
                 sActualizar = "S"
             Else
                 sActualizar = "N"

@@ -338,16 +338,16 @@ Partial Public Class frmRegistradores
         ElseIf cbBuscarPor.Text = "Descripcion" Then
             s = s & " and descripcion like '%" & txtDato.Text.Replace("'", "''") & "%'"
         ElseIf cbBuscarPor.Text = "Tipo comunicacion" Then
-            ' Text matching none of the patterns leaves 0 here, so the query compares against '0'.
+            ' Text containing none of the patterns leaves 0 here, so the query compares against '0'.
             Dim tipocomunicacion_ As Integer = 0
-            If txtDato.Text.ToUpper Like "SERIE" Then tipocomunicacion_ = 1
-            If txtDato.Text.ToUpper Like "ETH" Or txtDato.Text.ToUpper Like "TCP" Or txtDato.Text.ToUpper Like "IP" Then tipocomunicacion_ = 2
+            If txtDato.Text.ToUpper Like "*SERIE*" Then tipocomunicacion_ = 1
+            If txtDato.Text.ToUpper Like "*ETH*" Or txtDato.Text.ToUpper Like "*TCP*" Or txtDato.Text.ToUpper Like "*IP*" Then tipocomunicacion_ = 2
             s = s & " and  id_tipo_comunicacion = '" & tipocomunicacion_ & "'"
         ElseIf cbBuscarPor.Text = "Modelo" Then
-            ' Text matching none of BW, TFT or ZK adds no model condition.
-            If txtDato.Text.ToUpper Like "BW" Then s = s & " and id_tipo_reloj = " & 8
-            If txtDato.Text.ToUpper Like "TFT" Then s = s & " and id_tipo_reloj = " & 7
-            If txtDato.Text.ToUpper Like "ZK" Then s = s & " and  (id_tipo_reloj = " & 8 & " or id_tipo_reloj = " & 7 & ")"
+            ' Text containing none of BW, TFT or ZK adds no model condition.
+            If txtDato.Text.ToUpper Like "*BW*" Then s = s & " and id_tipo_reloj = " & 8
+            If txtDato.Text.ToUpper Like "*TFT*" Then s = s & " and id_tipo_reloj = " & 7
+            If txtDato.Text.ToUpper Like "*ZK*" Then s = s & " and  (id_tipo_reloj = " & 8 & " or id_tipo_reloj = " & 7 & ")"
 
         ElseIf cbBuscarPor.Text = "Direccion IP" Then
             s = s & " and  ip_tcp like  '%" & txtDato.Text.Replace("'", "''") & "%'"

@@ -261,7 +261,6 @@ Partial Public Class frmRegistradores
             End Try
 
 
-            oRegistrador.Cambio = False
             If oRegistrador.Cambio = True And lngResultado >= 0 Then
                 Try
                     ' OLE DB matches "?" placeholders by position, not by name, so the four
@@ -282,6 +281,7 @@ Partial Public Class frmRegistradores
                     MessageBox.Show("Rutina de auditoria en grabacion de feriados. cmd: " & cmdAuditoria.CommandText)
                 End Try
             End If
+            oRegistrador.Cambio = False
 
             tagAuditoria = ""
             ' Codes 2 and 9 are Chekin II and Chekin XXI in the mapping above. Only these get a
@@ -376,6 +376,10 @@ Partial Public Class frmRegistradores
         Dim j As Integer
         Dim fin As Boolean
         Dim auditoria As New cAuditoria
+        auditoria.Usuario = oUsuarioLogueado.id
+        auditoria.Fecha = Now
+        auditoria.Funcion = "Registradores"
+        auditoria.Operacion = "Baja"
 
         Try
             cmd.Connection = oCNX
