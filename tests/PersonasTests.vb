@@ -43,6 +43,8 @@ Public Class PersonasTests
     <Fact>
     Public Sub AltaEdicionYBajaDeUnaPersonaSeVenEnLaLista()
         Dim p = Abrir()
+        ' A person of no group of the user, with an id above the one the new person gets.
+        Ejecutar("INSERT INTO persona (id_persona, id_empresa, apellido, nombre) VALUES (9, 1, 'Ruiz', 'Luis')")
         p.Show()
         p.btnNuevo.PerformClick()
         Cargar(p, "Gomez", "Ana", "010")
@@ -61,7 +63,7 @@ Public Class PersonasTests
         Dim avisos = ConDialogos(Sub() p.btnBorrar.PerformClick())
         Assert.Equal(2, avisos.Count)
         Assert.Empty(Apellidos(p))
-        Assert.Equal(0L, Valor("SELECT count(*) FROM persona"))
+        Assert.Equal("Ruiz", Valor("SELECT string_agg(apellido, ' ') FROM persona"))
         p.Close()
     End Sub
 
@@ -134,7 +136,8 @@ Public Class PersonasTests
     ''' <summary>
     ''' Two people made on the screen (no clock password) go to a ZK, an SBXPC and an FP_CLOCK
     ''' clock with blank password and speed, each with the fingerprints of its model, and an absent
-    ''' clock is logged with none; with Huellas unticked, only the users go.
+    ''' clock is logged with none; with Huellas unticked, only the users go, to each of the three
+    ''' clocks to its log's end. With no upload.log to write, the upload stops with a message.
     ''' </summary>
     <Fact>
     Public Sub SubirDosPersonasConSusHuellasATresModelosDeReloj()
@@ -182,12 +185,23 @@ Public Class PersonasTests
             File.WriteAllText(archivo, "")
         Next
         p.chkHuella.Checked = False
+        p.lvRegistradores.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "Salida").Checked = False
         p.btnSubirHuellas.PerformClick()
         For Each archivo In archivos
             Dim lineas = File.ReadAllLines(archivo)
             Assert.DoesNotContain(lineas, Function(l) l.StartsWith("FP|"))
             Assert.Equal(2, lineas.Count(Function(l) l.StartsWith("USER|")))
         Next
+        Assert.Contains("FIN registrador: Fp.", File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log")))
+
+        ' With no upload.log to write, the upload stops with its message.
+        File.Delete(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+        Directory.CreateDirectory(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+        Try
+            Assert.Single(ConDialogos(Sub() p.btnSubirHuellas.PerformClick()))
+        Finally
+            Directory.Delete(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+        End Try
 
         p.ToolStripButton2.PerformClick()
         Assert.False(p.panelRelojes.Visible)

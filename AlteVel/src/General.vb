@@ -693,9 +693,9 @@ Partial Module General
                 ok = eOK
             End If
             If ok = eOK Then
-                ' The new id is taken as the highest id_persona in the table and becomes the
-                ' return value.
-                cmd.CommandText = "select max(id_persona) as ultimoID from persona"
+                ' The new id is the value NEXTVAL gave this connection's insert, whatever other
+                ' stations insert meanwhile, and becomes the return value.
+                cmd.CommandText = "select currval('seq_persona') as ultimoID"
                 dr = cmd.ExecuteReader
                 While dr.Read
                     ok = dr("ultimoID")

@@ -66,10 +66,10 @@ Partial Public Class formPersonas
       Exit Sub
     End If
 
-    ' Each clock-and-person pair gets an equal share of the 100-step bar. For example, 3 clocks
-    ' and 4 people give CInt(100 / 12) = CInt(8.33) = 8. With more than 200 pairs the share rounds
-    ' to 0, and the bar only jumps at the end.
-    numTotalReloj = CInt(100 / (lvRegistradores.CheckedItems.Count * lvPersonas.CheckedItems.Count))
+    ' Each clock-and-person pair gets an equal share of the 100-step bar, rounded down so the
+    ' shares never pass 100. For example, 3 clocks and 2 people give 100 \ 6 = 16. With more than
+    ' 100 pairs the share is 0, and the bar only jumps at the end.
+    numTotalReloj = 100 \ (lvRegistradores.CheckedItems.Count * lvPersonas.CheckedItems.Count)
     pgProgreso.Value = 0
 
     Try
@@ -85,6 +85,9 @@ Partial Public Class formPersonas
       lblInfo.Refresh()
     Catch ex As Exception
       fEscribirExcepcion(ex.Message, "Subir biometria a registradores", sPasoCodigo)
+      MessageBox.Show(ex.Message, "Subir huellas a los registradores", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+      Cursor = Cursors.Default
+      Exit Sub
     End Try
 
     Dim bConecto As Boolean
