@@ -110,6 +110,7 @@ Public Class ComunicacionTests
                                                                 "ORDER BY fichada_numero) FROM fichadas WHERE fichada_fecha = '20240301'"))
         Assert.Equal({"00005 01/03/2024 08:05 01 0", "00006 01/03/2024 17:30 01 1"}, File.ReadAllLines(Path.Combine(sLogs, "zk.txt")))
         Assert.Equal({"00009 01/03/2024 08:15 01 3"}, File.ReadAllLines(Path.Combine(sLogs, "fpclock.txt")))
+        Assert.Equal({"00008 01/03/2024 08:10 01 1"}, File.ReadAllLines(Path.Combine(sLogs, "sbxpc.txt")))
         For Each sReloj In {"zk", "sbxpc", "fpclock"}
             Assert.True(File.Exists(Path.Combine(sFTP, sReloj & ".txt")), sReloj & " por FTP")
         Next

@@ -380,7 +380,7 @@ Partial Module modProsesamiento
                             cReg.Numero = MachineEnrollNumber.ToString
                             cReg.Registrador = oRegistrador.Numero
                             cReg.idReloj = oRegistrador.IDRegistrador
-                            cReg.Evento = MachineEnrollDataFlag
+                            cReg.Evento = MachineVerifyMode
                             cReg.idReloj = oRegistrador.IDRegistrador
 
                             ' This date form with slashes is used only for the log line.
