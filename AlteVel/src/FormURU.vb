@@ -177,7 +177,8 @@ Public Class FormURU
 
         x = 1
         y = 1
-        drawHDC = lblImage.CreateGraphics().GetHdc
+        Dim oGrafico As Graphics = lblImage.CreateGraphics()
+        drawHDC = oGrafico.GetHdc
 
         'dibuja la imagen en el control
         If bEnrolando Then 'Estoy enrolando?
@@ -189,6 +190,8 @@ Public Class FormURU
         Else
             uru.PrintImageEllipseAt(drawHDC, x, y, 120, 150, Color.White.ToKnownColor)
         End If
+        oGrafico.ReleaseHdc()
+        oGrafico.Dispose()
 
     End Sub
 

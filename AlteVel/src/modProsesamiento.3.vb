@@ -15,8 +15,8 @@ Partial Module modProsesamiento
 
         ' Buscamos informacion de la categoria del legajo
         Comando2.CommandText = "select * from categorias where idcategoria = " & fPersona.Categoria
-        ' If no row matches, or the read fails, fCategoria keeps the values it was created with;
-        ' if several rows match, the last one read wins.
+        ' If no row matches, or the read fails (the error is shown), fCategoria keeps the values it
+        ' was created with; if several rows match, the last one read wins.
         Comando2.Connection = cnx
         Try
             If cnx.State = ConnectionState.Closed Then
@@ -38,6 +38,7 @@ Partial Module modProsesamiento
             If Lector2 IsNot Nothing AndAlso Not Lector2.IsClosed Then
                 Lector2.Close()
             End If
+            MessageBox.Show(ex.Message, "funcion: fCalcularAnormalidades del moduloProcesamiento", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ' Every anomaly field is cleared first because later steps add to hTarde, hAnticipado and
         ' hAnormalidad4 instead of assigning them, and marks from an earlier pass would otherwise
