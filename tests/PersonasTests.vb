@@ -176,7 +176,8 @@ Public Class PersonasTests
             Assert.Equal(2, File.ReadAllLines(archivo).Count(Function(l) l.StartsWith("USER|")))
         Next
         Assert.True(p.lblLog.Visible)
-        Dim log = File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+        Dim registro = Path.Combine(Carpeta, "DIRLOGS", "upload.log")
+        Dim log = File.ReadAllText(registro)
         Assert.Contains("Lopez Eva", log)
         Assert.Contains("FIN registrador: Salida. Huellas subidas correctamente = 0. Huellas NO subidas = 0. Rostros subidos: 0", log)
         Assert.Equal("upload.log: OK", Assert.Single(ConDialogos(Sub() Clic(p.lblLog))))
@@ -192,15 +193,15 @@ Public Class PersonasTests
             Assert.DoesNotContain(lineas, Function(l) l.StartsWith("FP|"))
             Assert.Equal(2, lineas.Count(Function(l) l.StartsWith("USER|")))
         Next
-        Assert.Contains("FIN registrador: Fp.", File.ReadAllText(Path.Combine(Carpeta, "DIRLOGS", "upload.log")))
+        Assert.Contains("FIN registrador: Fp.", File.ReadAllText(registro))
 
         ' With no upload.log to write, the upload stops with its message.
-        File.Delete(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
-        Directory.CreateDirectory(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+        File.Delete(registro)
+        Directory.CreateDirectory(registro)
         Try
             Assert.Single(ConDialogos(Sub() p.btnSubirHuellas.PerformClick()))
         Finally
-            Directory.Delete(Path.Combine(Carpeta, "DIRLOGS", "upload.log"))
+            Directory.Delete(registro)
         End Try
 
         p.ToolStripButton2.PerformClick()
